@@ -1,0 +1,4 @@
+Partial Class FrmInfraredFunction
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class FrmRCU
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class FrmRFFunction
+    Inherits System.Windows.Forms.Form
+
+End Class

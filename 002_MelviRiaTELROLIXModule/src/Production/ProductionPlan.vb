@@ -1,0 +1,8 @@
+Imports System.Data.Common
+Imports MelviRia.Database
+
+Namespace Production
+Public Class ProductionPlan
+
+End Class
+End Namespace

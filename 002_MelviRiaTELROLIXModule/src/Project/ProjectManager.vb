@@ -1,0 +1,7 @@
+Imports System.Data.Common
+Imports MelviRia.Database
+
+Namespace Project
+
+
+End Namespace
