@@ -391,43 +391,43 @@ Namespace DbSync
 
             Select Case dataType
                 Case SystemTypeEnum.AnsiString.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Varchar.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Varchar.ToString
                 Case SystemTypeEnum.AnsiStringFixedLength.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Nchar.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Nchar.ToString
                 Case SystemTypeEnum.Binary.ToString, SystemTypeEnum.Byte.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Blob.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Blob.ToString
                 Case SystemTypeEnum.Boolean.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Bit.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Bit.ToString
                 Case SystemTypeEnum.DateTime.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Datetime.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Datetime.ToString
                 Case SystemTypeEnum.Decimal.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Decimal.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Decimal.ToString
                 Case SystemTypeEnum.Double.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Real.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Real.ToString
                 Case SystemTypeEnum.Guid.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.UniqueIdentifier.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.UniqueIdentifier.ToString
                 Case SystemTypeEnum.Int16.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.SmallInt.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.SmallInt.ToString
                 Case SystemTypeEnum.Int32.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Integer.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Integer.ToString
                 Case SystemTypeEnum.Int64.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Integer.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Integer.ToString
                 Case SystemTypeEnum.SByte.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.TinyInt.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.TinyInt.ToString
                 Case SystemTypeEnum.Single.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Single.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Single.ToString
                 Case SystemTypeEnum.String.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Nvarchar.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Nvarchar.ToString
                 Case SystemTypeEnum.TimeSpan.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Datetime.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Datetime.ToString
                 Case SystemTypeEnum.UInt16.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.SmallUint.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.SmallUint.ToString
                 Case SystemTypeEnum.UInt32.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Uint.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Uint.ToString
                 Case SystemTypeEnum.UInt64.ToString
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.UnsignedInteger.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.UnsignedInteger.ToString
                 Case "Byte[]"
-                    retType = Database.Sqlite.DataParam.DataTypeEnum.Blob.ToString
+                    retType = Database.SqliteDataParam.DataTypeEnum.Blob.ToString
                 Case Else
                     Throw New Exception($"ConvertSystemTypeToSqliteType，UnDealType:{dataType}{vbNewLine}")
             End Select

@@ -2,6 +2,7 @@ Imports System.Data.Common
 
 Imports MySql.Data.MySqlClient
 Imports System.Data.SQLite
+Namespace Global.MelviRia.Database
 
 ''' <summary>
 ''' 数据库执行器
@@ -493,3 +494,4 @@ Public Class DbExecutor
     End Sub
 #End Region
 End Class
+End Namespace

@@ -1,4 +1,5 @@
 Imports System.Text
+Namespace Global.MelviRia.Database
 
 ''' <summary>
 ''' Mysql命令构建帮助类
@@ -139,3 +140,4 @@ Public Class MysqlDataParam
     End Function
 
 End Class
+End Namespace

@@ -1,3 +1,4 @@
+Namespace Global.MelviRia.Database
 ''' <summary>
 ''' SQL Server command helper; identifiers are quoted with square brackets.
 ''' </summary>
@@ -6,8 +7,9 @@ Public Class MssqlCmdHelper
 
     Public Sub New()
         MyBase.New()
-        FiledSuffix = "["c
-        FiledPrefix = "]"c
+        FiledSuffix = "]"c
+        FiledPrefix = "["c
     End Sub
 
 End Class
+End Namespace

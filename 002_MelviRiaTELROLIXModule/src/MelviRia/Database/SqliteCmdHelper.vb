@@ -1,4 +1,5 @@
 Imports System.Text
+Namespace Global.MelviRia.Database
 
 ''' <summary>
 ''' SQLite command helper; identifiers are quoted with square brackets.
@@ -8,8 +9,8 @@ Public Class SqliteCmdHelper
 
     Public Sub New()
         MyBase.New()
-        FiledSuffix = "["c
-        FiledPrefix = "]"c
+        FiledSuffix = "]"c
+        FiledPrefix = "["c
     End Sub
 
     Public Overrides Function SearchTableInfo(ByVal tableName As String) As String
@@ -131,3 +132,4 @@ Public Class SqliteDataParam
     End Function
 
 End Class
+End Namespace
