@@ -265,7 +265,7 @@ Public Class TelrolixAppForm
         ' The status update runs only after the record is saved, and only for stations with
         ' ArtworkOrder 1.
         If _processStation.ArtworkOrder = 1 Then
-            DbConnector.UpdateOrderStatus(_testResult.OrderID, CustomerOrder.OrderProductionStatus.Produeced)
+            DbConnector.UpdateOrderStatus(_testResult.OrderID, OrderStatusEnum.InProduction)
         End If
     End Sub
 #End Region

@@ -1,4 +1,4 @@
-Imports MelviRia.TELROLIXModule.DbTableModel.Manage
+Imports MelviRia.TELROLIXModule.DbTableModel
 
 Namespace Login
 Public Class UserInfo

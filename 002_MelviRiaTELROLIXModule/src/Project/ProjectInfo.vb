@@ -248,12 +248,12 @@ Namespace Project
         ''' Only the first row is read; callers have already thrown when no row was found.
         ''' </summary>
         Private Sub UpdateProjectFromDataTable(dtProject As DataTable)
-            Index = CInt(dtProject(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.ProjectID.ToString))
-            Name = (dtProject(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.ProjectName.ToString)).ToString
-            Description = dtProject(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.Description.ToString).ToString
-            Remark = dtProject(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.Remark.ToString).ToString
-            Price = CDec(dtProject(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.Price.ToString))
-            Dim img As Object = dtProject(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.PreviewImage.ToString)
+            Index = CInt(dtProject.Rows(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.ProjectID.ToString))
+            Name = (dtProject.Rows(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.ProjectName.ToString)).ToString
+            Description = dtProject.Rows(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.Description.ToString).ToString
+            Remark = dtProject.Rows(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.Remark.ToString).ToString
+            Price = CDec(dtProject.Rows(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.Price.ToString))
+            Dim img As Object = dtProject.Rows(0).Item(DbTableModel.Customer.ProjectTable.ColNamesEnum.PreviewImage.ToString)
             If IsDBNull(img) Then
                 PreviewImage = Nothing
             Else
@@ -518,7 +518,7 @@ Namespace Project
                 .Indent = True
                 .NewLineOnAttributes = False
                 ' UTF-8 without a byte-order mark.
-                .Encoding = New Text.UTF8Encoding(False)
+                .Encoding = New System.Text.UTF8Encoding(False)
             End With
             Using xmlWriter = System.Xml.XmlWriter.Create(filePath, xws)
                 xmlWriter.WriteStartDocument()

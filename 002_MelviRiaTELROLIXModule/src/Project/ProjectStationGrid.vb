@@ -62,7 +62,7 @@ Public Class ProjectStationGrid
             ' 写入用例信息
             If userProject IsNot Nothing Then
                 Dim rowIndex = 1
-                For Each station In userProject.Station
+                For Each station As ProcessStation In userProject.Station
                     ' The grid starts with only the header row, so each station after that appends
                     ' a row. Station 1 uses row 1, and station 2 adds row 2.
                     If rowIndex > .Rows - 1 Then

@@ -47,7 +47,7 @@ Public Class DlgLoadStation
     ''' <param name="projectName">项目名称</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shadows Function ShowDialog(ByVal projectName As String, ByVal stationName As String) As System.Windows.Forms.DialogResult
+    Public Overloads Function ShowDialog(ByVal projectName As String, ByVal stationName As String) As System.Windows.Forms.DialogResult
         ' These must be set before MyBase.ShowDialog, because the Load handler reads them.
         _projectName = projectName
         _stationName = stationName

@@ -442,7 +442,7 @@ Public Class StationPacket
     End Sub
 
     Private Sub ReleaseUpdateDatabase(revFileName As String)
-        Using executor As New DbExecutor(LocalDbType, LocalConnString)
+        Using executor As New DbExecutor(TelrolixDb.LocalDbType, TelrolixDb.LocalConnString)
             executor.Open()
             ' The local table update and the command queued for the server share one transaction,
             ' so they are committed together.
@@ -462,8 +462,8 @@ Public Class StationPacket
             executor.ExecuteNonQuery(locCmd)
 
             '生成远端更新语句
-            Dim remCmdHelper = DbCmdHelper.CreateCmdHelper(RemoteDbType)
-            Dim remCmd = remCmdHelper.DbUpdate(RemotePrivateDb, instTable, instProperty, whereString)
+            Dim remCmdHelper = DbCmdHelper.CreateCmdHelper(TelrolixDb.RemoteDbType)
+            Dim remCmd = remCmdHelper.DbUpdate(TelrolixDb.RemotePrivateDb, instTable, instProperty, whereString)
             LocalPrivate.CacheTable.SaveCommandToCacheTable(executor.Command, remCmd)
 
             executor.CommitTransaction()

@@ -353,12 +353,12 @@ Public Class FrmStationTest
             TestStatusMonitor.TestStatus = TestStatusMonitor.TestStatusEnum.TestPass
             ' The verdict comes from Main alone. The return value of the Pass or Fail module is
             ' ignored.
-            _testResult.p = TestResult.TestResultEnum.Pass
+            _testResult.TestResult = TestResult.TestResultEnum.Pass
             ExecuteFixedModule(StationPlan.FixedModuleEnum.Pass)
         Else
             ' 测试失败
             TestStatusMonitor.TestStatus = TestStatusMonitor.TestStatusEnum.TestFail
-            _testResult.p = TestResult.TestResultEnum.Fail
+            _testResult.TestResult = TestResult.TestResultEnum.Fail
             ExecuteFixedModule(StationPlan.FixedModuleEnum.Fail)
         End If
 

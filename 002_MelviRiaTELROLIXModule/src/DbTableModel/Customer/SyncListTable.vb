@@ -31,7 +31,7 @@ Public Class SyncListTable
                 str.Append(String.Format("{0} integer NOT NULL ,", ColNamesEnum.RevisionID))
                 str.Append(String.Format("{0} varchar(254)", ColNamesEnum.SyncType))
                 str.Append(" );")
-            Case Is = Mysql
+            Case Is = MelviRia.Database.DbExecutor.DbTypeEnum.Mysql
 
         End Select
         Return str.ToString
