@@ -82,4 +82,70 @@ Public Class DataJobsTests
         Assert.Equal("it's logged", RemoteScalar($"select `LogText` from `{TelrolixDb.RemotePublicDb}`.`TBL_TELROLIX_Manage_AppLog` where `AppName` = '{appName}'"))
     End Sub
 
+    Private Function RemoteInsert(table As String, values As String) As Integer
+        Using remote = _db.Remote()
+            remote.ExecuteNonQuery($"insert into `{TelrolixDb.RemotePrivateDb}`.`{table}` {values}")
+            Return CInt(remote.ExecuteScalar("select last_insert_id()"))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub CommitTestResultFindsTheOrderSavesTheRecordAndSetsTheStatus()
+        ' An order with its SN rule for the first station of a project, on the remote server.
+        Dim project = TestDb.Unique("Proj")
+        Dim projectId = RemoteInsert("TBL_Project", $"(`ProjectName`, `Price`) values ('{project}', '0')")
+        Dim stationId = RemoteInsert("TBL_StationList", $"(`ProjectID`, `StationName`, `StationType`, `ArtworkOrder`, `PacketName`) values ({projectId}, 'ST1', 'Test', 1, '')")
+        Dim orderId = RemoteInsert("TBL_Orders", $"(`CompanyID`, `ProductID`, `OrderNo`, `OrderCount`, `DeliveryTime`, `CreateTime`, `CostPrice`, `TransactPrice`, `OrderStatus`) " &
+                                   $"values (1, {projectId}, 'PO-1', 10, '2027-01-01', '2026-12-01', 1.5, 2.5, 4)")
+        RemoteInsert("TBL_OrderInternal", $"(`OrderID`, `InternalNo`, `CreateTime`, `ObjectiveYield`, `ObjectiveYieldTotal`) values ({orderId}, 'MO-1', '2026-12-01', 5, 10)")
+        RemoteInsert("TBL_SnRules", $"(`OrderID`, `ProductID`, `StationIDs`, `CreateTime`, `Sn_Prefix`, `Sn_Start`, `Sn_End`) values ({orderId}, {projectId}, '{stationId}', '2026-12-01', 'SN', '0001', '0010')")
+        Dim logTable = DbTableModel.Customer.TestLogTable.TableName(projectId, stationId)
+        Using remote = _db.Remote()
+            remote.ExecuteNonQuery(DbTableModel.Customer.TestLogTable.CreateTableString(TelrolixDb.RemotePrivateDb, logTable))
+        End Using
+        SyncDatabase()
+
+        ' The session as a host has it after sign-in; its sign-in steps are private and run behind the licence.
+        Dim user As New DataTable()
+        For Each col In {"UserID", "CompanyID", "UserName", "Password", "IsValid", "Email", "Mobile", "CreateTime", "WeiXin"}
+            user.Columns.Add(col)
+        Next
+        user.Rows.Add(3, 1, "tester", "", 1, "", "", "", "")
+        TelrolixRegistry.DataServiceIndex = "7"
+        Using app As New TelrolixAppForm
+            Dim flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            GetType(TelrolixAppForm).GetField("_userInfo", flags).SetValue(app, New Login.UserInfo(user))
+            GetType(TelrolixAppForm).GetMethod("RegisterApp", flags).Invoke(app, Nothing)
+            app.LoadStation(project, "ST1")
+            Assert.Equal(logTable, app.TestLogTableName)
+
+            app.TestResult.DUT_SN = "SN0011"
+            Assert.Contains("[1,10]", Assert.ThrowsAny(Of Exception)(Sub() app.CommitTestResult()).Message)
+
+            app.TestResult.DUT_SN = "SN0005"
+            app.TestResult.AddCustomRecord("Voltage", "3.3")
+            app.CommitTestResult(uniqueRecord:=True)
+            app.CommitTestResult(uniqueRecord:=True)
+            Assert.Equal(orderId, app.TestResult.OrderID)
+        End Using
+
+        Assert.Equal(1L, LocalCount(logTable, "[DUT_SN] = 'SN0005' And [Voltage] = '3.3'"))
+        Assert.Equal(1L, LocalCount("TBL_Orders", $"[OrderID] = {orderId} And [OrderStatus] = {CInt(OrderStatusEnum.InProduction)}"))
+        SyncDatabase()
+        Assert.Equal(1L, RemoteScalar($"select count(*) from `{TelrolixDb.RemotePrivateDb}`.`{logTable}` where `DUT_SN` = 'SN0005' and `Voltage` = '3.3'"))
+        Assert.Equal(CInt(OrderStatusEnum.InProduction), RemoteScalar($"select `OrderStatus` from `{TelrolixDb.RemotePrivateDb}`.`TBL_Orders` where `OrderID` = {orderId}"))
+    End Sub
+
+    <Fact>
+    Public Sub LookupsReportWhatIsMissing()
+        SyncDatabase()
+        Using local = _db.Local()
+            Assert.Contains("not found", Assert.ThrowsAny(Of Exception)(Function() DbConnector.SearchProjectIndex(local, TestDb.Unique("none"))).Message)
+            Assert.Contains("not found", Assert.ThrowsAny(Of Exception)(Function() DbConnector.SearchStationIndex(local, -1, "ST1")).Message)
+        End Using
+        Assert.False(DbConnector.SearchSnRulesByBarcodeSn(-1, -1, "SN0001").IsInitialized())
+        Assert.False(DbConnector.SearchCustomerOrder(-1).IsInitialized())
+        Assert.False(DbConnector.SearchInternalOrder(-1).IsInitialized())
+    End Sub
+
 End Class
