@@ -12,7 +12,6 @@ Partial Public Class FrmRCU
 
 #Region "初始化窗口"
 
-    Enum EnConnectStatus : Connect : DisConnect : End Enum
     Dim _connectStatus As EnConnectStatus = EnConnectStatus.DisConnect
     ''' <summary>
     ''' These three arrays are indexed by EnConnectStatus (Connect = 0, DisConnect = 1). Reordering
@@ -30,6 +29,19 @@ Partial Public Class FrmRCU
     ''' _localPort is still 0 when this initializer runs, so the endpoint starts as Any:0.
     ''' </summary>
     Dim _remoteEp As EndPoint = New IPEndPoint(IPAddress.Any, _localPort)
+    Private WithEvents _receiveThread As Thread
+
+    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
+    'Add RCU ChildForm
+    Private WithEvents _addInfraredForm As FrmInfraredFunction
+
+    Private WithEvents _addC43Form As FrmC43Function
+
+    Private WithEvents tpfrm3 As TabPage
+    Private WithEvents _addRFWifiForm As FrmRFFunction
+
+    Private WithEvents tpfrm4 As TabPage
+    Private WithEvents _add485UpdateForm As Frm485Update
 
 #End Region
 
@@ -540,7 +552,6 @@ Partial Public Class FrmRCU
         End Try
     End Sub
 
-    Private Delegate Sub delegateRefreshCaptureText()
     Public Sub RefreshCaptureText()
         ' DataReceived runs off the UI thread, so the update is marshalled through Invoke before
         ' any TextBox is touched.

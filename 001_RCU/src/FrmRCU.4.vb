@@ -528,7 +528,6 @@ Partial Public Class FrmRCU
 
     End Sub
 
-    Private Delegate Sub delegate_State_Change(ByRef fontTxt As String, fontCol As Color)
     Private Sub ChangeStateDelegate(ByRef fontTxt As String, fontCol As Color)
         ' Calls are marshalled to the UI thread. Once the form is closing, or with tips turned
         ' off, the label is left unchanged.

@@ -2,6 +2,11 @@ Partial Public Class FrmRFFunction
     Inherits System.Windows.Forms.Form
     Implements IModuleForm
 
+    Private _DevAddress As String
+
+    Friend WithEvents LblTempControlValue As System.Windows.Forms.Label
+    Friend WithEvents BtnTempControlValve As System.Windows.Forms.Button
+
 #Region "RF方法"
     ''' <summary>按钮单击事件</summary>
     ''' <param name="sender">触发对象</param>
