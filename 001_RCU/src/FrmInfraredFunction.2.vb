@@ -527,6 +527,126 @@ Partial Public Class FrmInfraredFunction
 
 #End Region
 
+#Region "红外数据包"
+
+    ''' <summary>
+    ''' 每包烧录数据的字节数。包长度字节 = 5 + 数据 + 3，须不超过 255。
+    ''' </summary>
+    Private Const _blockSize As Integer = 128
+
+    ''' <summary>
+    ''' 红外包头 55 55 EE，与 FrmRCU 解析红外应答时检查的包头相同
+    ''' </summary>
+    Private Function AirPackageHead() As Byte()
+        Return New Byte() {&H55, &H55, &HEE}
+    End Function
+
+    ''' <summary>
+    ''' 红外命令包：包头 + 包长度 + 04 + 命令 + 地址 + 数据 + 2校验，与 FillTVCommPackage 的电视按键包同一格式。
+    ''' 应答的命令在第 5 字节，如 A3 搜索、A6 下发询问、A7 烧录。
+    ''' </summary>
+    Private Function FillInfraredPackage(cmd As Byte, address As Byte, data As Byte()) As Byte()
+        Dim dpcList = New List(Of Byte) From {&H4, cmd, address}
+        dpcList.AddRange(data)
+        '包长度：数据长度 + 2校验 + 1长度
+        Dim packetLenList = New List(Of Byte) From {CByte(dpcList.Count + 3)}
+        packetLenList.AddRange(dpcList)
+
+        Dim packet = New List(Of Byte)
+        packet.AddRange(AirPackageHead())
+        packet.AddRange(packetLenList)
+        packet.AddRange(FillPacketFileCRC(packetLenList.ToArray()))
+        Return packet.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' 2 字节校验：CRC16/MODBUS（初值 FFFF，多项式 A001），低字节在前
+    ''' </summary>
+    Private Function FillPacketFileCRC(data As Byte()) As Byte()
+        Dim crc As Integer = &HFFFF
+        For Each b As Byte In data
+            crc = crc Xor b
+            For j As Integer = 0 To 7
+                If (crc And &H1) = 0 Then
+                    crc >>= 1
+                Else
+                    crc = (crc >> 1) Xor &HA001
+                End If
+            Next
+        Next
+        Return New Byte() {CByte(crc And &HFF), CByte(crc >> 8)}
+    End Function
+
+    ''' <summary>
+    ''' 文件分包数：每包 _blockSize 字节，最后一包为余下的字节
+    ''' </summary>
+    Private Function GetBlocks(padData() As Byte) As Integer
+        Return (padData.Length + _blockSize - 1) \ _blockSize
+    End Function
+
+    ''' <summary>
+    ''' 第 blockIndex 包（从 1 起）的文件数据
+    ''' </summary>
+    Private Function FillBurnOnePackage(padData() As Byte, blockIndex As Integer, blockCount As Integer) As Byte()
+        Dim offset As Integer = (blockIndex - 1) * _blockSize
+        Dim size As Integer = If(blockIndex = blockCount, padData.Length - offset, _blockSize)
+        Dim block(size - 1) As Byte
+        Array.Copy(padData, offset, block, 0, size)
+        Return block
+    End Function
+
+    ''' <summary>
+    ''' 读取红外 .dat 文件：以逗号、空格或换行分隔的十六进制字节，可带 0x 前缀（FrmRCU 保存的格式）。
+    ''' 文件不存在、为空或含非十六进制字节时返回 Nothing。
+    ''' </summary>
+    Private Function ReadDATFile(filePath As String) As Byte()
+        If String.IsNullOrWhiteSpace(filePath) OrElse Not IO.File.Exists(filePath) Then
+            Return Nothing
+        End If
+        Dim items As String() = IO.File.ReadAllText(filePath).Replace("0x", "").Split(
+            New Char() {","c, " "c, ControlChars.Cr, ControlChars.Lf, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
+        If items.Length = 0 Then
+            Return Nothing
+        End If
+        Dim data(items.Length - 1) As Byte
+        For i As Integer = 0 To items.Length - 1
+            If Not Byte.TryParse(items(i), Globalization.NumberStyles.HexNumber, Nothing, data(i)) Then
+                Return Nothing
+            End If
+        Next
+        Return data
+    End Function
+
+    ''' <summary>
+    ''' 电视烧录文件（TextBox1 中的路径）
+    ''' </summary>
+    Private Function OpenTvDATFile() As Byte()
+        Return ReadDATFile(TextBox1.Text)
+    End Function
+
+    ''' <summary>
+    ''' 电视烧录进度（百分比）；isEnd 为 True 时烧录结束，按钮恢复为"开始烧录"。可在烧录线程中调用。
+    ''' </summary>
+    Private Sub ChangePrgTVBurnValue(value As Integer, isEnd As Boolean)
+        If InvokeRequired Then
+            Invoke(New Action(Of Integer, Boolean)(AddressOf ChangePrgTVBurnValue), value, isEnd)
+        Else
+            ProgressBar1.Value = value
+            If isEnd Then
+                BtnTVBurn.Text = "开始烧录"
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 电视烧录进度：已发送 blockIndex 包，共 blockCount 包
+    ''' </summary>
+    Private Sub ChangeTvPrgValue(blockIndex As Integer, blockCount As Integer, isEnd As Boolean)
+        ChangePrgTVBurnValue(blockIndex * 100 \ blockCount, isEnd)
+    End Sub
+
+#End Region
+
 #Region "录入红外文件"
 
     Private Sub InitSQLDataTable()

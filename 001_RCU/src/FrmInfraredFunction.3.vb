@@ -43,7 +43,7 @@ Partial Public Class FrmInfraredFunction
                         ' row (DeleteRecord ignores it). Columns follow the order of the field
                         ' list in the query, so Type lands in column 1, Brand in 2, Model in 3 and
                         ' Version in 4, which is where DeleteRecord reads them back.
-                        Me.GrdSqlData.Cell(i + 1, j + 1).Text = databuffer(i).Item(j).ToString
+                        Me.GrdSqlData.Cell(i + 1, j + 1).Text = databuffer.Rows(i).Item(j).ToString
                     Next
                 Next
                 dbExecutorObj.Close()
@@ -189,14 +189,14 @@ Partial Public Class FrmInfraredFunction
 
                 Dim databuffer As DataTable = dbExecutorObj.ExecuteDataTable(searchCmd, True)
 
-                ' Only the first matching row is used. With no match, databuffer(0) throws, and
+                ' Only the first matching row is used. With no match, databuffer.Rows(0) throws, and
                 ' the catch shows the same failure message as a checksum mismatch.
-                Dim packetName As String = databuffer(0)("PacketName")
-                Dim mdFive As String = databuffer(0)("PacketMD5")
+                Dim packetName As String = databuffer.Rows(0)("PacketName")
+                Dim mdFive As String = databuffer.Rows(0)("PacketMD5")
 
-                Console.WriteLine($"包名:{databuffer(0)("PacketName")}")
+                Console.WriteLine($"包名:{databuffer.Rows(0)("PacketName")}")
 
-                Dim bytes() As Byte = databuffer(0)("PacketData")
+                Dim bytes() As Byte = databuffer.Rows(0)("PacketData")
                 Console.WriteLine($"数据包数据：{System.Text.Encoding.UTF8.GetString(bytes)}")
                 File.WriteAllBytes($"{_downFile}\{packetName}", bytes)
 
@@ -264,7 +264,7 @@ Partial Public Class FrmInfraredFunction
                     ' Each value is converted implicitly to String. A DBNull value fails the
                     ' conversion and ends in the catch before AddRange runs, so the list stays
                     ' empty.
-                    strList.Add(databuffer(i)(0))
+                    strList.Add(databuffer.Rows(i)(0))
                 Next
 
                 CBoAirBrand.Items.AddRange(strList.ToArray())
@@ -307,7 +307,7 @@ Partial Public Class FrmInfraredFunction
                 Console.WriteLine($"Model: {searchCmd}")
                 Dim databuffer As DataTable = dbExecutorObj.ExecuteDataTable(searchCmd, True)
                 For i As Integer = 0 To databuffer.Rows.Count - 1 Step 1
-                    strList.Add(databuffer(i)(0))
+                    strList.Add(databuffer.Rows(i)(0))
                 Next
 
                 CBoAirType.Items.AddRange(strList.ToArray())
@@ -354,10 +354,10 @@ Partial Public Class FrmInfraredFunction
                 Remark_Li = New Dictionary(Of String, String)
                 FW_Ver_Li = New Dictionary(Of String, String)
                 For i As Integer = 0 To databuffer.Rows.Count - 1 Step 1
-                    strList.Add(databuffer(i)(0))
-                    If Not Remark_Li.ContainsKey(databuffer(i)(0)) Then
-                        Remark_Li.Add(databuffer(i)(0), databuffer(i)(1))
-                        FW_Ver_Li.Add(databuffer(i)(0), databuffer(i)(2))
+                    strList.Add(databuffer.Rows(i)(0))
+                    If Not Remark_Li.ContainsKey(databuffer.Rows(i)(0)) Then
+                        Remark_Li.Add(databuffer.Rows(i)(0), databuffer.Rows(i)(1))
+                        FW_Ver_Li.Add(databuffer.Rows(i)(0), databuffer.Rows(i)(2))
                     End If
                 Next
                 CboVersion.Items.AddRange(strList.ToArray())
@@ -415,7 +415,7 @@ Partial Public Class FrmInfraredFunction
                 Console.WriteLine($"查询厂商语句： {searchCmdStr}")
                 Dim databuffer As DataTable = dbExecutorObj.ExecuteDataTable(searchCmdStr, True)
                 For i As Integer = 0 To databuffer.Rows.Count - 1 Step 1
-                    strList.Add(databuffer(i)(0))
+                    strList.Add(databuffer.Rows(i)(0))
                 Next
 
                 CBoTVBrand.Items.AddRange(strList.ToArray())
@@ -454,7 +454,7 @@ Partial Public Class FrmInfraredFunction
                 Console.WriteLine($"Model: {searchCmd}")
                 Dim databuffer As DataTable = dbExecutorObj.ExecuteDataTable(searchCmd, True)
                 For i As Integer = 0 To databuffer.Rows.Count - 1 Step 1
-                    strList.Add(databuffer(i)(0))
+                    strList.Add(databuffer.Rows(i)(0))
                 Next
 
                 CBoTVModel.Items.AddRange(strList.ToArray())
@@ -497,10 +497,10 @@ Partial Public Class FrmInfraredFunction
                 FW_Ver_Li = New Dictionary(Of String, String)
                 Remark_Li = New Dictionary(Of String, String)
                 For i As Integer = 0 To databuffer.Rows.Count - 1 Step 1
-                    strList.Add(databuffer(i)(0))
-                    If Not Remark_Li.ContainsKey(databuffer(i)(0)) Then
-                        Remark_Li.Add(databuffer(i)(0), databuffer(i)(1))
-                        FW_Ver_Li.Add(databuffer(i)(0), databuffer(i)(2))
+                    strList.Add(databuffer.Rows(i)(0))
+                    If Not Remark_Li.ContainsKey(databuffer.Rows(i)(0)) Then
+                        Remark_Li.Add(databuffer.Rows(i)(0), databuffer.Rows(i)(1))
+                        FW_Ver_Li.Add(databuffer.Rows(i)(0), databuffer.Rows(i)(2))
                     End If
                 Next
                 CBoTVVersion.Items.AddRange(strList.ToArray())
@@ -533,6 +533,48 @@ Partial Public Class FrmInfraredFunction
 
         Return True
     End Function
+
+    ''' <summary>
+    ''' Downloads the chosen TV packet from the remote database into _downFile, checks its MD5 and
+    ''' puts its path in the TV import box, as StartDownload does for the air conditioner.
+    ''' </summary>
+    Private Sub StartTvDownload()
+        If Not Directory.Exists(_downFile) Then
+            Directory.CreateDirectory(_downFile)
+        End If
+        Dim strSQLInfo As String = ConnSQLString()
+        Try
+            Using dbExecutorObj As New DbExecutor(RCUModule.RemoteDbType, strSQLInfo)
+                dbExecutorObj.Open()
+                dbExecutorObj.AddDbParameter(DbType.AnsiString, "Brand", CBoTVBrand.Text)
+                dbExecutorObj.AddDbParameter(DbType.AnsiString, "Model", CBoTVModel.Text)
+                dbExecutorObj.AddDbParameter(DbType.AnsiString, "Version", CBoTVVersion.Text)
+                Dim searchCmd As String = dbExecutorObj.CmdHelper.DbSearch(RemoteDbName, New List(Of String) From {"Type", "Brand", "Model", "Version", "PacketName", "PacketData", "PacketMD5"}, "TBL_RCU_InfraredPacket", $"{FPrefix}Type{FPrefix} = '电视' And {FPrefix}Brand{FPrefix} = @Brand And {FPrefix}Model{FPrefix} = @Model And {FPrefix}Version{FPrefix} = @Version")
+                Console.WriteLine($"下载语句：{searchCmd}")
+
+                Dim databuffer As DataTable = dbExecutorObj.ExecuteDataTable(searchCmd, True)
+                Dim packetName As String = databuffer.Rows(0)("PacketName")
+                Dim mdFive As String = databuffer.Rows(0)("PacketMD5")
+                Dim bytes() As Byte = databuffer.Rows(0)("PacketData")
+                File.WriteAllBytes($"{_downFile}\{packetName}", bytes)
+
+                PauseWait(200)
+                Dim localMD5 As String = GetFileMd5($"{_downFile}\{packetName}")
+                Console.WriteLine($"云端MD5值：{mdFive}")
+                Console.WriteLine($"本地MD5值：{localMD5}")
+                If (String.Compare(mdFive, localMD5) = 0) Then
+                    TextBox1.Text = $"{_downFile}\{packetName}"
+                    MsgBox("校验完成,文件无误,已导入成功!")
+                Else
+                    MsgBox("校验失败! 请重试")
+                End If
+                dbExecutorObj.Close()
+            End Using
+
+        Catch ex As Exception
+            MsgBox("校验失败! 请重试")
+        End Try
+    End Sub
 
 
 #End Region

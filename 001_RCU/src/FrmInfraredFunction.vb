@@ -336,4 +336,143 @@ Partial Public Class FrmInfraredFunction
 		Return True
 	End Function
 
+#Region "红外数据包"
+
+	''' <summary>
+	''' 搜索/版本询问包（命令 A3）：content 为 1 空调搜索、2 电视搜索、0 固件版本；应答第 8-10 字节为版本
+	''' </summary>
+	Private Function FillInfraredSearchPacket(content As Byte, address As Byte) As Byte()
+		Return FillInfraredPackage(&HA3, address, New Byte() {content})
+	End Function
+
+	''' <summary>
+	''' 一键导出第 index 包（命令 A4）：content 为 1 空调、2 电视。程序的应答解析没有这一命令，A4 取自
+	''' A3 搜索与 A6 询问之间未用的命令码。
+	''' </summary>
+	Private Function FillAKeyToReadPacket(index As Integer, content As Byte, address As Byte) As Byte()
+		Return FillInfraredPackage(&HA4, address, New Byte() {content, CByte(index)})
+	End Function
+
+	''' <summary>
+	''' 下发询问包（命令 A6）：类型、总包数、文件长度（高字节在前）。应答第 8 字节 0 为准备就绪。
+	''' </summary>
+	Private Function WhetherIssuedPacket(content As Byte, address As Byte, dataFile As Byte()) As Byte()
+		Dim info As Byte() = {content, CByte(GetBlocks(dataFile)), CByte(dataFile.Length >> 8), CByte(dataFile.Length And &HFF)}
+		Return FillInfraredPackage(&HA6, address, info)
+	End Function
+
+	''' <summary>
+	''' 空调烧录文件（TBoAirImport 中的路径）
+	''' </summary>
+	Private Function OpenAirDATFile() As Byte()
+		Return ReadDATFile(TBoAirImport.Text)
+	End Function
+
+	''' <summary>
+	''' 等待中继（RCU主机）转回红外应答：直到 _isInfraredreply 为 True，或过了透传超时 _timeouts（单位 100ms）
+	''' </summary>
+	Private Sub WaitInfraredForRelay()
+		Dim stopAt As Date = Now.AddMilliseconds(_timeouts * 100)
+		Do While Not _isInfraredreply AndAlso Now < stopAt
+			PauseWait(10)
+		Loop
+	End Sub
+
+	''' <summary>
+	''' 空调进度：value / total；isEnd 为 True 时按钮恢复为"开始烧录"。可在烧录线程中调用。
+	''' </summary>
+	Private Sub ChangePrgValue(value As Integer, total As Integer, isEnd As Boolean)
+		If InvokeRequired Then
+			Invoke(New Action(Of Integer, Integer, Boolean)(AddressOf ChangePrgValue), value, total, isEnd)
+		Else
+			PrgAirBurn.Value = value * 100 \ total
+			If isEnd Then
+				BtnAirBurn.Text = "开始烧录"
+			End If
+		End If
+	End Sub
+
+	''' <summary>
+	''' RCU主机准备就绪后开始空调烧录线程；烧录中再次调用时询问是否结束烧录（与 DownloadTheTvData 相同）
+	''' </summary>
+	Private Sub DownloadTheData()
+		If _isPrepare Then
+			AppendTipText("当前RCU主机已准备就绪" & vbCrLf, Color.Green)
+			PrgAirBurn.Value = 0
+			If Not _isDownInfraredFile Then
+				_upDownInfraredFileThread = New Threading.Thread(AddressOf DownRCUFileToInfrared)
+				_upDownInfraredFileThread.Start()
+				_isDownInfraredFile = True
+				BtnAirBurn.Text = "停止烧录"
+			Else
+				If MsgBox("当前处于红外烧录状态,确定结束烧录?", vbYesNo, "Tip") = vbYes Then
+					_upDownInfraredFileThread.Abort()
+					_isDownInfraredFile = False
+					_isPrepare = False
+					BtnAirBurn.Text = "开始烧录"
+					PrgAirBurn.Value = 0
+					AppendTipText("已终止下载，下载失败！" & vbCrLf, Color.Red)
+				End If
+			End If
+		End If
+	End Sub
+
+	''' <summary>
+	''' 在 _upDownInfraredFileThread 上逐包烧录空调文件（A7），无应答时同一包最多重发 3 次
+	''' </summary>
+	Private Sub DownRCUFileToInfrared()
+		Dim padData() As Byte = OpenAirDATFile()
+		If padData Is Nothing Then
+			MsgBox("文件错误，请重新选择文件!")
+			Return
+		End If
+		Dim blockCount As Integer = GetBlocks(padData)
+		Dim burnByte() As Byte
+		Dim blockIndex As Integer
+		For blockIndex = 1 To blockCount
+			_isInfraredreply = False
+			burnByte = FillAirBurnPackage(padData, blockIndex, blockCount)
+			AppendTipText($"开始发送第{blockIndex}包数据..." & vbCrLf, Color.Blue)
+			burnByte = FillPacket(burnByte)
+			SendData(burnByte)
+			Console.WriteLine($"第{blockIndex}包:{ByteToString(burnByte)}")
+			ChangePrgValue(blockIndex, blockCount, False)
+			WaitInfraredForRelay()
+			If _isInfraredreply Then
+				If blockIndex = blockCount Then
+					_isDownInfraredFile = False
+					ChangePrgValue(blockCount, blockCount, True)
+					AppendTipText("空调烧录完成!" & vbCrLf, Color.Blue)
+					MsgBox("空调烧录完成!")
+				End If
+			Else
+				_resend += 1
+				If _resend <= 3 Then
+					AppendTipText($"开始重发次数：{_resend}次" & vbCrLf, Color.Blue)
+					blockIndex -= 1
+				Else
+					AppendTipText("已超出最大重发次数！" & vbCrLf, Color.Red)
+					AppendTipText("下载失败！" & vbCrLf, Color.Red)
+					ChangePrgValue(0, blockCount, True)
+					_resend = 0
+					_isPrepare = False
+					_isDownInfraredFile = False
+					Exit For
+				End If
+			End If
+		Next
+	End Sub
+
+	''' <summary>
+	''' 空调烧录包：与 FillTvBurnPackage 同一格式，包类型 1，地址取 NudAirAddress
+	''' </summary>
+	Private Function FillAirBurnPackage(padData() As Byte, blockIndex As Integer, blockCount As Integer) As Byte()
+		Dim address As Byte = CByte(String.Format("&H{0}", Hex(NudAirAddress.Value)))
+		Dim burnBytes = New List(Of Byte) From {&H1, CByte(blockIndex)}
+		burnBytes.AddRange(FillBurnOnePackage(padData, blockIndex, blockCount))
+		Return FillInfraredPackage(&HA7, address, burnBytes.ToArray())
+	End Function
+
+#End Region
+
 End Class

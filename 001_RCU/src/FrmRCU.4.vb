@@ -591,6 +591,25 @@ Partial Public Class FrmRCU
 
         Return bcrc16
     End Function
+    ''' <summary>
+    ''' Frames a command for the host, the reverse of ReceivingDataProcessing: the head (the C1P
+    ''' head while C1P is chosen), the frame length from head to CRC low byte first, the system id,
+    ''' the command bytes, then the CRC16/MODBUS of all bytes before it, low byte first. For
+    ''' example the 2-byte command 01 01 gives a 12-byte frame.
+    ''' </summary>
+    Public Function FillSendDataPacket(dataArry As Byte()) As Byte()
+        Dim packet As New List(Of Byte)
+        Dim packetLength As Integer = dataArry.Length + 10
+
+        packet.AddRange(If(_isC1P, _fixedHeadC1P, _fixedHead))
+        packet.Add(CByte(packetLength And &HFF))
+        packet.Add(CByte(packetLength >> 8))
+        packet.AddRange(_fixeSystemId)
+        packet.AddRange(dataArry)
+        packet.AddRange(GetCRC16CheckSum(packet.ToArray(), packet.Count))
+        Return packet.ToArray()
+    End Function
+
     Private Function GetCRC16CheckSum(buff As Byte()) As Byte()
         Dim crc16count As Int64 = 65535 '不能超过65535
         Dim bcrc16 As Byte()

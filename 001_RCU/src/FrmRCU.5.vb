@@ -263,6 +263,7 @@ Partial Public Class FrmRCU
         My.Settings.CBoBaud = (CBoBaud.Text)
         My.Settings.CBoMode = (CboMode.Text)
         My.Settings.CboSerialBaud = (CboSerialBaud.Text)
+        My.Settings.CboSerialPort = (CboSerialPort.Text)
         My.Settings.CboProtocol = (CboProtocol.Text)
 
         ' If either list is Nothing, the previously stored JSON for both is kept.
@@ -275,6 +276,17 @@ Partial Public Class FrmRCU
         My.Settings.Save()
 
         DeleteFiles()
+    End Sub
+
+    ''' <summary>
+    ''' Removes the infrared packets downloaded from the database, kept in the DownFile folder
+    ''' beside the program, when the window closes.
+    ''' </summary>
+    Private Sub DeleteFiles()
+        Dim downPath As String = Path.Combine(Application.StartupPath, "DownFile")
+        If Directory.Exists(downPath) Then
+            Directory.Delete(downPath, True)
+        End If
     End Sub
 
 

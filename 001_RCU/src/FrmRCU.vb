@@ -36,6 +36,18 @@ Partial Public Class FrmRCU
     Private _skewing As Integer
     Private _rfMonitoring As Boolean
     Public _isDeviceC1 As Boolean
+    Public _isReceiving As Boolean                                                      'UDP接收中
+    Private _isC1P As Boolean                                                           'C1P协议
+    Private _isSendByUdp As Boolean                                                     '经UDP发送
+    Private _clickCount As Integer
+    ''' <summary>
+    ''' Frame heads of the C1F and C1P protocols and the system id that follows the length.
+    ''' ReceivingDataProcessing accepts only these and FillSendDataPacket writes them. No file of
+    ''' the project gives their values; they must match the room control unit's firmware.
+    ''' </summary>
+    Private ReadOnly _fixedHead As Byte() = {&HAA, &H55}
+    Private ReadOnly _fixedHeadC1P As Byte() = {&HAA, &H66}
+    Private ReadOnly _fixeSystemId As Byte() = {&H52, &H43, &H55, &H31}
 
 #End Region
 

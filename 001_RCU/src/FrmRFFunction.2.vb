@@ -25,7 +25,7 @@ Partial Public Class FrmRFFunction
         Me.Parent = parentControl
         Me.Show()
     End Sub
-    Public Sub SendData(ByVal sendPacket As Byte())
+    Public Sub SendData(ByVal sendPacket As Byte()) Implements IModuleForm.SendData
 
             ' Calls from another thread are marshalled to the UI thread. Invoke blocks the caller
             ' until FrmRCU.SendData returns.
@@ -45,6 +45,56 @@ Partial Public Class FrmRFFunction
         Return True
     End Function
 #End Region
+
+    ''' <summary>UDP 连接是否已打开</summary>
+    Private Function CheckNetWorkConn() As Boolean
+        Return FrmRCU._isReceiving
+    End Function
+
+    ''' <summary>串口是否已打开</summary>
+    Private Function CheckSerialPortConn() As Boolean
+        Return FrmRCU.SerialPort.IsOpen
+    End Function
+
+    ''' <summary>初始化无线温控页面：与红外空调面板相同的初始显示，开机前其他按键不可用</summary>
+    Private Sub InitTempControl()
+        LblTempControlValue.ForeColor = Color.Gold
+        LblDegree.ForeColor = Color.Gold
+
+        BtnTempControlSwitch.ForeColor = Color.Green
+        BtnTempControlSwitch.Text = "开"
+
+        LblTempControlHigh.ForeColor = Color.DimGray
+        LblTempControlCentre.ForeColor = Color.DimGray
+        LblTempControlLow.ForeColor = Color.DimGray
+        LblTempControlAuto.Visible = False
+
+        LblTempControlCold.ForeColor = Color.DimGray
+        LblTempControlHot.ForeColor = Color.DimGray
+        LblTempControlSupply.ForeColor = Color.DimGray
+
+        BtnTempControlAdd.ForeColor = Color.Gray
+        BtnTempControlMinus.ForeColor = Color.Gray
+        BtnTempControlVelocity.ForeColor = Color.Gray
+        BtnTempControlModel.ForeColor = Color.Gray
+        BtnTempControlAdd.Enabled = False
+        BtnTempControlMinus.Enabled = False
+        BtnTempControlVelocity.Enabled = False
+        BtnTempControlModel.Enabled = False
+    End Sub
+
+    ''' <summary>勾选"不开启设置"时，微信锁的唤醒时间不可设置</summary>
+    Private Sub IsSet()
+        CboSetTime.Enabled = Not CboIsSet.Checked
+        BtnSetWeChat.Enabled = Not CboIsSet.Checked
+    End Sub
+
+    ''' <summary>初始化微信锁页面：唤醒时间列表</summary>
+    Private Sub InitInfoWeChat()
+        CboSetTime.Items.Clear()
+        CboSetTime.Items.AddRange(_setTime)
+        CboSetTime.SelectedIndex = 0
+    End Sub
 
     '设置设备信息
     Private Sub InitRFConfigInfo()

@@ -1,3 +1,5 @@
+Imports RCU.RCUInterface
+
 Partial Public Class FrmRFFunction
     Inherits System.Windows.Forms.Form
     Implements IModuleForm
@@ -250,6 +252,36 @@ Partial Public Class FrmRFFunction
             Catch ex As Exception
                 Console.WriteLine($"上报数据：{ex.Message}")
             End Try
+        End If
+    End Sub
+    ''' <summary>通讯测试结果：显示在该设备类型页面和设备列表的"测试成功率"列</summary>
+    ''' <param name="devType">设备类型</param>
+    ''' <param name="devAddr">设备地址</param>
+    ''' <param name="percent">成功率（%）</param>
+    Public Sub RefreshCommTest(ByVal devType As String, ByVal devAddr As String, ByVal percent As String)
+        If InvokeRequired Then
+            Invoke(New Action(Of String, String, String)(AddressOf RefreshCommTest), devType, devAddr, percent)
+        Else
+            Select Case devType
+                Case "插卡取电"
+                    LblCommTestInsertCard.Text = $"通讯成功率 {percent}%"
+                Case "开关面板"
+                    LblCommTestSwitch.Text = $"通讯成功率 {percent}%"
+                Case "无线语音"
+                    LblCommTestVoice.Text = $"通讯成功率 {percent}%"
+                Case "无线温控"
+                    LblCommTestTemp.Text = $"{percent}% 通讯成功率"
+                Case "微信锁"
+                    LblCommTestWeChat.Text = $"通讯成功率  {percent}%"
+                Case "电动窗帘"
+                    LblCommTestCurtain.Text = $"通讯成功率  {percent}%"
+            End Select
+            For i = 1 To GrdRFcfg.Rows - 1
+                If GrdRFcfg.Cell(i, 2).Text = devType AndAlso GrdRFcfg.Cell(i, 3).Text = devAddr Then
+                    GrdRFcfg.Cell(i, 7).Text = $"{percent}%"
+                    Exit For
+                End If
+            Next
         End If
     End Sub
     Private Sub BtnClearList_Click(sender As Object, e As EventArgs) Handles BtnClearList.Click
