@@ -1,0 +1,36 @@
+Imports System.Reflection
+
+Public Class FrmRCUTests
+
+    ''' <summary>
+    ''' FrmRCU opened as the program opens it restores the protocol saved in My.Settings (its load
+    ''' reloads the settings from disk) and carries its function pages: 红外功能 and C43功能 at once,
+    ''' the RF and 485 pages after five clicks on the local IP label.
+    ''' </summary>
+    <Fact>
+    Public Sub OpensWithItsPagesAndRestoresTheSavedProtocol()
+        Dim settings = Global.RCU.My.MySettings.Default
+        Dim oldProtocol As String = settings.CboProtocol
+        settings.CboProtocol = "C1P"
+        settings.Save()
+
+        Dim form As New FrmRCU()
+        Try
+            form.Show()
+            Dim pages = Function() form.TabFunction.TabPages.Cast(Of TabPage)().Select(Function(p) p.Text).ToArray()
+            Assert.Equal("C1P", form.CboProtocol.Text)
+            Assert.Equal({"基础设置", "红外解码", "红外功能", "C43功能"}, pages())
+
+            Dim onClick As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+            For i As Integer = 1 To 5
+                onClick.Invoke(form.LblLocalIp, {EventArgs.Empty})
+            Next
+            Assert.Equal({"基础设置", "红外解码", "红外功能", "C43功能", "RF无线功能", "485升级"}, pages())
+        Finally
+            form.Close()
+            settings.CboProtocol = oldProtocol
+            settings.Save()
+        End Try
+    End Sub
+
+End Class
