@@ -54,6 +54,7 @@ Public Class DbSyncServiceTask
     Public Property RemotePrivateDb As String
     Public Property LocalDbType As Database.DbExecutor.DbTypeEnum
     Public Property LocalConnString As String
+    Private _worker As Task
 
     Private Sub StartCallback(stat As Object)
         DebugLog.ApplicationLog.WriteLog(DebugLog.ApplicationLog.LogType.Trace, $"On StartCallback")
@@ -94,10 +95,12 @@ Public Class DbSyncServiceTask
     Public Overrides Sub Start()
         DebugLog.ApplicationLog.WriteLog(DebugLog.ApplicationLog.LogType.Trace, $"Befor StartCallback")
         If Me.TaskStatus = ServiceTaskStatusEnum.Start Then Return
+        ' A stopped worker ends before the new one is queued, so only one loop runs.
+        _worker?.Wait()
         ' Status is set before queuing so the worker's loop condition already sees Start.
         Me.TaskStatus = ServiceTaskStatusEnum.Start
         ' 同步数据库
-        ThreadPool.QueueUserWorkItem(AddressOf StartCallback)
+        _worker = Task.Run(Sub() StartCallback(Nothing))
         DebugLog.ApplicationLog.WriteLog(DebugLog.ApplicationLog.LogType.Trace, $"After StartCallback")
     End Sub
 
@@ -106,7 +109,8 @@ Public Class DbSyncServiceTask
     End Sub
 
     Public Overrides Sub Restart()
-        Me.TaskStatus = ServiceTaskStatusEnum.[Stop]
+        Me.[Stop]()
+        Start()
     End Sub
 
     Public Overrides Sub SetParams(params As Dictionary(Of String, String))
@@ -124,8 +128,6 @@ Public Class DbSyncServiceTask
         For Each param In params
             Select Case param.Key
                 Case "Status"
-                    ' Setting Status to Start here does not queue a worker. Only Start() does
-                    ' that.
                     If Not [Enum].TryParse(Of ServiceTaskStatusEnum)(param.Value, newTaskStatus) Then Throw New Exception($"Error TaskStatus :{param.Value}")
                 Case NameOf(Me.Interval)
                     If Not Integer.TryParse(param.Value, newInterval) Then Throw New Exception($"Error TaskStatus :{param.Value}")
@@ -149,7 +151,6 @@ Public Class DbSyncServiceTask
             End Select
         Next
 
-        Me.TaskStatus = newTaskStatus
         Me.Interval = newInterval
         Me.LocalDbType = newLocalDbType
         Me.LocalConnString = newLocalConnString
@@ -158,6 +159,8 @@ Public Class DbSyncServiceTask
         Me.RemoteConnString = newRemoteConnString
         Me.RemotePublicDb = newRemotePublicDb
         Me.RemotePrivateDb = newRemotePrivateDb
+        ' Status is applied last through Start or Stop, so Start runs the worker with the new values.
+        If newTaskStatus = ServiceTaskStatusEnum.Start Then Start() Else [Stop]()
     End Sub
 
     Public Overrides Function GetParams() As Dictionary(Of String, String)

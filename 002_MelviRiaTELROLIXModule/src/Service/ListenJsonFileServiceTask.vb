@@ -8,20 +8,24 @@ Public Class ListenJsonFileServiceTask
     Private ReadOnly _jsonFile As New FileListen.JsonFileListen
     Public Property Interval As Integer
     Public Property FilePath As String
+    Private _worker As Task
 
     Public Sub New()
         TaskType = ServiceTaskTypeEnum.ListenJsonFile
         TaskName = "ListenJsonFile"
+        TaskStatus = ServiceTaskStatusEnum.Stop
     End Sub
 
     Public Sub New(name As String)
         TaskType = ServiceTaskTypeEnum.ListenJsonFile
         TaskName = name
+        TaskStatus = ServiceTaskStatusEnum.Stop
     End Sub
 
     Public Sub New(name As String, param As Dictionary(Of String, String))
         TaskType = ServiceTaskTypeEnum.ListenJsonFile
         TaskName = name
+        TaskStatus = ServiceTaskStatusEnum.Stop
         SetParams(param)
     End Sub
 
@@ -57,8 +61,10 @@ Public Class ListenJsonFileServiceTask
     Public Overrides Sub Start()
         ' A task already at Start returns here, so a second loop is not queued for it.
         If TaskStatus = ServiceTaskStatusEnum.Start Then Exit Sub
-        Threading.ThreadPool.QueueUserWorkItem(AddressOf StartCallback)
+        ' A stopped worker ends before the new one is queued, so only one loop runs.
+        _worker?.Wait()
         TaskStatus = ServiceTaskStatusEnum.Start
+        _worker = Task.Run(Sub() StartCallback(Nothing))
     End Sub
 
     Public Overrides Sub [Stop]()
@@ -66,7 +72,8 @@ Public Class ListenJsonFileServiceTask
     End Sub
 
     Public Overrides Sub Restart()
-        TaskStatus = ServiceTaskStatusEnum.Stop
+        [Stop]()
+        Start()
     End Sub
 
     Public Overrides Sub SetParams(params As Dictionary(Of String, String))
@@ -89,9 +96,9 @@ Public Class ListenJsonFileServiceTask
             End Select
         Next
 
-        TaskStatus = status
         Me.Interval = interval
         FilePath = path
+        If status = ServiceTaskStatusEnum.Start Then Start() Else [Stop]()
     End Sub
 
     ''' <summary>
