@@ -43,8 +43,7 @@ Public Class TelrolixPath
                 End Enum
 
                 ''' <summary>
-                ''' Existing folders are left untouched, so this can run at every start. The Release
-                ''' folders are not created here.
+                ''' Existing folders are left untouched, so this can run at every start.
                 ''' </summary>
                 Public Shared Sub CheckDirectory()
                     Dim folderNames As String() = System.Enum.GetNames(GetType(SystemFolderEnum))
@@ -66,6 +65,7 @@ Public Class TelrolixPath
                             IO.Directory.CreateDirectory(tempFolderPath)
                         End If
                     Next
+                    IO.Directory.CreateDirectory(StationReleaseDirPath())
                 End Sub
 
                 Public Shared Function SettingDirPath() As String

@@ -89,11 +89,11 @@ Public Class FrmStationDesign
                     ' is recorded; later pictures overwrite the recorded file.
                     If String.IsNullOrEmpty(StationPacket.ImageFileName) Then
                         Dim photoPath = $"{TelrolixPath.StationPacketResourceDirPath(StationPacket.Name)}\{StationPacket.ParentProcessStation.StationID}.jpg"
-                        PicStation.Image.Save(photoPath)
+                        IO.File.WriteAllBytes(photoPath, ImageProcessor.ImageProcessor.ImageToBytes(PicStation.Image))
                         StationPacket.ImageFileName = $"{StationPacket.ParentProcessStation.StationID}.jpg"
                     Else
                         Dim photoPath = $"{TelrolixPath.StationPacketResourceDirPath(StationPacket.Name)}\{StationPacket.ImageFileName}"
-                        PicStation.Image.Save(photoPath)
+                        IO.File.WriteAllBytes(photoPath, ImageProcessor.ImageProcessor.ImageToBytes(PicStation.Image))
                     End If
                 Catch ex As Exception
                     MsgBox($"设置项目图像失败，{ex.Message}")

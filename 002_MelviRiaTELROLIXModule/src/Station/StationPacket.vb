@@ -142,12 +142,12 @@ Public Class StationPacket
         If ParentProcessStation.ParentProject Is Nothing Then _
             Throw New Exception("项目站包未关联项目!")
 
-        FileName = String.Empty
         StationVersion = 1
         PassWord = String.Empty
         ValidDate = DateAndTime.Now.AddMonths(1)
         CreateTime = DateAndTime.Now
         ModifiedTime = DateAndTime.Now
+        FileName = NewPacketFileName()
         ' New packages record the running application version and are valid for one month from
         ' creation.
         AppVersion = New Version(Application.ProductVersion)

@@ -124,6 +124,7 @@ Public Class ImageProcessor
     ''' <param name="maxHeight"></param>
     ''' <returns></returns>
     Public Shared Function CompressImageWithSize(ByVal bitmap As Image, Optional maxWidth As Int32 = 400, Optional maxHeight As Int32 = 400) As Bitmap
+        If bitmap Is Nothing Then Return Nothing
         Dim width = CType(IIf(bitmap.Width < maxWidth, bitmap.Width, maxWidth), Int32)
         Dim height = CType(IIf(bitmap.Height < maxHeight, bitmap.Height, maxHeight), Int32)
         Dim outBitmap = New Bitmap(width, height)
