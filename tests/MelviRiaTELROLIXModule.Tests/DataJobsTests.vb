@@ -67,7 +67,7 @@ Public Class DataJobsTests
         Dim register As New AppRegister(7, appName, "1.2.3")
         register.UpdateAliveTime()
         register.ProjectName = "P"
-        register.AppendDebugLog("it's logged")
+        register.AppendDebugLog("it's logged in C:\log")
         register.SaveLogQueueToDb()
 
         Assert.Equal(1L, LocalCount("TBL_TELROLIX_Manage_AppList", $"[AppName] = '{appName}'"))
@@ -79,7 +79,7 @@ Public Class DataJobsTests
 
         SyncDatabase()
         Assert.Equal(1L, RemoteScalar($"select count(*) from `{TelrolixDb.RemotePublicDb}`.`TBL_TELROLIX_Manage_AppList` where `AppName` = '{appName}' and `LastActiveDateTime` is not null"))
-        Assert.Equal("it's logged", RemoteScalar($"select `LogText` from `{TelrolixDb.RemotePublicDb}`.`TBL_TELROLIX_Manage_AppLog` where `AppName` = '{appName}'"))
+        Assert.Equal("it's logged in C:\log", RemoteScalar($"select `LogText` from `{TelrolixDb.RemotePublicDb}`.`TBL_TELROLIX_Manage_AppLog` where `AppName` = '{appName}'"))
     End Sub
 
     Private Function RemoteInsert(table As String, values As String) As Integer

@@ -50,7 +50,10 @@ Public Class DbCmdHelper
         Return String.Join(",", cols.Select(Function(col) QuoteName(col)))
     End Function
 
-    Private Shared Function ValueText(ByVal value As String) As String
+    ''' <summary>
+    ''' 值的文本：加单引号，内部单引号加倍
+    ''' </summary>
+    Protected Overridable Function ValueText(ByVal value As String) As String
         If value Is Nothing Then Return "Null"
         Return $"'{value.Replace("'", "''")}'"
     End Function

@@ -16,6 +16,13 @@ Public Class MysqlCmdHelper
         FiledPrefix = "`"c
     End Sub
 
+    ''' <summary>
+    ''' MySQL reads a backslash in a string literal as an escape, so it is doubled too.
+    ''' </summary>
+    Protected Overrides Function ValueText(ByVal value As String) As String
+        Return MyBase.ValueText(value?.Replace("\", "\\"))
+    End Function
+
 End Class
 
 ''' <summary>
