@@ -94,6 +94,48 @@ INSERT IGNORE INTO `TBL_TELROLIX_Manage_SyncList` (`TableName`, `RevisionID`, `S
   ('TBL_TELROLIX_Manage_User', 1, 'All'), ('TBL_TELROLIX_Manage_ErrCode', 1, 'All'),
   ('TBL_TELROLIX_Manage_TelrolixCmdList', 1, 'All'), ('TBL_TELROLIX_Manage_TestPlanTips', 1, 'All');
 
+-- TELROLIX_WR_Text_Bytes reads seven parameters, one more than the six slots above.
+ALTER TABLE `TBL_TELROLIX_Manage_TelrolixCmdList` ADD COLUMN IF NOT EXISTS `ParamDesc7` varchar(254), ADD COLUMN IF NOT EXISTS `ParamType7` varchar(254),
+  ADD COLUMN IF NOT EXISTS `ParamLower7` varchar(254), ADD COLUMN IF NOT EXISTS `ParamUpper7` varchar(254), ADD COLUMN IF NOT EXISTS `ParamValue7` varchar(254);
+-- The commands the executors in Test/Command implement: per parameter, in the order the executor reads
+-- them, its description, type, lower and upper limit and default value.
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`)
+  VALUES (1, 'System', 'Check_TELROLIX_Platform', '流程是否允许在当前平台测试', 1, '允许测试(False或0为不允许)', 'Boolean', '', '', 'True');
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`)
+  VALUES (2, 'System', 'Check_TELROLIX_Version', '应用程序版本不低于指定版本', 1, '指定版本', 'Version', '', '', '1.0.0.0');
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`)
+  VALUES (3, 'System', 'Show_TipImage', '显示站包资源目录中的提示图像', 1, '图像文件名', 'String', '', '', '');
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`, `ParamDesc2`, `ParamType2`, `ParamLower2`, `ParamUpper2`, `ParamValue2`, `ParamDesc3`, `ParamType3`, `ParamLower3`, `ParamUpper3`, `ParamValue3`, `ParamDesc4`, `ParamType4`, `ParamLower4`, `ParamUpper4`, `ParamValue4`, `ParamDesc5`, `ParamType5`, `ParamLower5`, `ParamUpper5`, `ParamValue5`)
+  VALUES (4, 'System', 'Show_InputBox', '显示输入框，输入值按文本与上下限比较', 5, '提示文本', 'String', '', '', '', '标题', 'String', '', '', '', '默认文本', 'String', '', '', '', '下限', 'String', '', '', '', '上限', 'String', '', '', '');
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`, `ParamDesc2`, `ParamType2`, `ParamLower2`, `ParamUpper2`, `ParamValue2`, `ParamDesc3`, `ParamType3`, `ParamLower3`, `ParamUpper3`, `ParamValue3`, `ParamDesc4`, `ParamType4`, `ParamLower4`, `ParamUpper4`, `ParamValue4`)
+  VALUES (5, 'System', 'Show_MessageBox', '显示消息框，记录Yes或No并与下限比较', 4, '显示文本', 'String', '', '', '', '显示类型(0 OkOnly,4 YesNo)', 'Integer', '0', '4', '0', '标题', 'String', '', '', '', '下限(Yes或No)', 'String', '', '', '');
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`)
+  VALUES (6, 'System', 'Delay_mS', '延时', 1, '延时(ms)', 'Integer', '0', '', '100');
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`, `ParamDesc2`, `ParamType2`, `ParamLower2`, `ParamUpper2`, `ParamValue2`, `ParamDesc3`, `ParamType3`, `ParamLower3`, `ParamUpper3`, `ParamValue3`)
+  VALUES (7, 'TelrolixComPort', 'TELROLIX_Write_Text', '串口发送命令，不接收返回', 3, '接收地址', 'String', '', '', '01', '命令', 'String', '', '', '', '命令参数(:分隔)', 'String', '', '', '');
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`, `ParamDesc2`, `ParamType2`, `ParamLower2`, `ParamUpper2`, `ParamValue2`, `ParamDesc3`, `ParamType3`, `ParamLower3`, `ParamUpper3`, `ParamValue3`, `ParamDesc4`, `ParamType4`, `ParamLower4`, `ParamUpper4`, `ParamValue4`, `ParamDesc5`, `ParamType5`, `ParamLower5`, `ParamUpper5`, `ParamValue5`, `ParamDesc6`, `ParamType6`, `ParamLower6`, `ParamUpper6`, `ParamValue6`)
+  VALUES (8, 'TelrolixComPort', 'TELROLIX_WR_Text_String', '串口收发命令，返回参数按文本比较(wrts)', 6, '接收地址', 'String', '', '', '01', '命令', 'String', '', '', '', '命令参数(:分隔)', 'String', '', '', '', '返回超时(ms)', 'Integer', '0', '', '300', '下限(:分隔)', 'String', '', '', '', '上限(:分隔)', 'String', '', '', '');
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`, `ParamDesc2`, `ParamType2`, `ParamLower2`, `ParamUpper2`, `ParamValue2`, `ParamDesc3`, `ParamType3`, `ParamLower3`, `ParamUpper3`, `ParamValue3`, `ParamDesc4`, `ParamType4`, `ParamLower4`, `ParamUpper4`, `ParamValue4`, `ParamDesc5`, `ParamType5`, `ParamLower5`, `ParamUpper5`, `ParamValue5`, `ParamDesc6`, `ParamType6`, `ParamLower6`, `ParamUpper6`, `ParamValue6`)
+  VALUES (9, 'TelrolixComPort', 'TELROLIX_WR_Text_Integer', '串口收发命令，返回参数按整数比较(wrti)', 6, '接收地址', 'String', '', '', '01', '命令', 'String', '', '', '', '命令参数(:分隔)', 'String', '', '', '', '返回超时(ms)', 'Integer', '0', '', '300', '下限(:分隔)', 'String', '', '', '', '上限(:分隔)', 'String', '', '', '');
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`, `ParamDesc2`, `ParamType2`, `ParamLower2`, `ParamUpper2`, `ParamValue2`, `ParamDesc3`, `ParamType3`, `ParamLower3`, `ParamUpper3`, `ParamValue3`, `ParamDesc4`, `ParamType4`, `ParamLower4`, `ParamUpper4`, `ParamValue4`, `ParamDesc5`, `ParamType5`, `ParamLower5`, `ParamUpper5`, `ParamValue5`, `ParamDesc6`, `ParamType6`, `ParamLower6`, `ParamUpper6`, `ParamValue6`)
+  VALUES (10, 'TelrolixComPort', 'TELROLIX_WR_Text_Double', '串口收发命令，返回参数按浮点数比较(wrtd)', 6, '接收地址', 'String', '', '', '01', '命令', 'String', '', '', '', '命令参数(:分隔)', 'String', '', '', '', '返回超时(ms)', 'Integer', '0', '', '300', '下限(:分隔)', 'String', '', '', '', '上限(:分隔)', 'String', '', '', '');
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`, `ParamDesc2`, `ParamType2`, `ParamLower2`, `ParamUpper2`, `ParamValue2`, `ParamDesc3`, `ParamType3`, `ParamLower3`, `ParamUpper3`, `ParamValue3`, `ParamDesc4`, `ParamType4`, `ParamLower4`, `ParamUpper4`, `ParamValue4`, `ParamDesc5`, `ParamType5`, `ParamLower5`, `ParamUpper5`, `ParamValue5`, `ParamDesc6`, `ParamType6`, `ParamLower6`, `ParamUpper6`, `ParamValue6`, `ParamDesc7`, `ParamType7`, `ParamLower7`, `ParamUpper7`, `ParamValue7`)
+  VALUES (11, 'TelrolixComPort', 'TELROLIX_WR_Text_Bytes', '串口收发命令，返回字节按表达式计算后比较', 7, '接收地址', 'String', '', '', '01', '命令', 'String', '', '', '', '命令参数(:分隔)', 'String', '', '', '', '返回超时(ms)', 'Integer', '0', '', '300', '字节表达式(如B0*256+B1,:分隔)', 'String', '', '', '', '下限(:分隔)', 'String', '', '', '', '上限(:分隔)', 'String', '', '', '');
+-- One tip per field row of the plan editor's row grid (PlanColHelper reads ID, ColName, ColType, ColDesc).
+INSERT IGNORE INTO `TBL_TELROLIX_Manage_TestPlanTips` (`ID`, `ColName`, `ColType`, `ColDesc`, `ColValue`) VALUES
+  (1, 'RowType', 'Enum', '行类型：Module、Control 可含子行，Flow 执行一条命令；FixedModule 为固定阶段', 'Flow'),
+  (2, 'Label', 'String', '行标签，显示在流程树中', ''),
+  (3, 'Description', 'String', '行描述，显示在流程树的 '' 之后', ''),
+  (4, 'Action', 'Boolean', '是否执行本行(勾选)', 'True'),
+  (5, 'RecordName', 'String', '测试记录名，命令返回值记入此列；为空时不记录', ''),
+  (6, 'Retry', 'Integer', '失败后的重试次数', '1'),
+  (7, 'RetryInterval', 'Integer', '重试间隔(ms)', '100'),
+  (8, 'ErrorCode', 'String', '失败时的错误代码', ''),
+  (9, 'ErrorMessage', 'String', '失败时的错误信息', ''),
+  (10, 'CommandType', 'String', '命令大类，来自命令表：System、TelrolixComPort', ''),
+  (11, 'Command', 'String', '命令名称，来自命令表；选定后参数按命令重置', ''),
+  (12, 'Parameters', 'String', '命令参数；选定命令后每个参数一行', '');
+
 DELIMITER //
 CREATE TRIGGER IF NOT EXISTS `TBL_TELROLIX_Manage_User_AfterInsert` AFTER INSERT ON `TBL_TELROLIX_Manage_User` FOR EACH ROW
   UPDATE `TBL_TELROLIX_Manage_SyncList` SET `RevisionID` = `RevisionID` + 1 WHERE `TableName` = 'TBL_TELROLIX_Manage_User'//

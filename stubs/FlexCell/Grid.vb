@@ -107,6 +107,12 @@ Namespace FlexCell
             Public Sub New()
                 DoubleBuffered = True
             End Sub
+            ' Mono's DataGridView starts a cell edit from a key's release and from Ctrl chords too (Ctrl+Z,
+            ' the host form's undo); here only a plain key press or character does.
+            Protected Overrides Function ProcessKeyEventArgs(ByRef m As Message) As Boolean
+                If m.Msg = &H101 OrElse (ModifierKeys And Keys.Control) = Keys.Control Then Return False
+                Return MyBase.ProcessKeyEventArgs(m)
+            End Function
         End Class
 
         Private Shared ReadOnly Modes() As DataGridViewSelectionMode = {

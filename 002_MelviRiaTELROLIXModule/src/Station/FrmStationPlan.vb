@@ -293,8 +293,8 @@ Public Class FrmStationPlan
     ''' </summary>
     Private Sub GrdSingleRowInfoCommandChanged(ByVal commandType As String, ByVal commandName As String)
         Dim command As StationPlanCommand = Me.StationPlanCommand.GetCommand(commandType, commandName)
+        SelectRowNode.Parameters.Clear()
         If command IsNot Nothing Then
-            SelectRowNode.Parameters.Clear()
             For Each tempParam As CommandParam In command.Params
                 SelectRowNode.Parameters.Add(tempParam.Clone)
             Next
@@ -446,6 +446,7 @@ Public Class FrmStationPlan
     End Sub
 
     Private Sub MoveUpNode(ByVal node As TreeNode)
+        If node Is Nothing Then Exit Sub
         Dim index As Integer = node.Index
         ' The first node among its siblings cannot move up.
         If index = 0 Then
@@ -459,17 +460,19 @@ Public Class FrmStationPlan
     End Sub
 
     Private Sub MoveDownNode(ByVal node As TreeNode)
+        If node Is Nothing Then Exit Sub
         Dim index As Integer = node.Index
-        If index = node.Parent.Nodes.Count - 1 Then
+        Dim rowInfo As RowNode = FindRowInfo(node)
+        If index = rowInfo.ParentNode.RowNodes.Count - 1 Then
             Exit Sub
         End If
-        Dim rowInfo As RowNode = FindRowInfo(node)
         Dim movCommand = New RowNodeCommand2(rowInfo.ParentNode, rowInfo, RowNodeCommand2.ChangeType.MoveDown, 0)
         Manager.RunCommand(movCommand)
         rowInfo.TreeView.SelectedNode = rowInfo.TreeNode
     End Sub
 
     Private Sub MoveLeftNode(ByVal node As TreeNode)
+        If node Is Nothing Then Exit Sub
         ' Top-level nodes cannot move further left.
         If node.Level = 0 Then
             Exit Sub
@@ -486,6 +489,7 @@ Public Class FrmStationPlan
     End Sub
 
     Private Sub MoveRightNode(ByVal node As TreeNode)
+        If node Is Nothing Then Exit Sub
         Dim index As Integer = node.Index
         ' The first node among its siblings is not moved right.
         If index = 0 Then
@@ -502,6 +506,7 @@ Public Class FrmStationPlan
     End Sub
 
     Private Sub CheckNode(ByVal node As TreeNode)
+        If node Is Nothing Then Exit Sub
         If node.Checked = True Then
             node.Checked = False
         Else
@@ -518,6 +523,7 @@ Public Class FrmStationPlan
     End Sub
 
     Private Sub ExpendNode(ByVal node As TreeNode)
+        If node Is Nothing Then Exit Sub
         If node.IsExpanded = True Then
             node.Collapse()
         Else
@@ -571,6 +577,8 @@ Public Class FrmStationPlan
 #Region "编辑-工具栏"
     Private Sub LoadTreeViewFormXml()
         _stationPlanUploading = True
+        ' The selected row belongs to the plan being replaced.
+        SelectNode = Nothing
         ' Always reloads Main.xml in the packet's test plan folder. Ctrl+O uses this method too,
         ' not the open dialog.
         Dim xmlPath As String = String.Format("{0}\Main.xml", TelrolixPath.StationPacketTestPlanDirPath(StationPlan.ParentPacket.Name))
@@ -590,6 +598,7 @@ Public Class FrmStationPlan
     End Sub
     Private Sub LoadTreeViewFormXml(ByVal revStationPlanPath As String)
         _stationPlanUploading = True
+        SelectNode = Nothing
         Try
             StationPlan.LoadFromXml(revStationPlanPath)
             Me.Manager.ClearCommands()

@@ -595,6 +595,7 @@ Namespace Station
             ' instance instead of creating a new row.
             Dim nodeList As Xml.XmlNodeList = xdoc.SelectSingleNode("RowNode").ChildNodes
             LoadFormXmlNodeList(nodeList)
+            UpdateTreeNode()
         End Sub
 
         Public Function GetRowInfoFromRow(row As Integer) As String
