@@ -80,6 +80,8 @@ CREATE TABLE IF NOT EXISTS `TBL_TELROLIX_Manage_TelrolixCmdList` (
   `ParamDesc4` varchar(254), `ParamType4` varchar(254), `ParamLower4` varchar(254), `ParamUpper4` varchar(254), `ParamValue4` varchar(254),
   `ParamDesc5` varchar(254), `ParamType5` varchar(254), `ParamLower5` varchar(254), `ParamUpper5` varchar(254), `ParamValue5` varchar(254),
   `ParamDesc6` varchar(254), `ParamType6` varchar(254), `ParamLower6` varchar(254), `ParamUpper6` varchar(254), `ParamValue6` varchar(254),
+  -- TELROLIX_WR_Text_Bytes reads seven parameters.
+  `ParamDesc7` varchar(254), `ParamType7` varchar(254), `ParamLower7` varchar(254), `ParamUpper7` varchar(254), `ParamValue7` varchar(254),
   PRIMARY KEY (`CmdID`));
 CREATE TABLE IF NOT EXISTS `TBL_TELROLIX_Manage_TestPlanTips` (
   `ID` int(11) NOT NULL AUTO_INCREMENT, `ColName` varchar(254) DEFAULT NULL, `ColType` varchar(64) DEFAULT NULL,
@@ -94,9 +96,6 @@ INSERT IGNORE INTO `TBL_TELROLIX_Manage_SyncList` (`TableName`, `RevisionID`, `S
   ('TBL_TELROLIX_Manage_User', 1, 'All'), ('TBL_TELROLIX_Manage_ErrCode', 1, 'All'),
   ('TBL_TELROLIX_Manage_TelrolixCmdList', 1, 'All'), ('TBL_TELROLIX_Manage_TestPlanTips', 1, 'All');
 
--- TELROLIX_WR_Text_Bytes reads seven parameters, one more than the six slots above.
-ALTER TABLE `TBL_TELROLIX_Manage_TelrolixCmdList` ADD COLUMN IF NOT EXISTS `ParamDesc7` varchar(254), ADD COLUMN IF NOT EXISTS `ParamType7` varchar(254),
-  ADD COLUMN IF NOT EXISTS `ParamLower7` varchar(254), ADD COLUMN IF NOT EXISTS `ParamUpper7` varchar(254), ADD COLUMN IF NOT EXISTS `ParamValue7` varchar(254);
 -- The commands the executors in Test/Command implement: per parameter, in the order the executor reads
 -- them, its description, type, lower and upper limit and default value.
 INSERT IGNORE INTO `TBL_TELROLIX_Manage_TelrolixCmdList` (`CmdID`, `CmdType`, `CmdName`, `CmdDesc`, `ParamCount`, `ParamDesc1`, `ParamType1`, `ParamLower1`, `ParamUpper1`, `ParamValue1`)
