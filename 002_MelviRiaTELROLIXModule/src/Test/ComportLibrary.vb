@@ -18,6 +18,22 @@ Public Class ComportLibrary
         ' SerialPort raises this event on a thread other than the caller's, so CacheData fills in
         ' the background.
         AddHandler Comport.DataReceived, AddressOf ComPort_DataReceived
+        ' Mono never raises DataReceived, so there a background thread polls for received bytes.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            Dim poll As New Threading.Thread(AddressOf PollReceivedData) With {.IsBackground = True}
+            poll.Start()
+        End If
+    End Sub
+
+    Private Sub PollReceivedData()
+        Do
+            Try
+                If Comport.IsOpen AndAlso Comport.BytesToRead > 0 Then ComPort_DataReceived(Comport, Nothing)
+            Catch ex As Exception
+                ' The port was closed or reopened between the check and the read.
+            End Try
+            Threading.Thread.Sleep(10)
+        Loop
     End Sub
 
     Function OpenSerialPort(portName As String, baudRate As Integer) As Boolean

@@ -123,9 +123,9 @@ Public Class TestComportTask
                         If String.Compare(telrolixDs.Command, "KEY_EVENT", True) = 0 Then
                             Dim sts As TelrolixKeyValueMonitor.TelrolixKeyValueEnum = TelrolixKeyValueMonitor.TelrolixKeyValueEnum.None
 
-                            ' The key name is the first param. An unknown name is ignored, but the
-                            ' message is still removed.
-                            If [Enum].TryParse(Of TelrolixKeyValueMonitor.TelrolixKeyValueEnum)(telrolixDs.Params(0), sts) Then
+                            ' The key name is the first param, matched without case (it arrives
+                            ' uppercased). An unknown name is ignored, but the message is still removed.
+                            If [Enum].TryParse(telrolixDs.Params(0), True, sts) Then
                                 TelrolixKeyValueMonitor.TelrolixKeyValue = sts
                                 ' The acknowledgement goes out from Idle on a later tick.
                                 WaitReplyKeyStatusAck = True
@@ -215,7 +215,7 @@ Public Class TestComportTask
                         Case ComportStatusEnum.SendSyncCmd
                             ' Choose is 1-based, so TestStatus 0 to 4 maps to the five strings in
                             ' order. Any other value returns Nothing and ToString then throws.
-                            Dim uSts As String = Choose(TestStatusMonitor.TestStatus + 1, "IDEL", "TESTING", "PASS", "PASS", "DevError").ToString()
+                            Dim uSts As String = Choose(TestStatusMonitor.TestStatus + 1, "IDEL", "TESTING", "PASS", "FAIL", "DevError").ToString()
                             Dim tcd As TelrolixComportData = New TelrolixComportData(DeviceAddress.TelrolixHw03Address, "TEST_STATUS", uSts)
 
                             If Conn.SendTextAppendCrLf(tcd) Then
@@ -329,6 +329,8 @@ Public Class TestComportTask
                 ''' ComportTaskStatus becomes None. The settings below are applied on every start.
                 ''' </summary>
                 Public Shared Sub ComportTask()
+                    ' A change of test status is sent at once, ahead of the periodic sync.
+                    AddHandler TestStatusMonitor.TestStatusChanged, Sub(sender, e) TestStatusChanged = True
                     SendSyncTime = Now
                     SendSyncInterval = 1000
                     ComportTaskStatus = ComportStatusEnum.Idle

@@ -18,8 +18,8 @@ Public Class CompareFunction
     Public Shared Function StringCompare(value As String, lowerLimit As String, upperLimit As String) As Boolean
 
 
-        ' Comparison is lexical and ignores case, not numeric. For example, value "10" with upper
-        ' limit "9" fails because "1" sorts before "9".
+        ' Comparison is lexical and ignores case, not numeric. For example, value "10" passes an
+        ' upper limit of "9" because "1" sorts before "9".
         Dim result = True
 
         If Not String.IsNullOrWhiteSpace(lowerLimit) Then

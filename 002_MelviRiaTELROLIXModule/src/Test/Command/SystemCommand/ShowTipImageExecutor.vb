@@ -35,8 +35,9 @@ Public Class ShowTipImageExecutor
 
         If File.Exists(imagePath) Then
             Try
-                ' A Bitmap created from a path keeps the file locked while the Bitmap exists.
-                TipImageControl.Image = New Bitmap(imagePath)
+                ' Read through a managed stream, as the station image is: GDI+ opening the path
+                ' itself would miss the backslash mapping under Mono.
+                TipImageControl.Image = ImageProcessor.ImageProcessor.GetBitmapImage(imagePath)
                 CommandReturn.ExecuteResult = True
                 CommandReturn.RecordValue = "True"
                 CommandReturn.ExecuteResultTipString = "提示图像设置成功"

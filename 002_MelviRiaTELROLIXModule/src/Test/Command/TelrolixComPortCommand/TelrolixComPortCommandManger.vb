@@ -19,6 +19,8 @@ Public Class TelrolixComPortCommandManger
                 executor = New TelrolixWrTextIntegerExecutor(command)
             Case "TELROLIX_WR_Text_Double"
                 executor = New TelrolixWrTextDoubleExecutor(command)
+            Case "TELROLIX_WR_Text_Bytes"
+                executor = New TelrolixWrTextBytesExecutor(command)
             Case Else
                 Throw New Exception($"TelrolixComPort集,未知命令 ：{command.Name}")
         End Select
