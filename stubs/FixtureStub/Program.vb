@@ -13,26 +13,27 @@
 '   BYTES:name            -> BYTES:one param per field of the value, each as hex bytes: a whole
 '                            number 0-65535 as two bytes high first ("1000" -> "03 E8"), other
 '                            text as its UTF-8 bytes (TELROLIX_WR_Text_Bytes)
-' A name never written reads as nothing (no params). Other commands get no answer.
-' Typing start, yes or no (then Enter) on the console sends KEY_EVENT for that key; so does each
-' --key=start|yes|no on the command line, once the station has connected.
+' READ of a name never held answers with no params; BYTES of it, and other commands, get no answer.
+' On its console, a line start, yes or no sends KEY_EVENT for that key, and a line name=value
+' sets what the fixture holds under name (a reading of the unit under test, say volt=5.02).
 Module Program
-    Private ReadOnly Store As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly Store As New Concurrent.ConcurrentDictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
     Private _out As FileStream
-    Private ReadOnly StartupKeys As New Queue(Of String)
 
     Sub Main(args As String())
-        Dim portPath = "/tmp/fixture"
-        For Each a In args
-            If a.StartsWith("--key=") Then StartupKeys.Enqueue(a.Substring(6)) Else portPath = a
-        Next
+        Dim portPath = If(args.Length > 0, args(0), "/tmp/fixture")
         _out = New FileStream(portPath, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
-        Console.WriteLine($"FixtureStub on {portPath}: type start, yes or no to press a key")
+        Console.WriteLine($"FixtureStub on {portPath}: type start, yes or no to press a key, name=value to hold a value")
         Dim reader As New Threading.Thread(Sub() ReadLoop(portPath)) With {.IsBackground = True}
         reader.Start()
         Dim line As String = Console.ReadLine()
         Do Until line Is Nothing
-            If line.Trim() <> "" Then SendKey(line.Trim())
+            Dim pair = line.Split({"="c}, 2)
+            If pair.Length = 2 Then
+                Store(pair(0).Trim()) = pair(1).Trim()
+            ElseIf line.Trim() <> "" Then
+                SendKey(line.Trim())
+            End If
             line = Console.ReadLine()
         Loop
         ' With stdin closed (run in the background) the fixture keeps answering until killed.
@@ -74,9 +75,6 @@ Module Program
         Select Case command
             Case "*IDN?"
                 Send(command, {"TELROLIX-HW03-REV10A"})
-                While StartupKeys.Count > 0
-                    SendKey(StartupKeys.Dequeue())
-                End While
             Case "TEST_STATUS"
                 Store("TEST_STATUS") = String.Join(":", params)
                 Send(command, params)
@@ -85,7 +83,7 @@ Module Program
             Case "READ", "BYTES"
                 Dim value As String = Nothing
                 If params.Length = 0 OrElse Not Store.TryGetValue(params(0), value) Then
-                    Send(command, {})
+                    If command = "READ" Then Send(command, {})
                 ElseIf command = "READ" Then
                     Send(command, {value})
                 Else

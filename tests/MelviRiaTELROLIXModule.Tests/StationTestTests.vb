@@ -48,11 +48,14 @@ Public Class StationTestTests
         Threading.Thread.Sleep(2100)
         Assert.InRange(ReceivedSince(start).Count(Function(l) l = "00:01:TEST_STATUS:IDEL"), 2, 3)
 
+        ' Changed just after a periodic sync, the status goes out well before the next one.
+        start = _fixture.Received.Count
+        Assert.True(FixtureLine.WaitFor(Function() ReceivedSince(start).Contains("00:01:TEST_STATUS:IDEL"), 2000))
         start = _fixture.Received.Count
         Dim changedAt = Stopwatch.StartNew()
         TestStatusMonitor.TestStatus = TestStatusMonitor.TestStatusEnum.TestFail
         Assert.True(FixtureLine.WaitFor(Function() ReceivedSince(start).Contains("00:01:TEST_STATUS:FAIL"), 2000))
-        Assert.InRange(changedAt.ElapsedMilliseconds, 0, 600)
+        Assert.InRange(changedAt.ElapsedMilliseconds, 0, 500)
 
         Dim keys As New List(Of TelrolixKeyValueMonitor.TelrolixKeyValueEnum)
         Dim onKey = Sub(sender As Object, e As TelrolixKeyDownEventArgs) keys.Add(e.KeyValue)
@@ -137,9 +140,10 @@ Public Class StationTestTests
             modules("Main").RowNodes.Add(measure)
             modules("Pass").RowNodes.Add(FlowStep("TelrolixComPort", "TELROLIX_Write_Text", "01", "WRITE", "verdict:PASS"))
             modules("Fail").RowNodes.Add(FlowStep("TelrolixComPort", "TELROLIX_Write_Text", "01", "WRITE", "verdict:FAIL"))
-            host.Show()
+            ' As in the example host, the station reaches the form before the form is first shown.
             form.ShowForm(host)
             form.Station_Changed(station)
+            host.Show()
             Dim start = CType(form.Controls.Find("BtnStartTest", True)(0), Button)
             Dim grid = CType(form.Controls.Find("grdStepTestRecord", True)(0), FlexCell.Grid)
             ' A run ends when the fixture is told the verdict; it answers no WRITE, and two unanswered

@@ -639,7 +639,7 @@ Partial Class FrmStationTest
         Me.LblTestStatus.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.LblTestStatus.BackColor = System.Drawing.Color.Black
-        Me.LblTestStatus.Font = New System.Drawing.Font("Consolas", 48.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LblTestStatus.Font = New System.Drawing.Font("Consolas", 36.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.LblTestStatus.ForeColor = System.Drawing.SystemColors.ButtonHighlight
         Me.LblTestStatus.Location = New System.Drawing.Point(0, 23)
         Me.LblTestStatus.Name = "LblTestStatus"

@@ -15,9 +15,9 @@ Public Class FrmStationTest
 
     Public Property TestFailMode As TestFailModeEnum
     Private _testThread As Thread
-    Private _testResult As TestResult
+    Private _testResult As New TestResult
     Public TestProcessStation As ProcessStation  ' 需要从主窗体获取
-    Private _testModules As Dictionary(Of String, RowNode)
+    Private _testModules As New Dictionary(Of String, RowNode)
 
     ' 测试窗体显示，窗体 Dock 显示在父控件中 
     Public Sub ShowForm(parentControl As Control)
@@ -36,8 +36,6 @@ Public Class FrmStationTest
         ' down. On the first station the dictionary is empty and the call returns False.
         ExecuteFixedModule(StationPlan.FixedModuleEnum.Cleanup)
         TestProcessStation = processStation
-        ' _testResult is created in the Load handler, so this must not be called before the form
-        ' has loaded.
         _testResult.InitTestResult(TestProcessStation.UserId)
         ' 初始化测试记录表格 
         TestRecordGrid.InitStepTestRecord(grdStepTestRecord, TestProcessStation.Packet.StationPlan)
@@ -70,8 +68,6 @@ Public Class FrmStationTest
     Private Sub FrmStationTest_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Defaults to stopping a module at its first failing step.
         TestFailMode = TestFailModeEnum.StepFail
-        _testResult = New TestResult
-        _testModules = New Dictionary(Of String, RowNode)
     End Sub
 
     Private Sub FrmStationTest_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
