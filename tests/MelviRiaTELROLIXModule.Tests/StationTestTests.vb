@@ -134,10 +134,10 @@ Public Class StationTestTests
             Dim plan = station.Packet.StationPlan
             Dim modules = plan.RowNodes.Cast(Of RowNode).ToDictionary(Function(n) n.Label)
             modules("Setup").RowNodes.Add(FlowStep("System", "Check_TELROLIX_Platform", "True"))
-            modules("Main").RowNodes.Add(FlowStep("TelrolixComPort", "TELROLIX_Write_Text", "01", "WRITE", "relay:ON"))
-            Dim measure = FlowStep("TelrolixComPort", "TELROLIX_WR_Text_Double", "01", "READ", "volt", "500", "4.5", "5.5")
-            measure.RecordName = "Volt"
-            modules("Main").RowNodes.Add(measure)
+            modules("Main").RowNodes.Add(FlowStep("TelrolixComPort", "TELROLIX_WR_Text_Double", "01", "READ", "volt", "500", "4.5", "5.5"))
+            Dim record = FlowStep("TelrolixComPort", "TELROLIX_WR_Text_String", "01", "READ", "volt", "500", "", "")
+            record.RecordName = "Volt"
+            modules("Main").RowNodes.Add(record)
             modules("Pass").RowNodes.Add(FlowStep("TelrolixComPort", "TELROLIX_Write_Text", "01", "WRITE", "verdict:PASS"))
             modules("Fail").RowNodes.Add(FlowStep("TelrolixComPort", "TELROLIX_Write_Text", "01", "WRITE", "verdict:FAIL"))
             ' As in the example host, the station reaches the form before the form is first shown.
@@ -146,25 +146,25 @@ Public Class StationTestTests
             host.Show()
             Dim start = CType(form.Controls.Find("BtnStartTest", True)(0), Button)
             Dim grid = CType(form.Controls.Find("grdStepTestRecord", True)(0), FlexCell.Grid)
-            ' A run ends when the fixture is told the verdict; it answers no WRITE, and two unanswered
-            ' messages in a row would count as a lost link.
-            Dim runTest = Sub(volt As String, verdict As String)
+            ' A run ends when the fixture is told the verdict.
+            Dim runTest = Sub(volt As String, verdict As String, recorded As String)
                               _fixture.Store("volt") = volt
                               Dim sent = _fixture.Received.Count
                               start.PerformClick()
                               Assert.True(FixtureLine.WaitFor(Function() ReceivedSince(sent).Contains($"00:01:TEST_STATUS:{verdict}") AndAlso start.Text = "Start(&S)", 15000))
                               Assert.Equal($"00:01:WRITE:verdict:{verdict}", ReceivedSince(sent).Last(Function(l) l.Contains("WRITE")))
-                              Assert.Equal(volt, grid.Cell(1, TestRecordGrid.ColNameEnum.Result).Text)
+                              Assert.Equal(recorded, grid.Cell(1, TestRecordGrid.ColNameEnum.Result).Text)
                           End Sub
 
             station.Packet.ValidDate = Now.AddDays(1)
-            runTest("5.02", "PASS")
+            runTest("5.02", "PASS", "5.02")
             Assert.Equal(TestStatusMonitor.TestStatusEnum.TestPass, TestStatusMonitor.TestStatus)
-            runTest("7", "FAIL")
+            ' Main stops at the failing measurement, so its record step does not run this time.
+            runTest("7", "FAIL", "")
             Assert.Equal(TestStatusMonitor.TestStatusEnum.TestFail, TestStatusMonitor.TestStatus)
             Using local = db.Local()
                 Dim records = local.ExecuteDataTable("select TestResult, Volt, UserID from TBL_7_3_TestLog order by StartTime")
-                Assert.Equal({"1|5.02|5", "0|7|5"}, records.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+                Assert.Equal({"1|5.02|5", "0||5"}, records.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
             End Using
 
             ' Past its valid date the packet is refused with a message, and nothing is sent.
@@ -179,7 +179,7 @@ Public Class StationTestTests
                 start.PerformClick()
                 Threading.Thread.Sleep(600)
                 Assert.Equal(1, refusals)
-                Assert.DoesNotContain(ReceivedSince(sent), Function(l) l.Contains("WRITE"))
+                Assert.All(ReceivedSince(sent), Sub(l) Assert.Contains("TEST_STATUS", l))
             End Using
             Assert.Equal(TestStatusMonitor.TestStatusEnum.TestFail, TestStatusMonitor.TestStatus)
         End Using

@@ -197,6 +197,8 @@ Public Class FrmStationTest
         UpdateTestStatus(TestStatusMonitor.TestStatus)
         PicStepTip.Image = TestProcessStation.Packet.StationImage
         LstTestStep.Items.Clear()
+        ' Emptied, so a step that does not run this time shows no value from the last unit.
+        TestRecordGrid.InitStepTestRecord(grdStepTestRecord, TestProcessStation.Packet.StationPlan)
         TssBarTestProgress.Value = 0
         BtnStartTest.Text = "Stop(&S)"
 
