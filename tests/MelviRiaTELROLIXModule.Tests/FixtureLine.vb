@@ -93,6 +93,7 @@ Public Class FixtureLine
         Loop Until _task.Join(200)
         ComportStatusMonitor.ComportStatus = ComportStatusMonitor.ComPortConnectStatusEnum.UnConnected
         _socat.Kill()
+        _socat.WaitForExit()
         _out.Dispose()
         Directory.Delete(_dir, True)
     End Sub
