@@ -33,6 +33,13 @@ Public Class FrmHost
         _plan.ShowForm(tabs.TabPages(2))
         _test.ShowForm(tabs.TabPages(3))
         _app.AddStatisticsObserver(Me)
+        ' Each form loads when its tab is first shown; show every tab once so all four are loaded
+        ' before a station is handed to them.
+        AddHandler Shown, Sub()
+                              For i = tabs.TabPages.Count - 1 To 0 Step -1
+                                  tabs.SelectedIndex = i
+                              Next
+                          End Sub
     End Sub
 
     Public Sub StationChanged() Implements IProcessStation.StationChanged

@@ -1,6 +1,5 @@
 Imports System.Collections.Concurrent
 Imports System.Reflection
-Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
 Imports MelviRia.TELROLIXModule.Test
 Imports MelviRia.TELROLIXModule.Test.StatusMonitor
@@ -21,18 +20,7 @@ Public Class FixtureLine
     Private ReadOnly _out As FileStream
     Private ReadOnly _task As New Threading.Thread(AddressOf TestComportTask.ComportTask) With {.IsBackground = True}
 
-    ''' <summary>
-    ''' Debian's Mono 6.8 cannot open a pseudo-terminal as a serial port: SerialPort.Open sets DTR
-    ''' through an ioctl that a pty refuses (later Mono ignores that refusal). This maps that one
-    ''' native call, in this process only, to a harmless one.
-    ''' </summary>
-    <DllImport("__Internal")>
-    Private Shared Sub mono_dllmap_insert(assembly As IntPtr, dll As String, func As String, tdll As String, tfunc As String)
-    End Sub
-
     Public Sub New()
-        mono_dllmap_insert(IntPtr.Zero, "MonoPosixHelper", "set_signal", "libc.so.6", "getpid")
-        mono_dllmap_insert(IntPtr.Zero, "MonoPosixHelper", Nothing, "libMonoPosixHelper.so", Nothing)
         Directory.CreateDirectory(_dir)
         Dim hostEnd = Path.Combine(_dir, "host"), fixtureEnd = Path.Combine(_dir, "fixture")
         _socat = Process.Start("socat", $"pty,raw,echo=0,link={hostEnd} pty,raw,echo=0,link={fixtureEnd}")
