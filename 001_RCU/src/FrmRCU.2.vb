@@ -383,6 +383,22 @@ Partial Public Class FrmRCU
         End If
     End Sub
 
+    ''' <summary>
+    ''' Timer2 runs while the port is open. Mono's SerialPort never raises DataReceived, so under
+    ''' Mono each tick hands the bytes waiting to the same handler. A line that fails (the device
+    ''' gone) is reported once and no longer polled.
+    ''' </summary>
+    Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
+        Try
+            If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso SerialPort.IsOpen AndAlso SerialPort.BytesToRead > 0 Then
+                SerialPort_DataReceived(SerialPort, Nothing)
+            End If
+        Catch ex As Exception
+            Timer2.Stop()
+            AppendTipText($"串口接收数据失败,原因:{ex.Message}" & vbCrLf, Color.Red)
+        End Try
+    End Sub
+
     Private Sub CloseSerialPort()
         CboSerialPort.Enabled = True
         CboSerialBaud.Enabled = True
@@ -426,9 +442,10 @@ Partial Public Class FrmRCU
             .StopBits = StopBits.One
             .Parity = Parity.None
             ' A threshold of 1 raises DataReceived as soon as any byte arrives. The handler's loop
-            ' then gathers the rest.
+            ' then gathers the rest. Mono implements neither the threshold (it throws) nor the
+            ' event: there Timer2_Tick calls the handler.
             .RtsEnable = True
-            .ReceivedBytesThreshold = 1
+            If Type.GetType("Mono.Runtime") Is Nothing Then .ReceivedBytesThreshold = 1
         End With
     End Sub
 
@@ -542,10 +559,7 @@ Partial Public Class FrmRCU
 
                 End If
 
-                ' The parsers get the whole 255-byte buffer, not tempBuffer. Their indexes and
-                ' length checks therefore see 255 bytes, and anything past _recvOffset is left
-                ' over from earlier reads.
-                AnalyticalData(_recvBuffer)
+                AnalyticalData(tempBuffer)
             End If
         Catch ex As Exception
             AppendTipText($"串口接收数据失败,原因:{ex.Message}", Color.Red)
@@ -614,12 +628,12 @@ Partial Public Class FrmRCU
     End Sub
 
     ''' <summary>
-    ''' While infrared processing is active, frames go only to the infrared parser. Otherwise every
-    ''' frame is offered to the RF, RS-485 and upgrade parsers in turn, and each one skips headers
-    ''' it does not own.
+    ''' While infrared processing is active, infrared frames (55 55 EE) go only to the infrared
+    ''' parser. Every other frame is offered to the RF, RS-485 and upgrade parsers in turn, and each
+    ''' one skips headers it does not own.
     ''' </summary>
     Private Function AnalyticalData(ByVal databuff() As Byte)
-        If _InfraredReceProcessing Then
+        If _InfraredReceProcessing AndAlso databuff.Length > 2 AndAlso databuff(0) = &H55 AndAlso databuff(1) = &H55 AndAlso databuff(2) = &HEE Then
             AnalyInfraredProcessingData(databuff)
         Else
             AnalyRFData(databuff)

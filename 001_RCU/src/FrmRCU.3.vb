@@ -1162,39 +1162,56 @@ Partial Public Class FrmRCU
 
         If _isDeviceC1 Then
             Console.WriteLine($"校验Flash-485地址: {databuff(5)}")
-            Call GetFlashCheckResult(databuff(5))
+            Call GetFlashCheckResult(databuff(5), databuff(10))
         Else
             Console.WriteLine($"校验Flash-485地址: {databuff(4)}")
-            Call GetFlashCheckResult(databuff(4))
+            Call GetFlashCheckResult(databuff(4), databuff(9))
         End If
 
     End Sub
 
     ''' <summary>
-    ''' Only 1 and 0 are reported; any other value prints nothing.
+    ''' The result byte follows the header like the name of the 11/73 replies. Only 1 and 0 are
+    ''' reported; any other value prints nothing.
     ''' </summary>
-    Private Sub GetFlashCheckResult(result As Byte)
+    Private Sub GetFlashCheckResult(devAddr As Byte, result As Byte)
 
         If result = 1 Then
             Console.WriteLine("校验Flash成功!")
+            SetUpgradeResult(devAddr, "校验Flash成功")
         ElseIf result = 0 Then
             Console.WriteLine("校验Flash失败!")
+            SetUpgradeResult(devAddr, "校验Flash失败")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes a step's result into the row of a listed device and shows the list again.
+    ''' </summary>
+    Private Sub SetUpgradeResult(devAddr As Byte, result As String)
+        If RCUModule._upgradeDevList.ContainsKey(CStr(devAddr)) Then
+            RCUModule._upgradeDevList(CStr(devAddr)).DevResult = result
+            _add485UpdateForm.SearchPartition()
         End If
     End Sub
 
     Private Sub DealSerialPortCmd78(databuff() As Byte)
         If _isDeviceC1 Then
             Console.WriteLine($"跳转_Boot区-485地址: {databuff(5)}")
+            SetUpgradeResult(databuff(5), "已跳转Boot区")
         Else
             Console.WriteLine($"跳转_Boot区-485地址: {databuff(4)}")
+            SetUpgradeResult(databuff(4), "已跳转Boot区")
         End If
     End Sub
 
     Private Sub DealSerialPortCmd79(databuff() As Byte)
         If _isDeviceC1 Then
             Console.WriteLine($"设置参数-485地址: {databuff(5)}")
+            SetUpgradeResult(databuff(5), "已设置参数")
         Else
             Console.WriteLine($"设置参数-485地址: {databuff(4)}")
+            SetUpgradeResult(databuff(4), "已设置参数")
         End If
     End Sub
 

@@ -871,7 +871,7 @@ Partial Public Class FrmRCU
             Return False
         End If
         Console.WriteLine($"[ParseInfraredThroughData] cmd={Hex(databuff(22))} _isPrepare={_isPrepare} _isInfraredreply={_isInfraredreply}")
-        If databuff(17) = &H55 OrElse databuff(18) = &H55 OrElse databuff(19) = &HEE Then
+        If databuff(17) = &H55 AndAlso databuff(18) = &H55 AndAlso databuff(19) = &HEE Then
             Select Case databuff(22)
                 Case &H1
                     DealAirControlData(databuff)

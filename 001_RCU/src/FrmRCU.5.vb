@@ -243,7 +243,7 @@ Partial Public Class FrmRCU
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        _clickCount = 0
+        cntit = 0
         Timer1.Stop()
         ' This is set before the socket closes, so the Append*Text methods stop touching controls
         ' that are being disposed.
@@ -520,7 +520,7 @@ Partial Public Class FrmRCU
 
             Case 1
                 '删除设备信息
-                If TreeView1.SelectedNode.Index > 5 Then
+                If TreeView1.SelectedNode.Index > 4 Then
                     If MsgBox($"是否删除【{TreeView1.SelectedNode.Text}】节点,该节点包含【{TreeView1.SelectedNode.Nodes.Count}】包数据", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                         TreeView1.Nodes(0).Nodes.RemoveAt(TreeView1.SelectedNode.Index)
                     End If
@@ -648,9 +648,9 @@ Partial Public Class FrmRCU
         End If
 
         Dim data As String = File.ReadAllText(filePath)
-        ' Lines must be separated by Environment.NewLine. On Windows a file using LF alone becomes
-        ' one row.
-        Dim lines As String() = data.Replace("0x", "").Split(New String() {Environment.NewLine},
+        ' Lines end with CRLF, as ToolStripButton5_Click writes them; the empty lines between
+        ' groups are dropped.
+        Dim lines As String() = data.Replace("0x", "").Split(New String() {vbCrLf},
                 StringSplitOptions.RemoveEmptyEntries)
 
         Grid1.Rows = 1

@@ -88,7 +88,7 @@ Partial Public Class FrmRCU
             Dim buf As String = String.Empty
             File.Delete(sfd.FileName)
             ' Each child node's Name is written as one line of space-separated values, each with a
-            ' "0x" prefix. Lines end with LF, and each group ends with two CRLF.
+            ' "0x" prefix. Lines end with CRLF, and each group ends with two more.
             For Each rootNode As TreeNode In TreeView1.Nodes(0).Nodes
                 For idx As Integer = 0 To rootNode.Nodes.Count - 1
                     Dim paras As String() = rootNode.Nodes(idx).Name.Trim.Split(" "c)
@@ -98,7 +98,7 @@ Partial Public Class FrmRCU
                     ' Drops the trailing comma. Split always returns at least one item, so buf is
                     ' never empty here.
                     buf = buf.Substring(0, buf.Length - 1)
-                    buf &= vbLf
+                    buf &= vbCrLf
                 Next
                 buf &= vbCrLf
                 buf &= vbCrLf

@@ -39,7 +39,6 @@ Partial Public Class FrmRCU
     Public _isReceiving As Boolean                                                      'UDP接收中
     Private _isC1P As Boolean                                                           'C1P协议
     Private _isSendByUdp As Boolean                                                     '经UDP发送
-    Private _clickCount As Integer
     ''' <summary>
     ''' Frame heads of the C1F and C1P protocols and the system id that follows the length.
     ''' ReceivingDataProcessing accepts only these and FillSendDataPacket writes them. No file of

@@ -2,7 +2,7 @@ Partial Public Class FrmRFFunction
     Inherits System.Windows.Forms.Form
     Implements IModuleForm
 
-    Private Sub FrmRFWiFiFunction_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmRFWiFiFunction_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         InitPage()
         InitRFConfigInfo()
         InitInsertCalorie()
