@@ -265,6 +265,7 @@ Partial Public Class FrmRCU
         My.Settings.CboSerialBaud = (CboSerialBaud.Text)
         My.Settings.CboSerialPort = (CboSerialPort.Text)
         My.Settings.CboProtocol = (CboProtocol.Text)
+        _addRFWifiForm.Close()    ' its FormClosing keeps the curtain command and data in the settings saved below
 
         ' If either list is Nothing, the previously stored JSON for both is kept.
         If Not IsNothing(DecodeDevBrand) AndAlso Not IsNothing(DecodeDevType) Then

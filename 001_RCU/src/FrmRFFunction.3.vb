@@ -229,6 +229,7 @@ Partial Public Class FrmRFFunction
                     ' A row matches on the type text and address text in columns 2 and 3. Only the
                     ' first matching row is updated, because of Exit For.
                     If GrdRFcfg.Cell(i, 2).Text = devType And GrdRFcfg.Cell(i, 3).Text = devAddr Then
+                        _devList(devName).DevControlCount += 1
                         GrdRFcfg.Cell(i, 5).Text = _devList(devName).DevControlCount.ToString
                         GrdRFcfg.Cell(i, 6).Text = _devList(devName).DevControlInfo
                         If GrdRFcfg.Cell(i, 2).Text = "无线温控" Then
@@ -245,8 +246,6 @@ Partial Public Class FrmRFFunction
                             LblTempControlValue.Text = meterValue(1)
                         End If
                         Exit For
-                    Else
-                        _devList(devName).DevControlCount += 1
                     End If
                 Next
             Catch ex As Exception
@@ -352,6 +351,27 @@ Partial Public Class FrmRFFunction
         ' data(3) is still zero when the checksum is taken, so the sum covers the frame with its
         ' own slot empty. The result is then written into that slot.
         data(3) = GetSumCheckMod(data)
+        data = FillPacket(data)
+        SendData(data)
+    End Sub
+
+    ''' <summary>设备类型名称对应的类型码（FrmRCU.DealDevType 的反查）</summary>
+    Private ReadOnly _devTypeCode As New Dictionary(Of String, Byte) From {
+        {"插卡取电", &H5}, {"开关面板", &H7}, {"无线语音", &H8}, {"无线温控", &H9}, {"微信锁", &HA}, {"电动窗帘", &HB}}
+
+    ''' <summary>
+    ''' 经 485 网关向一台 RF 设备发命令。命令 06 的数据以设备命令开头：06 通讯测试，23/24 开关面板，25/26 温控器，
+    ''' 27 窗帘，28/29 微信锁，51 读设备状态；设备以 16（第 6 字节为所答的设备命令）或 51 上报应答。
+    ''' </summary>
+    ''' <param name="devType">设备类型码</param>
+    ''' <param name="devAddr">设备地址（十进制文本，如设备列表第 3 列）</param>
+    ''' <param name="order">RF 命令</param>
+    ''' <param name="dataFrame">数据</param>
+    Private Sub SendToDevice(devType As Byte, devAddr As String, order As Byte, dataFrame As Byte())
+        _port485 = CByte($"&H{Hex(FrmRCU.NudSerialAppPort.Value)}")
+        _timeouts = CByte($"&H{Hex(FrmRCU.NudTimeOut3.Value)}")
+        Dim addr As Byte = CByte($"&H{Hex(Nup485DialAddr.Value)}")
+        Dim data As Byte() = FillRFGatewayDataPackage(addr, devType, CByte($"&H{Hex(devAddr)}"), order, dataFrame)
         data = FillPacket(data)
         SendData(data)
     End Sub
@@ -702,15 +722,8 @@ Partial Public Class FrmRFFunction
     ''' <summary>开关控制数据</summary>
     ''' <returns></returns>
     Private Function GetLocalControl()
-        Dim state As Byte
-        ' The mask bit alternates on every click: 0 on one send, then 1 (mask 16) on the next.
-        If _switchControl = False Then
-            _switchControl = True
-            state = &H0
-        ElseIf _switchControl = True Then
-            _switchControl = False
-            state = &H1
-        End If
+        ' Mask bit 4 marks the local-control byte (the 7th) as valid on every click.
+        Dim state As Byte = &H1
         Dim d0 As Byte = &H0
         Dim state1 As Byte = &H24
         Dim state2 As Byte = BitSign(d0, d0, d0, d0, state, d0, d0, d0)
@@ -740,6 +753,157 @@ Partial Public Class FrmRFFunction
     End Function
 
 
+#End Region
+
+#Region "开关面板"
+    ''' <summary>指示灯 1-6 和背光灯：按一下切换亮灭，随即把全部指示灯状态（设备命令 23）发给开关面板</summary>
+    Private Sub BtnSwitch_Click(sender As Object, e As EventArgs) Handles BtnSwitch1.Click, BtnSwitch2.Click, BtnSwitch3.Click, BtnSwitch4.Click, BtnSwitch5.Click, BtnSwitch6.Click, BtnBacklight.Click
+        BtnChange(sender)
+        SendToDevice(&H7, _DevAddress, &H6, GetSetLight())
+    End Sub
+    ''' <summary>勾选"不开启设置"时，开关面板的设置按钮不可用</summary>
+    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged
+        For Each btn As Button In {BtnSetSwitchLights, BtnSetGradientTime, BtnSetDelayTime, BtnSetLocalControl, BtnReadLigthInfo}
+            btn.Enabled = Not CheckBox1.Checked
+        Next
+    End Sub
+    ''' <summary>读指示灯信息：开关面板以 51 上报按键数和各指示灯状态</summary>
+    Private Sub BtnReadLigthInfo_Click(sender As Object, e As EventArgs) Handles BtnReadLigthInfo.Click
+        SendToDevice(&H7, _DevAddress, &H6, {&H51})
+    End Sub
+#End Region
+
+#Region "无线语音"
+    ''' <summary>转发数据：把"配置数据"框中的十六进制字节经命令 06 转发给无线语音</summary>
+    Private Sub BtnForwardingData_Click(sender As Object, e As EventArgs) Handles BtnForwardingData.Click
+        SendToDevice(&H8, _DevAddress, &H6, CType(FrmRCU.CuttingSendData(TxtForwardingData.Text), Byte()))
+    End Sub
+#End Region
+
+#Region "无线温控"
+    ''' <summary>开关机：开机后才可调温度、风速和模式，开机默认制冷、自动风速；关机恢复初始显示</summary>
+    Private Sub BtnTempControlSwitch_Click(sender As Object, e As EventArgs) Handles BtnTempControlSwitch.Click
+        If BtnTempControlSwitch.Text = "开" Then
+            BtnTempControlSwitch.Text = "关"
+            BtnTempControlSwitch.ForeColor = Color.Red
+            For Each btn As Button In {BtnTempControlAdd, BtnTempControlMinus, BtnTempControlVelocity, BtnTempControlModel}
+                btn.Enabled = True
+                btn.ForeColor = Color.Black
+            Next
+            LblTempControlCold.ForeColor = Color.Gold
+            LblTempControlAuto.Visible = True
+        Else
+            InitTempControl()
+        End If
+        SendTempControl()
+    End Sub
+    ''' <summary>设置温度加减 1 度，范围 16-30 度</summary>
+    Private Sub BtnTempControlStep_Click(sender As Object, e As EventArgs) Handles BtnTempControlAdd.Click, BtnTempControlMinus.Click
+        Dim temp As Integer = CInt(LblTempControlValue.Text) + If(sender Is BtnTempControlAdd, 1, -1)
+        LblTempControlValue.Text = $"{Math.Min(30, Math.Max(16, temp))}"
+        SendTempControl()
+    End Sub
+    ''' <summary>模式依次为 冷、热、送风</summary>
+    Private Sub BtnTempControlModel_Click(sender As Object, e As EventArgs) Handles BtnTempControlModel.Click
+        LightNext({LblTempControlCold, LblTempControlHot, LblTempControlSupply}, False)
+        SendTempControl()
+    End Sub
+    ''' <summary>风速依次为 低、中、高、自动</summary>
+    Private Sub BtnTempControlVelocity_Click(sender As Object, e As EventArgs) Handles BtnTempControlVelocity.Click
+        LightNext({LblTempControlLow, LblTempControlCentre, LblTempControlHigh}, True)
+        SendTempControl()
+    End Sub
+    ''' <summary>阀门：按钮显示阀门状态，按一下开阀、关阀互换</summary>
+    Private Sub BtnTempControlValve_Click(sender As Object, e As EventArgs) Handles BtnTempControlValve.Click
+        BtnTempControlValve.Text = If(BtnTempControlValve.Text.Trim = "开阀", "关阀", "开阀")
+        SendTempControl()
+    End Sub
+    ''' <summary>读温控器设置：温控器以 51 上报室温、设置温度、阀门、风速、模式和开关</summary>
+    Private Sub BtnReadThermostatSettings_Click(sender As Object, e As EventArgs) Handles BtnReadThermostatSettings.Click
+        SendToDevice(&H9, _DevAddress, &H6, {&H51})
+    End Sub
+    ''' <summary>设置温差（设备命令 26）</summary>
+    Private Sub BtnSetTemperatureDiff_Click(sender As Object, e As EventArgs) Handles BtnSetTemperatureDiff.Click
+        SendToDevice(&H9, _DevAddress, &H6, {&H26, CByte(NudTempDiffValue.Value)})
+    End Sub
+
+    ''' <summary>点亮（Gold）下一个标签，其余变灰；withAuto 时最后一个之后是"自动"（全灰，显示自动）</summary>
+    Private Sub LightNext(labels As Label(), withAuto As Boolean)
+        Dim lit As Integer = LitIndex(labels) + 1
+        If lit = labels.Length Then lit = If(withAuto, -1, 0)
+        For i = 0 To labels.Length - 1
+            labels(i).ForeColor = If(i = lit, Color.Gold, Color.DimGray)
+        Next
+        If withAuto Then LblTempControlAuto.Visible = lit = -1
+    End Sub
+    ''' <summary>点亮（Gold）的标签的序号，没有则 -1</summary>
+    Private Function LitIndex(labels As Label()) As Integer
+        Return Array.FindIndex(labels, Function(l) l.ForeColor = Color.Gold)
+    End Function
+
+    ''' <summary>
+    ''' 把面板状态（设备命令 25）发给温控器。两个字节与 51 上报的第 7、8 字节同一布局：第 1 字节高 3 位为设置温度
+    ''' 低 3 位（低 5 位室温由温控器填）；第 2 字节 D1-D0 设置温度高 2 位，D2 阀门，D4-D3 风速（0 自动），D6-D5 模式
+    ''' （1 冷、2 热、3 送风），D7 开关。
+    ''' </summary>
+    Private Sub SendTempControl()
+        Dim setTemp As Integer = CInt(LblTempControlValue.Text)
+        Dim power As Integer = If(BtnTempControlSwitch.Text = "关", 1, 0)
+        Dim valve As Integer = If(BtnTempControlValve.Text.Trim = "开阀", 1, 0)
+        Dim fan As Integer = LitIndex({LblTempControlLow, LblTempControlCentre, LblTempControlHigh}) + 1
+        Dim mode As Integer = LitIndex({LblTempControlCold, LblTempControlHot, LblTempControlSupply}) + 1
+        Dim state2 As Integer = (setTemp >> 3) Or (valve << 2) Or (fan << 3) Or (mode << 5) Or (power << 7)
+        SendToDevice(&H9, _DevAddress, &H6, {&H25, CByte((setTemp And 7) << 5), CByte(state2)})
+    End Sub
+#End Region
+
+#Region "微信锁"
+    Private Sub CboIsSet_CheckedChanged(sender As Object, e As EventArgs) Handles CboIsSet.CheckedChanged
+        IsSet()
+    End Sub
+    ''' <summary>设置唤醒时间（设备命令 29，数据为唤醒时间列表的序号）</summary>
+    Private Sub BtnSetWeChat_Click(sender As Object, e As EventArgs) Handles BtnSetWeChat.Click
+        SendToDevice(&HA, _DevAddress, &H6, {&H29, CByte(CboSetTime.SelectedIndex)})
+    End Sub
+    ''' <summary>开锁（设备命令 28）：微信锁以 51 上报锁状态和电池电压</summary>
+    Private Sub BtnOpenLock_Click(sender As Object, e As EventArgs) Handles BtnOpenLock.Click
+        SendToDevice(&HA, _DevAddress, &H6, {&H28})
+    End Sub
+    Private Sub BtnReadLockState_Click(sender As Object, e As EventArgs) Handles BtnReadLockState.Click
+        SendToDevice(&HA, _DevAddress, &H6, {&H51})
+    End Sub
+#End Region
+
+#Region "电动窗帘"
+    ''' <summary>窗帘打开、停止、关闭（设备命令 27），状态值与 16 上报的第 20 字节相同：1 打开，2 停止，0 关闭</summary>
+    Private Sub BtnCurtain_Click(sender As Object, e As EventArgs) Handles BtnCurtainStart.Click, BtnCurtainStop.Click, BtnCurtainClose.Click
+        Dim state As Byte = If(sender Is BtnCurtainStart, 1, If(sender Is BtnCurtainStop, 2, 0))
+        SendToDevice(&HB, _DevAddress, &H6, {&H27, state})
+    End Sub
+    ''' <summary>发送：RF 命令取 TextBox1（十六进制），数据取"配置数据"框</summary>
+    Private Sub BtnCurtainData_Click(sender As Object, e As EventArgs) Handles BtnCurtainData.Click
+        SendToDevice(&HB, _DevAddress, CByte($"&H{TextBox1.Text}"), CType(FrmRCU.CuttingSendData(TxtCurtainData.Text), Byte()))
+    End Sub
+    ''' <summary>关闭时保存窗帘命令和数据，下次由 FrmRFWiFiFunction_Load 恢复</summary>
+    Private Sub FrmRFFunction_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        My.Settings.CurtainsCMD = TextBox1.Text
+        My.Settings.CurtainsData = TxtCurtainData.Text
+    End Sub
+#End Region
+
+#Region "通讯测试"
+    ''' <summary>网关通讯测试（设备命令 06）：对象为按钮所在页面的当前设备（分组框标题即设备类型），结果由 RefreshCommTest 显示</summary>
+    Private Sub BtnCommTest_Click(sender As Object, e As EventArgs) Handles BtnCommTestInsertCard.Click, BtnCommTestSwitch.Click, BtnCommTestVoice.Click, BtnCommTestTemp.Click, BtnCommTestWeChat.Click, BtnCommTestCurtain.Click
+        SendToDevice(_devTypeCode(CType(sender, Control).Parent.Text), _DevAddress, &H6, {&H6})
+    End Sub
+    ''' <summary>一键测试：对设备列表中每台已知类型的设备做网关通讯测试，结果逐台显示在"测试成功率"列</summary>
+    Private Sub BtnAKeyTest_Click(sender As Object, e As EventArgs) Handles BtnAKeyTest.Click
+        For i = 1 To GrdRFcfg.Rows - 1
+            If _devTypeCode.ContainsKey(GrdRFcfg.Cell(i, 2).Text) Then
+                SendToDevice(_devTypeCode(GrdRFcfg.Cell(i, 2).Text), GrdRFcfg.Cell(i, 3).Text, &H6, {&H6})
+            End If
+        Next
+    End Sub
 #End Region
 
 End Class

@@ -127,7 +127,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("06")>
         Public Property CurtainsCMD() As String
             Get
                 Return CType(Me("CurtainsCMD"), String)
@@ -138,7 +138,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("27 01")>
         Public Property CurtainsData() As String
             Get
                 Return CType(Me("CurtainsData"), String)
