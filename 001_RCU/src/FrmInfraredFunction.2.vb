@@ -26,8 +26,9 @@ Partial Public Class FrmInfraredFunction
     ''' <remarks></remarks>
     Private Sub BtnTVBelow_Click(sender As Object, e As EventArgs) Handles BtnTVBelow.Click
         _InfraredReceProcessing = True
-        ' Key codes used by these handlers: &H8 down, &H9 left, &HA right, &HB OK, &HC home page,
-        ' &HD menu, &HE source, &HF back.
+        ' Key codes used by these handlers: &H1 power, &H2 mute, &H3 volume up, &H4 volume down,
+        ' &H5 channel up, &H6 channel down, &H7 up, &H8 down, &H9 left, &HA right, &HB OK,
+        ' &HC home page, &HD menu, &HE source, &HF back.
         Dim keyPress As Byte = &H8
         Dim sendByte() As Byte = FillTVCommPackage(keyPress)
         ' The port and timeout are read from FrmRCU on every press, so changes there apply to the
@@ -150,6 +151,121 @@ Partial Public Class FrmInfraredFunction
         SendData(sendByte)
     End Sub
 
+    ''' <summary>
+    ''' 选择电视按键：开关
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub BtnTVSwitch_Click(sender As Object, e As EventArgs) Handles BtnTVSwitch.Click
+        ' 按钮文字在"开"与"关"之间切换，发送的都是开关键
+        _isTvSwitch = Not _isTvSwitch
+        BtnTVSwitch.Text = If(_isTvSwitch, "关", "开")
+        _InfraredReceProcessing = True
+        Dim keyPress As Byte = &H1
+        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
+        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
+        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
+        sendByte = FillPacket(sendByte)
+        SendData(sendByte)
+    End Sub
+
+    ''' <summary>
+    ''' 选择电视按键：静音
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub BtnTVMute_Click(sender As Object, e As EventArgs) Handles BtnTVMute.Click
+        _InfraredReceProcessing = True
+        Dim keyPress As Byte = &H2
+        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
+        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
+        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
+        sendByte = FillPacket(sendByte)
+        SendData(sendByte)
+    End Sub
+
+    ''' <summary>
+    ''' 选择电视按键：音量加
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub BtnTVVolumeAdd_Click(sender As Object, e As EventArgs) Handles BtnTVVolumeAdd.Click
+        _InfraredReceProcessing = True
+        Dim keyPress As Byte = &H3
+        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
+        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
+        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
+        sendByte = FillPacket(sendByte)
+        SendData(sendByte)
+    End Sub
+
+    ''' <summary>
+    ''' 选择电视按键：音量减
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub BtnTVVolumeMinus_Click(sender As Object, e As EventArgs) Handles BtnTVVolumeMinus.Click
+        _InfraredReceProcessing = True
+        Dim keyPress As Byte = &H4
+        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
+        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
+        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
+        sendByte = FillPacket(sendByte)
+        SendData(sendByte)
+    End Sub
+
+    ''' <summary>
+    ''' 选择电视按键：频道加
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub BtnTVChannelAdd_Click(sender As Object, e As EventArgs) Handles BtnTVChannelAdd.Click
+        _InfraredReceProcessing = True
+        Dim keyPress As Byte = &H5
+        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
+        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
+        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
+        sendByte = FillPacket(sendByte)
+        SendData(sendByte)
+    End Sub
+
+    ''' <summary>
+    ''' 选择电视按键：频道减
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub BtnTVChannelMinus_Click(sender As Object, e As EventArgs) Handles BtnTVChannelMinus.Click
+        _InfraredReceProcessing = True
+        Dim keyPress As Byte = &H6
+        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
+        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
+        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
+        sendByte = FillPacket(sendByte)
+        SendData(sendByte)
+    End Sub
+
+    ''' <summary>
+    ''' 选择电视按键：向上
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub BtnTVGetOn_Click(sender As Object, e As EventArgs) Handles BtnTVGetOn.Click
+        _InfraredReceProcessing = True
+        Dim keyPress As Byte = &H7
+        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
+        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
+        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
+        sendByte = FillPacket(sendByte)
+        SendData(sendByte)
+    End Sub
+
 #Region "一键导出"
 
     ''' <summary>
@@ -174,6 +290,7 @@ Partial Public Class FrmInfraredFunction
             BtnTVAKeyToRead.Text = "停止导出"
             dataByte = FillAKeyToReadPacket(1, packetContent, packetCode)
             dataByte = FillPacket(dataByte)
+            _isInfraredreply = False    ' WaitInfraredForRelay waits for the answer to this packet
             SendData(dataByte)
             Console.WriteLine(String.Format("一键导出-电视包数据：{0}", (ByteToString(dataByte))))
             ' The send and the wait run on the UI thread, so the form does not respond until
@@ -257,6 +374,37 @@ Partial Public Class FrmInfraredFunction
         End If
         Return True '满足
     End Function
+
+    ''' <summary>
+    ''' 电视开始烧录：与空调相同，先询问固件版本（IsFVer），在线程中等到应答或超时后执行 BtnTVBurnThread；
+    ''' 烧录中再点击时由 DownloadTheTvData 询问是否结束烧录
+    ''' </summary>
+    Private Sub BtnTVBurn_Click(sender As Object, e As EventArgs) Handles BtnTVBurn.Click
+        If _isDownInfraredFile Then
+            DownloadTheTvData()
+            Return
+        End If
+        Fw_Ver = -1
+        IsFVer = True
+        BtnTVFirmwareSearch_Click(sender, e)
+        Dim burnThread As New Threading.Thread(Sub()
+                                                   WaitFirmwareVersion()
+                                                   TVBThread()
+                                               End Sub)
+        burnThread.Start()
+    End Sub
+
+    ''' <summary>
+    ''' 选中的电视文件版本：备注显示在 TextBox3，所需最低固件版本显示在 Label5（BtnTVBurnThread 据此比较）
+    ''' </summary>
+    Private Sub CBoTVVersion_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CBoTVVersion.SelectedIndexChanged
+        Dim version As String = CStr(CBoTVVersion.SelectedItem)
+        Dim known As Boolean = version IsNot Nothing AndAlso Remark_Li IsNot Nothing AndAlso Remark_Li.ContainsKey(version)
+        TextBox3.Text = If(known, Remark_Li(version), "")
+        Label5.Text = If(known, FW_Ver_Li(version), "")
+        TextBox3.Visible = known
+        Label2.Visible = known
+    End Sub
 
     Public Sub TVBThread() ' 红外板传线程
         ' BtnTVBurnThread sets control text and shows message boxes, so a call from a worker
@@ -447,7 +595,7 @@ Partial Public Class FrmInfraredFunction
                     _isDownInfraredFile = False
                     ChangePrgTVBurnValue(100, True)
                     AppendTipText("电视烧录完成!" & vbCrLf, Color.Blue)
-                    MsgBox("电视烧录完成!")
+                    Invoke(Sub() MsgBox("电视烧录完成!"))    ' on the UI thread: under Mono a dialog on this thread can hang the window
                     ' Abort raises ThreadAbortException on this worker thread itself, so it ends
                     ' here and Exit For is not reached.
                     _upDownInfraredTvThread.Abort()
@@ -717,6 +865,28 @@ Partial Public Class FrmInfraredFunction
 
     End Sub
 
+
+    ''' <summary>
+    ''' 数据入库页在载入时隐藏：连续点击"电视品牌"标签五次后显示，其间的点击把它隐藏（与 FrmRCU 的本地IP标签相同）
+    ''' </summary>
+    Private Sub Label89_Click(sender As Object, e As EventArgs) Handles Label89.Click
+        cntinde += 1
+        If cntinde = 5 Then
+            TabPage2.Parent = TabControl3
+            cntinde = 0
+        Else
+            TabPage2.Parent = Nothing
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 固件版本（FW_Ver）是烧录前比较的最低固件版本，为整数：只接受数字和控制键（退格等）
+    ''' </summary>
+    Private Sub TextBox4_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TextBox4.KeyPress
+        If Not Char.IsDigit(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) Then
+            e.Handled = True
+        End If
+    End Sub
 
     ''' <summary>
     ''' 打开文件选择

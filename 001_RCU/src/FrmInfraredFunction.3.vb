@@ -9,10 +9,11 @@ Partial Public Class FrmInfraredFunction
 
     Private _frmPass As FrmPassword
     ''' <summary>
-    ''' This is the folder that downloaded packets are written to. StartDownload creates it if it is
+    ''' This is the folder that downloaded packets are written to: DownFile beside the program, which
+    ''' FrmRCU.DeleteFiles removes when the window closes. StartDownload creates it if it is
     ''' missing, and the file name comes from the PacketName column.
     ''' </summary>
-    Private _downFile As String
+    Private _downFile As String = Path.Combine(Application.StartupPath, "DownFile")
     ''' <summary>
     ''' Keyed by Version and filled by the version queries; only the first row seen for each version
     ''' is kept.
@@ -95,9 +96,8 @@ Partial Public Class FrmInfraredFunction
         If _frmPass.ShowDialog() = DialogResult.OK Then
             Console.WriteLine("OK")
             If (_frmPass.IsDelete) Then
-                DelRecord(types, brand, model, version)
+                DelRecord(types, brand, model, version)    ' DelRecord removes the grid row once the record is gone
                 Console.WriteLine("删除完成")
-                GrdSqlData.Selection.DeleteByRow()
             Else
                 MsgBox("密码错误")
                 ExecuteDelete(types, brand, model, version)

@@ -199,6 +199,7 @@ Partial Public Class FrmInfraredFunction
 				If (_isRead) Then
 					ReadByte = FillAKeyToReadPacket(i, content, byAddr)
 					ReadByte = FillPacket(ReadByte)
+					_isInfraredreply = False    ' WaitInfraredForRelay waits for the answer to this packet
 					SendData(ReadByte)
 					Console.WriteLine($"一键导出-第{i}数据：{ByteToString(ReadByte)}")
 					WaitInfraredForRelay()
@@ -230,6 +231,119 @@ Partial Public Class FrmInfraredFunction
 			CboVersion.Text = Nothing
 		End If
 	End Sub
+
+	''' <summary>
+	''' 开始烧录：先询问固件版本（IsFVer 置位，FrmRCU 收到 A3 应答时填入 Fw_Ver 并清除它），在线程中等到应答或
+	''' 透传超时后执行 BtnAirBurnThread；烧录中再点击时由 DownloadTheData 询问是否结束烧录
+	''' </summary>
+	Private Sub BtnAirBurn_Click(sender As Object, e As EventArgs) Handles BtnAirBurn.Click
+		If _isDownInfraredFile Then
+			DownloadTheData()
+			Return
+		End If
+		Fw_Ver = -1
+		IsFVer = True
+		BtnAirFirmwareSearch_Click(sender, e)
+		Dim burnThread As New Threading.Thread(Sub()
+												   WaitFirmwareVersion()
+												   BtnAirBuThread()
+											   End Sub)
+		burnThread.Start()
+	End Sub
+
+	''' <summary>
+	''' 选中的文件版本：备注显示在 TextBox2，所需最低固件版本显示在 Label6（BtnAirBurnThread 据此比较）
+	''' </summary>
+	Private Sub CboVersion_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CboVersion.SelectedIndexChanged
+		Dim version As String = CStr(CboVersion.SelectedItem)
+		Dim known As Boolean = version IsNot Nothing AndAlso Remark_Li IsNot Nothing AndAlso Remark_Li.ContainsKey(version)
+		TextBox2.Text = If(known, Remark_Li(version), "")
+		Label6.Text = If(known, FW_Ver_Li(version), "")
+		TextBox2.Visible = known
+		Label1.Visible = known
+	End Sub
+
+#Region "空调按键"
+
+	''' <summary>风速：0 低、1 中、2 高、3 自动</summary>
+	Private _airVelocity As Integer
+	''' <summary>模式：0 冷、1 热、2 送风</summary>
+	Private _airModel As Integer
+
+	''' <summary>
+	''' 空调按键（命令 01），与电视按键同一格式：01 开关、02 温度加、03 温度减、04 风速、05 模式
+	''' </summary>
+	Private Sub SendAirKey(key As Byte)
+		_InfraredReceProcessing = True
+		Dim address As Byte = CByte(String.Format("&H{0}", Hex(NudAirAddress.Value)))
+		Dim sendByte() As Byte = FillInfraredPackage(&H1, address, New Byte() {key})
+		_port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
+		_timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
+		sendByte = FillPacket(sendByte)
+		SendData(sendByte)
+	End Sub
+
+	''' <summary>
+	''' 面板显示当前风速与模式（金色），其余为灰色
+	''' </summary>
+	Private Sub ShowAirState()
+		Dim velocity As Label() = {LblAirLow, LblAirCentre, LblAirHigh, LblAuto}
+		Dim model As Label() = {LblAirCold, LblAirHot, LblAirSupply}
+		For i As Integer = 0 To velocity.Length - 1
+			velocity(i).ForeColor = If(i = _airVelocity, Color.Gold, Color.DimGray)
+		Next
+		For i As Integer = 0 To model.Length - 1
+			model(i).ForeColor = If(i = _airModel, Color.Gold, Color.DimGray)
+		Next
+		LblAuto.Visible = (_airVelocity = 3)
+	End Sub
+
+	''' <summary>
+	''' 开关：打开后温度、风速、模式按键可用；关闭后面板回到初始状态
+	''' </summary>
+	Private Sub BtnAirSwitch_Click(sender As Object, e As EventArgs) Handles BtnAirSwitch.Click
+		_isAirSwitch = Not _isAirSwitch
+		If _isAirSwitch Then
+			BtnAirSwitch.ForeColor = Color.Red
+			BtnAirSwitch.Text = "关"
+			For Each btn As Button In {BtnAirAdd, BtnAirMinus, BtnAirVelocity, BtnAirModel}
+				btn.Enabled = True
+				btn.ForeColor = Color.Black
+			Next
+			ShowAirState()
+		Else
+			InfraredAirFormInit()
+		End If
+		SendAirKey(&H1)
+	End Sub
+
+	''' <summary>温度加，最高 30℃</summary>
+	Private Sub BtnAirAdd_Click(sender As Object, e As EventArgs) Handles BtnAirAdd.Click
+		LblDegreeValue.Text = CStr(Math.Min(CInt(LblDegreeValue.Text) + 1, 30))
+		SendAirKey(&H2)
+	End Sub
+
+	''' <summary>温度减，最低 16℃</summary>
+	Private Sub BtnAirMinus_Click(sender As Object, e As EventArgs) Handles BtnAirMinus.Click
+		LblDegreeValue.Text = CStr(Math.Max(CInt(LblDegreeValue.Text) - 1, 16))
+		SendAirKey(&H3)
+	End Sub
+
+	''' <summary>风速：低、中、高、自动依次切换</summary>
+	Private Sub BtnAirVelocity_Click(sender As Object, e As EventArgs) Handles BtnAirVelocity.Click
+		_airVelocity = (_airVelocity + 1) Mod 4
+		ShowAirState()
+		SendAirKey(&H4)
+	End Sub
+
+	''' <summary>模式：冷、热、送风依次切换</summary>
+	Private Sub BtnAirModel_Click(sender As Object, e As EventArgs) Handles BtnAirModel.Click
+		_airModel = (_airModel + 1) Mod 3
+		ShowAirState()
+		SendAirKey(&H5)
+	End Sub
+
+#End Region
 
 	''' <summary>
 	''' The burn sequence updates controls and shows message boxes, so it is run on the UI thread.
@@ -308,6 +422,7 @@ Partial Public Class FrmInfraredFunction
 		_timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
 
 		prepareByte = FillPacket(prepareByte)
+		_isPrepare = False : _isInfraredreply = False    ' ReplyToDownload reads the answer to this enquiry
 		SendData(prepareByte)
 		Console.WriteLine($"[{content}]询问下发数据：{ByteToString(prepareByte)}")
 	End Sub
@@ -325,11 +440,11 @@ Partial Public Class FrmInfraredFunction
 		End If
 
 		PauseWait(10)
-		' Without a prepare reply, the file-download flag is cleared. The caller then puts the
-		' burn button back to its start text.
+		' Without a prepare reply, the download flag set by the burn is cleared. The caller then puts
+		' the burn button back to its start text.
 		If Not _isPrepare Then
 			AppendTipText("当前RCU主机未准备好升级" & vbCrLf, Color.Green)
-			_isDownInfraredFile = False
+			_isDownload = False
 			Return False
 		End If
 
@@ -375,6 +490,16 @@ Partial Public Class FrmInfraredFunction
 		Dim stopAt As Date = Now.AddMilliseconds(_timeouts * 100)
 		Do While Not _isInfraredreply AndAlso Now < stopAt
 			PauseWait(10)
+		Loop
+	End Sub
+
+	''' <summary>
+	''' 等待固件版本应答：直到 IsFVer 被应答清除，或过了透传超时 _timeouts（单位 100ms）。在烧录线程中调用。
+	''' </summary>
+	Private Sub WaitFirmwareVersion()
+		Dim stopAt As Date = Now.AddMilliseconds(_timeouts * 100)
+		Do While IsFVer AndAlso Now < stopAt
+			Threading.Thread.Sleep(10)
 		Loop
 	End Sub
 
@@ -443,7 +568,7 @@ Partial Public Class FrmInfraredFunction
 					_isDownInfraredFile = False
 					ChangePrgValue(blockCount, blockCount, True)
 					AppendTipText("空调烧录完成!" & vbCrLf, Color.Blue)
-					MsgBox("空调烧录完成!")
+					Invoke(Sub() MsgBox("空调烧录完成!"))    ' on the UI thread: under Mono a dialog on this thread can hang the window
 				End If
 			Else
 				_resend += 1

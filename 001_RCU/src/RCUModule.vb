@@ -76,8 +76,18 @@ Public Module RCUModule
     Public Function FillPacket(data As Byte()) As Byte()
         Dim packet As New List(Of Byte) From {&H3, _port485, _timeouts}
         packet.AddRange(data)
-        Return FrmRCU.FillSendDataPacket(packet.ToArray())
+        Return MainForm.FillSendDataPacket(packet.ToArray())
     End Function
+
+    ''' <summary>
+    ''' 已打开的主窗口。FrmRCU 的默认实例每个线程各有一个：烧录线程里用它会另建一个看不见的窗口，日志和
+    ''' 帧头设置都不是界面上那一个的。
+    ''' </summary>
+    Private ReadOnly Property MainForm As FrmRCU
+        Get
+            Return If(Application.OpenForms.OfType(Of FrmRCU)().FirstOrDefault(), FrmRCU)
+        End Get
+    End Property
 
     ''' <summary>
     ''' 每个字节写成一个空格加两位大写十六进制，如 {&amp;H55, &amp;HA} 得 " 55 0A"
@@ -92,16 +102,17 @@ Public Module RCUModule
 
     ''' <summary>在主窗口的通讯记录中追加一段文字</summary>
     Public Sub AppendTipText(recordString As String, col As Color)
-        FrmRCU.AppendTipText(recordString, col)
+        MainForm.AppendTipText(recordString, col)
     End Sub
 
     ''' <summary>
-    ''' 等待 ms 毫秒；在界面线程上等待时照常处理窗口消息
+    ''' 等待 ms 毫秒；在界面线程上等待时照常处理窗口消息（界面线程由其 WindowsFormsSynchronizationContext 认出：
+    ''' Mono 上由 My.Application 启动的消息循环中 Application.MessageLoop 为 False）
     ''' </summary>
     Public Sub PauseWait(ms As Integer)
         Dim stopAt As Date = Now.AddMilliseconds(ms)
         Do While Now < stopAt
-            If Application.MessageLoop Then Application.DoEvents()
+            If TypeOf SynchronizationContext.Current Is WindowsFormsSynchronizationContext Then Application.DoEvents()
             Thread.Sleep(1)
         Loop
     End Sub
