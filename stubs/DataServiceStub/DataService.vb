@@ -1,3 +1,4 @@
+' Part of DataServiceStub, the stand-in for the data service: carries out TaskJsonParam commands on a ServiceTasks.
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
 
