@@ -161,13 +161,7 @@ Partial Public Class FrmInfraredFunction
         ' 按钮文字在"开"与"关"之间切换，发送的都是开关键
         _isTvSwitch = Not _isTvSwitch
         BtnTVSwitch.Text = If(_isTvSwitch, "关", "开")
-        _InfraredReceProcessing = True
-        Dim keyPress As Byte = &H1
-        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
-        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
-        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
-        sendByte = FillPacket(sendByte)
-        SendData(sendByte)
+        SendTvKey(&H1)
     End Sub
 
     ''' <summary>
@@ -177,13 +171,7 @@ Partial Public Class FrmInfraredFunction
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub BtnTVMute_Click(sender As Object, e As EventArgs) Handles BtnTVMute.Click
-        _InfraredReceProcessing = True
-        Dim keyPress As Byte = &H2
-        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
-        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
-        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
-        sendByte = FillPacket(sendByte)
-        SendData(sendByte)
+        SendTvKey(&H2)
     End Sub
 
     ''' <summary>
@@ -193,13 +181,7 @@ Partial Public Class FrmInfraredFunction
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub BtnTVVolumeAdd_Click(sender As Object, e As EventArgs) Handles BtnTVVolumeAdd.Click
-        _InfraredReceProcessing = True
-        Dim keyPress As Byte = &H3
-        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
-        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
-        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
-        sendByte = FillPacket(sendByte)
-        SendData(sendByte)
+        SendTvKey(&H3)
     End Sub
 
     ''' <summary>
@@ -209,13 +191,7 @@ Partial Public Class FrmInfraredFunction
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub BtnTVVolumeMinus_Click(sender As Object, e As EventArgs) Handles BtnTVVolumeMinus.Click
-        _InfraredReceProcessing = True
-        Dim keyPress As Byte = &H4
-        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
-        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
-        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
-        sendByte = FillPacket(sendByte)
-        SendData(sendByte)
+        SendTvKey(&H4)
     End Sub
 
     ''' <summary>
@@ -225,13 +201,7 @@ Partial Public Class FrmInfraredFunction
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub BtnTVChannelAdd_Click(sender As Object, e As EventArgs) Handles BtnTVChannelAdd.Click
-        _InfraredReceProcessing = True
-        Dim keyPress As Byte = &H5
-        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
-        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
-        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
-        sendByte = FillPacket(sendByte)
-        SendData(sendByte)
+        SendTvKey(&H5)
     End Sub
 
     ''' <summary>
@@ -241,13 +211,7 @@ Partial Public Class FrmInfraredFunction
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub BtnTVChannelMinus_Click(sender As Object, e As EventArgs) Handles BtnTVChannelMinus.Click
-        _InfraredReceProcessing = True
-        Dim keyPress As Byte = &H6
-        Dim sendByte() As Byte = FillTVCommPackage(keyPress)
-        _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
-        _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
-        sendByte = FillPacket(sendByte)
-        SendData(sendByte)
+        SendTvKey(&H6)
     End Sub
 
     ''' <summary>
@@ -257,8 +221,14 @@ Partial Public Class FrmInfraredFunction
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub BtnTVGetOn_Click(sender As Object, e As EventArgs) Handles BtnTVGetOn.Click
+        SendTvKey(&H7)
+    End Sub
+
+    ''' <summary>
+    ''' 电视按键：与上面的电视按键相同的包，发往透传端口
+    ''' </summary>
+    Private Sub SendTvKey(keyPress As Byte)
         _InfraredReceProcessing = True
-        Dim keyPress As Byte = &H7
         Dim sendByte() As Byte = FillTVCommPackage(keyPress)
         _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
         _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
