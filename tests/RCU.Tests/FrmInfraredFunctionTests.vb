@@ -140,17 +140,6 @@ Public Class FrmInfraredFunctionTests
 
 #Region "Helpers"
 
-    ''' <summary>Processes the window's messages until the condition holds (the burn threads Invoke into it).</summary>
-    Private Shared Function Pump(condition As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
-        Dim stopAt As Date = Now.AddMilliseconds(ms)
-        Do
-            Application.DoEvents()
-            If condition() Then Return True
-            Thread.Sleep(5)
-        Loop While Now < stopAt
-        Return False
-    End Function
-
     ''' <summary>
     ''' FrmRCU as the program opens it (the default instance, which the page calls) on its 红外功能 page,
     ''' linked over UDP to a loopback socket that plays the unit; a pass-through timeout of 0.3 s; a
@@ -163,26 +152,15 @@ Public Class FrmInfraredFunctionTests
         Public ReadOnly Page As FrmInfraredFunction
         Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), $"rcu-ir-{Guid.NewGuid():N}")
         Private ReadOnly _peer As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
-        Private ReadOnly _settings As New Dictionary(Of String, Object)
+        Private ReadOnly _settings As New SettingsKept()
         Private ReadOnly _frames As New List(Of Byte())
         ''' <summary>The module's answer data to an infrared frame.</summary>
         Public Responder As Func(Of Byte(), Byte()) = Function(f) Nothing
 
         Public Sub New()
-            For Each p As System.Configuration.SettingsProperty In Global.RCU.My.MySettings.Default.Properties
-                _settings(p.Name) = Global.RCU.My.MySettings.Default(p.Name)
-            Next
             Directory.CreateDirectory(Folder)
-            Form.Show()
-            Form.RdoRadUdp.Checked = True
-            Form.CboLocalIp.Text = "127.0.0.1"
-            Using probe As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
-                Form.NudLocalPort.Value = CType(probe.Client.LocalEndPoint, IPEndPoint).Port
-            End Using
-            Form.CboLongIP.Text = "127.0.0.1"
-            Form.NudRemotePort.Value = CType(_peer.Client.LocalEndPoint, IPEndPoint).Port
+            ConnectUdp(Form, _peer)
             Form.NudTimeOut3.Value = 3
-            Form.BtnNetworkConnect.PerformClick()
             Form.TabFunction.SelectedIndex = 2
             Page = CType(GetType(FrmRCU).GetProperty("_addInfraredForm", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Form), FrmInfraredFunction)
             Call New Thread(AddressOf Serve) With {.IsBackground = True}.Start()
@@ -237,10 +215,7 @@ Public Class FrmInfraredFunctionTests
             Form.Close()
             _peer.Dispose()
             Directory.Delete(Folder, True)
-            For Each value In _settings
-                If Not Global.RCU.My.MySettings.Default.Properties(value.Key).IsReadOnly Then Global.RCU.My.MySettings.Default(value.Key) = value.Value
-            Next
-            Global.RCU.My.MySettings.Default.Save()
+            _settings.Dispose()
         End Sub
     End Class
 

@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -19,6 +18,7 @@ Public Class FrmRCULinkTests
             Dim form As New FrmRCU()
             Try
                 ConnectUdp(form, peer, "C1P")
+                peer.Client.ReceiveTimeout = 5000
 
                 form.BtnRead.PerformClick()
                 Dim from As IPEndPoint = Nothing
@@ -50,6 +50,7 @@ Public Class FrmRCULinkTests
             Dim form As New FrmRCU()
             Try
                 ConnectUdp(form, peer, "C1F")
+                peer.Client.ReceiveTimeout = 5000
                 Dim formEp As New IPEndPoint(IPAddress.Loopback, CInt(form.NudLocalPort.Value))
                 Dim good As Byte() = Reply(form, {&H70, 0, 0, 0, 0, 0, 1, 2, 1})
 
@@ -175,46 +176,15 @@ Public Class FrmRCULinkTests
 
 #Region "Helpers"
 
-    ''' <summary>Processes the window's messages until the condition holds (the receive threads Invoke into it).</summary>
-    Private Shared Function Pump(condition As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
-        Dim stopAt As Date = Now.AddMilliseconds(ms)
-        Do
-            Application.DoEvents()
-            If condition() Then Return True
-            Thread.Sleep(10)
-        Loop While Now < stopAt
-        Return False
-    End Function
-
     ''' <summary>A host frame as the unit sends it: same framing as the program's own, CRC16/MODBUS included.</summary>
     Private Shared Function Reply(form As FrmRCU, body As Byte()) As Byte()
         Return form.FillSendDataPacket(body)
-    End Function
-
-    Private Shared Function RfPacket(devType As Byte, devAddr As Byte, command As Byte, data As Byte()) As Byte()
-        Dim packet As Byte() = New Byte() {1, devType, devAddr, 0, CByte(data.Length), command}.Concat(data).ToArray()
-        packet(3) = RCUModule.GetSumCheckMod(packet)
-        Return packet
     End Function
 
     ''' <summary>Upgrade reply: head, command, length, address at 4, data from 9 (layout of stubs/RcuDeviceStub/Rs485.vb).</summary>
     Private Shared Function UpgradeReply(command As Byte, address As Byte, data As Byte()) As Byte()
         Return New Byte() {&HA5, command, CByte(11 + data.Length), 0, address, 0, 0, 0, 0}.Concat(data).Concat({CByte(0), CByte(0)}).ToArray()
     End Function
-
-    Private Shared Sub ConnectUdp(form As FrmRCU, peer As UdpClient, protocol As String)
-        form.Show()
-        form.RdoRadUdp.Checked = True
-        form.CboProtocol.SelectedItem = protocol
-        form.CboLocalIp.Text = "127.0.0.1"
-        Using probe As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
-            form.NudLocalPort.Value = CType(probe.Client.LocalEndPoint, IPEndPoint).Port
-        End Using
-        form.CboLongIP.Text = "127.0.0.1"
-        form.NudRemotePort.Value = CType(peer.Client.LocalEndPoint, IPEndPoint).Port
-        peer.Client.ReceiveTimeout = 5000
-        form.BtnNetworkConnect.PerformClick()
-    End Sub
 
     Private Shared Sub Answer(peer As UdpClient, frame As Byte(), unit As IPEndPoint)
         peer.Send(frame, frame.Length, unit)
@@ -262,26 +232,6 @@ Public Class FrmRCULinkTests
             _device.Dispose()
             Process.Start("kill", _socat.Id.ToString()).WaitForExit()    ' TERM: socat removes its links
             _socat.WaitForExit()
-        End Sub
-    End Class
-
-    ''' <summary>FrmRCU saves its fields into the user's settings when it closes: put them back afterwards.</summary>
-    Private NotInheritable Class SettingsKept
-        Implements IDisposable
-
-        Private ReadOnly _values As New Dictionary(Of String, Object)
-
-        Public Sub New()
-            For Each p As SettingsProperty In Global.RCU.My.MySettings.Default.Properties
-                _values(p.Name) = Global.RCU.My.MySettings.Default(p.Name)
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            For Each value In _values
-                If Not Global.RCU.My.MySettings.Default.Properties(value.Key).IsReadOnly Then Global.RCU.My.MySettings.Default(value.Key) = value.Value
-            Next
-            Global.RCU.My.MySettings.Default.Save()
         End Sub
     End Class
 

@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
@@ -23,9 +22,9 @@ Public Class FrmRFFunctionTests
 
             Dim report As Byte() = Text.Encoding.UTF8.GetBytes("RF_EC2012".PadRight(22))
             report(21) = 6
-            rf.Answer(RfPage.Packet(&HB, 6, &H1A, report))
+            rf.Answer(RfPacket(&HB, 6, &H1A, report))
             Assert.Equal(New Byte() {1, 0, 0, &H43, 1, &H41, 0}, rf.Sent(ack:=True))
-            Assert.True(rf.Pump(Function() rf.Page.GrdRFcfg.Rows = 2))
+            Assert.True(Pump(Function() rf.Page.GrdRFcfg.Rows = 2))
             Assert.Equal({"电动窗帘_6", "电动窗帘", "6"}, {rf.Page.GrdRFcfg.Cell(1, 1).Text, rf.Page.GrdRFcfg.Cell(1, 2).Text, rf.Page.GrdRFcfg.Cell(1, 3).Text})
 
             rf.Page.BtnPairing.PerformClick()
@@ -40,14 +39,14 @@ Public Class FrmRFFunctionTests
         Using rf As New RfPage()
             rf.Page.BtnReadRFWifi.PerformClick()
             Assert.Equal(New Byte() {0, 0, 0, 3, 0, 3}, rf.Sent())
-            rf.Answer(RfPage.Packet(0, 0, &H13, {0, 6, 5, 7, 11, 15, 20}))
-            Assert.True(rf.Pump(Function() rf.Page.TboNetworkAddress.Text = "7"), rf.Log)
+            rf.Answer(RfPacket(0, 0, &H13, {0, 6, 5, 7, 11, 15, 20}))
+            Assert.True(Pump(Function() rf.Page.TboNetworkAddress.Text = "7"), rf.Log)
 
             rf.Page.TboNetworkAddress.Text = "12"
             rf.Page.BtnSetRFWifi.PerformClick()
             Assert.Equal(New Byte() {&H7, 12}, rf.Sent().Skip(5))
-            rf.Answer(RfPage.Packet(0, 0, &H17, {0}))
-            Assert.True(rf.Pump(Function() rf.Log.Contains("设置RF网络成功")), rf.Log)
+            rf.Answer(RfPacket(0, 0, &H17, {0}))
+            Assert.True(Pump(Function() rf.Log.Contains("设置RF网络成功")), rf.Log)
         End Using
     End Sub
 
@@ -79,8 +78,8 @@ Public Class FrmRFFunctionTests
             rf.Page.BtnRFInsertCalorie.PerformClick()
             Assert.Equal(New Byte() {&H5, 1}, rf.Sent().Skip(1).Take(2))
             Assert.Equal(New Byte() {&H19, 1, &HA}, rf.Last.Skip(5))
-            rf.Answer(RfPage.Packet(&H5, 1, &H16, {&H19, &HA, 1}))
-            Assert.True(rf.Pump(Function() rf.Page.GrdRFcfg.Cell(2, 6).Text = "当前扇区地址为: A, 插卡状态：卡插入"), rf.Log)
+            rf.Answer(RfPacket(&H5, 1, &H16, {&H19, &HA, 1}))
+            Assert.True(Pump(Function() rf.Page.GrdRFcfg.Cell(2, 6).Text = "当前扇区地址为: A, 插卡状态：卡插入"), rf.Log)
 
             rf.Choose(1)
             Assert.False(rf.Page.BtnSetLocalControl.Enabled)
@@ -93,8 +92,8 @@ Public Class FrmRFFunctionTests
             rf.Page.BtnSetLocalControl.PerformClick()
             Assert.Equal(New Byte() {&H6, &H24, &H10, 0, 0, 0, 0, 0}, rf.Sent().Skip(5))
 
-            rf.Answer(RfPage.Packet(&H7, 2, &H51, {&H24, 6, 1, 0, 0}))
-            Assert.True(rf.Pump(Function() rf.Page.GrdRFcfg.Cell(1, 6).Text.StartsWith("开关按键数: 6 键")), rf.Log)
+            rf.Answer(RfPacket(&H7, 2, &H51, {&H24, 6, 1, 0, 0}))
+            Assert.True(Pump(Function() rf.Page.GrdRFcfg.Cell(1, 6).Text.StartsWith("开关按键数: 6 键")), rf.Log)
             Assert.Equal("1", rf.Page.GrdRFcfg.Cell(1, 5).Text)
         End Using
     End Sub
@@ -113,32 +112,32 @@ Public Class FrmRFFunctionTests
             Assert.Equal(New Byte() {&H6, &H25, &H60, &HA6}, rf.Sent().Skip(5))    ' 19 degrees, valve open, auto, cold, on
             rf.Page.BtnTempControlAdd.PerformClick()
             Assert.Equal(New Byte() {&H6, &H25, &H80, &HA6}, rf.Sent().Skip(5))
-            rf.Answer(RfPage.Packet(&H9, 4, &H51, {&H25, &H9A, &HA2}))    ' room 26, set 20, valve closed
-            Assert.True(rf.Pump(Function() rf.Page.GrdRFcfg.Cell(1, 6).Text = "室内温度:26, 设置温度:20, 关阀, 自动, 制冷, 开机"), rf.Log)
+            rf.Answer(RfPacket(&H9, 4, &H51, {&H25, &H9A, &HA2}))    ' room 26, set 20, valve closed
+            Assert.True(Pump(Function() rf.Page.GrdRFcfg.Cell(1, 6).Text = "室内温度:26, 设置温度:20, 关阀, 自动, 制冷, 开机"), rf.Log)
             Assert.Equal({"20", "关阀"}, {rf.Page.LblTempControlValue.Text, rf.Page.BtnTempControlValve.Text.Trim})
 
             rf.Choose(2)
             rf.Page.BtnCurtainStart.PerformClick()
             Assert.Equal(New Byte() {&HB, 6}, rf.Sent().Skip(1).Take(2))
             Assert.Equal(New Byte() {&H6, &H27, 1}, rf.Last.Skip(5))
-            rf.Answer(RfPage.Packet(&HB, 6, &H16, New Byte() {&H27}.Concat(New Byte(12) {}).Concat({CByte(1)}).ToArray()))
-            Assert.True(rf.Pump(Function() rf.Page.GrdRFcfg.Cell(2, 6).Text = "窗帘打开"), rf.Log)
+            rf.Answer(RfPacket(&HB, 6, &H16, New Byte() {&H27}.Concat(New Byte(12) {}).Concat({CByte(1)}).ToArray()))
+            Assert.True(Pump(Function() rf.Page.GrdRFcfg.Cell(2, 6).Text = "窗帘打开"), rf.Log)
             rf.Page.TextBox1.Text = "06"
             rf.Page.TxtCurtainData.Text = "27 02"
 
             rf.Choose(3)
             rf.Page.BtnOpenLock.PerformClick()
             Assert.Equal(New Byte() {&H6, &H28}, rf.Sent().Skip(5))
-            rf.Answer(RfPage.Packet(&HA, 5, &H51, {&H28, 1, &HC, &H1C}))
-            Assert.True(rf.Pump(Function() rf.Page.GrdRFcfg.Cell(3, 6).Text = "锁状态:开锁, 电池电量：3100 mV"), rf.Log)
+            rf.Answer(RfPacket(&HA, 5, &H51, {&H28, 1, &HC, &H1C}))
+            Assert.True(Pump(Function() rf.Page.GrdRFcfg.Cell(3, 6).Text = "锁状态:开锁, 电池电量：3100 mV"), rf.Log)
 
             rf.Page.BtnAKeyTest.PerformClick()
             Dim requests As Byte()() = {rf.Sent(), rf.Sent(), rf.Sent()}
             Assert.Equal({"09 04 06 06", "0B 06 06 06", "0A 05 06 06"}, requests.Select(Function(r) $"{r(1):X2} {r(2):X2} {r(5):X2} {r(6):X2}"))
             For Each request As Byte() In requests
-                rf.Answer(RfPage.Packet(request(1), request(2), &H16, {&H6, CByte(90 + request(2))}))
+                rf.Answer(RfPacket(request(1), request(2), &H16, {&H6, CByte(90 + request(2))}))
             Next
-            Assert.True(rf.Pump(Function() rf.Page.GrdRFcfg.Cell(3, 7).Text = "95%"), rf.Log)
+            Assert.True(Pump(Function() rf.Page.GrdRFcfg.Cell(3, 7).Text = "95%"), rf.Log)
             Assert.Equal({"94%", "96%"}, {rf.Page.GrdRFcfg.Cell(1, 7).Text, rf.Page.GrdRFcfg.Cell(2, 7).Text})
             Assert.Equal("通讯成功率  95%", rf.Page.LblCommTestWeChat.Text)
 
@@ -159,22 +158,11 @@ Public Class FrmRFFunctionTests
         ''' <summary>The RF packet of the last pass-through frame read.</summary>
         Public Last As Byte()
         Private ReadOnly _unit As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
-        Private ReadOnly _settings As New Dictionary(Of String, Object)
+        Private ReadOnly _settings As New SettingsKept()
         Private _program As IPEndPoint
 
         Public Sub New()
-            For Each p As SettingsProperty In Global.RCU.My.MySettings.Default.Properties
-                _settings(p.Name) = Global.RCU.My.MySettings.Default(p.Name)
-            Next
-            Form.Show()
-            Form.RdoRadUdp.Checked = True
-            Form.CboLocalIp.Text = "127.0.0.1"
-            Using probe As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
-                Form.NudLocalPort.Value = CType(probe.Client.LocalEndPoint, IPEndPoint).Port
-            End Using
-            Form.CboLongIP.Text = "127.0.0.1"
-            Form.NudRemotePort.Value = CType(_unit.Client.LocalEndPoint, IPEndPoint).Port
-            Form.BtnNetworkConnect.PerformClick()
+            ConnectUdp(Form, _unit)
             Dim onClick As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic)
             For i As Integer = 1 To 5
                 onClick.Invoke(Form.LblLocalIp, {EventArgs.Empty})
@@ -211,17 +199,11 @@ Public Class FrmRFFunctionTests
             _unit.Send(frame, frame.Length, _program)
         End Sub
 
-        Public Shared Function Packet(devType As Byte, devAddr As Byte, command As Byte, data As Byte()) As Byte()
-            Dim bytes As Byte() = New Byte() {1, devType, devAddr, 0, CByte(data.Length), command}.Concat(data).ToArray()
-            bytes(3) = RCUModule.GetSumCheckMod(bytes)
-            Return bytes
-        End Function
-
         ''' <summary>读设备列表 answered with these devices (type, address, state each).</summary>
         Public Sub ReadList(devices As Byte())
             Page.BtnReadRFDevList.PerformClick()
             Assert.Equal(New Byte() {&H5}, Sent().Skip(5))
-            Answer(Packet(0, 0, &H15, New Byte() {0}.Concat(devices).ToArray()))
+            Answer(RfPacket(0, 0, &H15, New Byte() {0}.Concat(devices).ToArray()))
             Assert.True(Pump(Function() Page.GrdRFcfg.Rows = devices.Length \ 3 + 1), Log)
         End Sub
 
@@ -232,25 +214,11 @@ Public Class FrmRFFunctionTests
             Application.DoEvents()
         End Sub
 
-        ''' <summary>Processes the window's messages until the condition holds.</summary>
-        Public Function Pump(condition As Func(Of Boolean)) As Boolean
-            Dim stopAt As Date = Now.AddSeconds(5)
-            Do
-                Application.DoEvents()
-                If condition() Then Return True
-                Thread.Sleep(10)
-            Loop While Now < stopAt
-            Return False
-        End Function
-
         ''' <summary>Closes the window (it saves its fields into the user's settings), then puts the settings back.</summary>
         Public Sub Dispose() Implements IDisposable.Dispose
             If Not Form.IsDisposed Then Form.Close()
             _unit.Dispose()
-            For Each value In _settings
-                If Not Global.RCU.My.MySettings.Default.Properties(value.Key).IsReadOnly Then Global.RCU.My.MySettings.Default(value.Key) = value.Value
-            Next
-            Global.RCU.My.MySettings.Default.Save()
+            _settings.Dispose()
         End Sub
     End Class
 

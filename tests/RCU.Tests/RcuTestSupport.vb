@@ -1,0 +1,64 @@
+Imports System.Configuration
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+
+''' <summary>
+''' What the RCU tests share: waiting on the window, the RF packet a device sends, linking FrmRCU to
+''' a loopback UDP peer that plays the unit, and putting back the user's settings FrmRCU saves.
+''' </summary>
+Friend Module RcuTestSupport
+
+    ''' <summary>Processes the window's messages until the condition holds (receive and burn threads Invoke into it).</summary>
+    Public Function Pump(condition As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
+        Dim stopAt As Date = Now.AddMilliseconds(ms)
+        Do
+            Application.DoEvents()
+            If condition() Then Return True
+            Thread.Sleep(10)
+        Loop While Now < stopAt
+        Return False
+    End Function
+
+    ''' <summary>An RF device packet: 01, type, address, sum check, length, command, data.</summary>
+    Public Function RfPacket(devType As Byte, devAddr As Byte, command As Byte, data As Byte()) As Byte()
+        Dim packet As Byte() = New Byte() {1, devType, devAddr, 0, CByte(data.Length), command}.Concat(data).ToArray()
+        packet(3) = RCUModule.GetSumCheckMod(packet)
+        Return packet
+    End Function
+
+    ''' <summary>Shows FrmRCU and connects it over UDP, from a free loopback port, to the peer.</summary>
+    Public Sub ConnectUdp(form As FrmRCU, peer As UdpClient, Optional protocol As String = Nothing)
+        form.Show()
+        form.RdoRadUdp.Checked = True
+        If protocol IsNot Nothing Then form.CboProtocol.SelectedItem = protocol
+        form.CboLocalIp.Text = "127.0.0.1"
+        Using probe As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+            form.NudLocalPort.Value = CType(probe.Client.LocalEndPoint, IPEndPoint).Port
+        End Using
+        form.CboLongIP.Text = "127.0.0.1"
+        form.NudRemotePort.Value = CType(peer.Client.LocalEndPoint, IPEndPoint).Port
+        form.BtnNetworkConnect.PerformClick()
+    End Sub
+
+    ''' <summary>FrmRCU saves its fields into the user's settings when it closes: put them back afterwards.</summary>
+    Friend NotInheritable Class SettingsKept
+        Implements IDisposable
+
+        Private ReadOnly _values As New Dictionary(Of String, Object)
+
+        Public Sub New()
+            For Each p As SettingsProperty In Global.RCU.My.MySettings.Default.Properties
+                _values(p.Name) = Global.RCU.My.MySettings.Default(p.Name)
+            Next
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            For Each value In _values
+                If Not Global.RCU.My.MySettings.Default.Properties(value.Key).IsReadOnly Then Global.RCU.My.MySettings.Default(value.Key) = value.Value
+            Next
+            Global.RCU.My.MySettings.Default.Save()
+        End Sub
+    End Class
+
+End Module
