@@ -4,10 +4,6 @@
 Public Class Frm485Update
     Implements IModuleForm
 
-    Private Sub Frm485Update_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        InitUpdateDevList()
-    End Sub
-
     Private Sub InitUpdateDevList()
         GrdUpdateDev.DisplayRowNumber = True
         GrdUpdateDev.ExtendLastCol = True
@@ -50,6 +46,9 @@ Public Class Frm485Update
     ''' 显示并设置位置
     ''' </summary>
     Public Sub ShowForm(parentControl As Control) Implements IModuleForm.ShowForm
+        ' Set up here, not in Load, which runs when the hidden page is first displayed and would
+        ' clear the devices listed before.
+        InitUpdateDevList()
         Me.FormBorderStyle = FormBorderStyle.None
         Me.TopLevel = False
         Me.Dock = DockStyle.Fill

@@ -11,6 +11,11 @@ Partial Public Class FrmInfraredFunction
     ''' True means the version query failed. BtnTVBurnThread clears it and stops.
     ''' </summary>
     Public IsFVer As Boolean
+    ''' <summary>
+    ''' The data of the last export answer (A4) that FrmRCU took: kind, block number, the number of
+    ''' blocks the device holds, then that block's bytes.
+    ''' </summary>
+    Public ExportAnswer As Byte()
     Private _isDownInfraredFile As Boolean 'Rcu升级到红外文件游标
     Private _upDownInfraredTvThread As Threading.Thread 'Rcu升级红外的线程
     Private _change As Boolean
@@ -258,15 +263,23 @@ Partial Public Class FrmInfraredFunction
         If Not _isRead Then
             _isRead = True
             BtnTVAKeyToRead.Text = "停止导出"
-            dataByte = FillAKeyToReadPacket(1, packetContent, packetCode)
-            dataByte = FillPacket(dataByte)
-            _isInfraredreply = False    ' WaitInfraredForRelay waits for the answer to this packet
-            SendData(dataByte)
-            Console.WriteLine(String.Format("一键导出-电视包数据：{0}", (ByteToString(dataByte))))
-            ' The send and the wait run on the UI thread, so the form does not respond until
-            ' WaitInfraredForRelay returns.
-            WaitInfraredForRelay()
-            AppendTipText("导出电视包数据成功!" & vbCrLf, Color.Green)
+            ' Block by block up to the last one the device holds. The sends and waits run on the UI
+            ' thread; a second click clears _isRead and stops after the current block.
+            Dim exported As New List(Of Byte)
+            Dim last As Boolean
+            Dim index As Integer = 0
+            Do While _isRead AndAlso Not last
+                index += 1
+                dataByte = ReadExportBlock(index, packetContent, packetCode, last)
+                If dataByte Is Nothing Then Exit Do
+                exported.AddRange(dataByte)
+            Loop
+            If last Then
+                AppendTipText("导出电视包数据成功!" & vbCrLf, Color.Green)
+                SaveExportedDAT(exported)
+            Else
+                AppendTipText("导出电视包数据失败!" & vbCrLf, Color.Red)
+            End If
             ProgressBar1.Value = 100
         Else
             _isRead = False

@@ -194,17 +194,24 @@ Partial Public Class FrmInfraredFunction
 			BtnAKeyToRead.Text = "停止导出"
 			BtnAirBurn.Text = "开始烧录"
 
-			' The export always sends packets 1 to 19, and the progress bar shows i out of 19.
+			' The export sends packets 1 to 19 at most and stops after the last one the device holds;
+			' the progress bar shows i out of 19.
+			Dim exported As New List(Of Byte)
+			Dim last As Boolean
 			For i As Integer = 1 To 19
 				If (_isRead) Then
-					ReadByte = FillAKeyToReadPacket(i, content, byAddr)
-					ReadByte = FillPacket(ReadByte)
-					_isInfraredreply = False    ' WaitInfraredForRelay waits for the answer to this packet
-					SendData(ReadByte)
-					Console.WriteLine($"一键导出-第{i}数据：{ByteToString(ReadByte)}")
-					WaitInfraredForRelay()
+					ReadByte = ReadExportBlock(i, content, byAddr, last)
+					If ReadByte Is Nothing Then
+						AppendTipText($"导出第{i}包数据失败!" & vbCrLf, Color.Red)
+						Exit For
+					End If
+					exported.AddRange(ReadByte)
 					AppendTipText($"导出第{i}包数据成功!" & vbCrLf, Color.Blue)
 					ChangePrgValue(i, 19, 1)
+					If last Then
+						SaveExportedDAT(exported)
+						Exit For
+					End If
 				Else
 					PrgAirBurn.Value = 0
 					AppendTipText("停止导出!" & vbCrLf, Color.Blue)
@@ -461,12 +468,39 @@ Partial Public Class FrmInfraredFunction
 	End Function
 
 	''' <summary>
-	''' 一键导出第 index 包（命令 A4）：content 为 1 空调、2 电视。程序的应答解析没有这一命令，A4 取自
-	''' A3 搜索与 A6 询问之间未用的命令码。
+	''' 一键导出第 index 包（命令 A4）：content 为 1 空调、2 电视。A4 取自 A3 搜索与 A6 询问之间未用的命令码；
+	''' 应答数据为类型、包序号、设备保存的总包数和该包数据（FrmRCU 放入 ExportAnswer）。
 	''' </summary>
 	Private Function FillAKeyToReadPacket(index As Integer, content As Byte, address As Byte) As Byte()
 		Return FillInfraredPackage(&HA4, address, New Byte() {content, CByte(index)})
 	End Function
+
+	''' <summary>
+	''' 导出第 index 包：发送 A4，等到应答（ExportAnswer）或透传超时。返回该包的数据，last 表示它是设备
+	''' 保存的最后一包；无应答或设备没有这一包时返回 Nothing。
+	''' </summary>
+	Private Function ReadExportBlock(index As Integer, content As Byte, address As Byte, ByRef last As Boolean) As Byte()
+		Dim readByte As Byte() = FillPacket(FillAKeyToReadPacket(index, content, address))
+		_isInfraredreply = False    ' WaitInfraredForRelay waits for the answer to this packet
+		SendData(readByte)
+		Console.WriteLine($"一键导出-第{index}数据：{ByteToString(readByte)}")
+		WaitInfraredForRelay()
+		If Not _isInfraredreply OrElse index > ExportAnswer(2) Then Return Nothing
+		last = index = ExportAnswer(2)
+		Return ExportAnswer.Skip(3).ToArray()
+	End Function
+
+	''' <summary>
+	''' 导出的数据存为 .dat：逗号分隔的 0x 十六进制字节，即 ReadDATFile 读取的格式，可再导入烧录
+	''' </summary>
+	Private Sub SaveExportedDAT(data As List(Of Byte))
+		Using sfd As New SaveFileDialog With {.Filter = "Logic File|*.dat"}
+			If sfd.ShowDialog() = DialogResult.OK Then
+				IO.File.WriteAllText(sfd.FileName, String.Join(",", data.Select(Function(b) $"0x{Hex(b).PadLeft(2, "0"c)}")))
+				AppendTipText($"导出数据已保存：{sfd.FileName}" & vbCrLf, Color.Green)
+			End If
+		End Using
+	End Sub
 
 	''' <summary>
 	''' 下发询问包（命令 A6）：类型、总包数、文件长度（高字节在前）。应答第 8 字节 0 为准备就绪。

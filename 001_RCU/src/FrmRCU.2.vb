@@ -695,7 +695,13 @@ Partial Public Class FrmRCU
             Case &HA3
                 DealInfraredSearchDatabuff(databuff) '搜索版本应答
             Case &HA6
+                _isInfraredreply = True
                 DealInfraredPrepareDatabuff(databuff) '数据下发准备处理应答
+            Case &HA4
+                ' Export answer: its data (from byte 7, length byte - 6) is handed to the page
+                ' before the reply flag ends the page's wait.
+                _addInfraredForm.ExportAnswer = databuff.Skip(7).Take(databuff(3) - 6).ToArray()
+                _isInfraredreply = True
             Case &HA7
                 ' This is set before the burn status is checked, so a failed packet still counts
                 ' as a reply.

@@ -426,9 +426,9 @@ Partial Public Class FrmRCU
 
     ''' <summary>
     ''' Tokens are hex digits without a prefix, separated by single spaces, and each must be 00 to
-    ''' FF. Empty tokens are skipped.
+    ''' FF. Empty tokens are skipped. Other input is refused with a message, and refused is set.
     ''' </summary>
-    Public Function CuttingSendData(sourceData As String)
+    Public Function CuttingSendData(sourceData As String, Optional ByRef refused As Boolean = False)
         ' 将16进制字符串按照空格分割
         Dim hexNumbers As String() = sourceData.Split(" "c)
         Console.WriteLine("分几块数据：" & hexNumbers.Length)
@@ -446,6 +446,7 @@ Partial Public Class FrmRCU
             Next
         Catch ex As Exception
             MsgBox("数据输入格式有误")
+            refused = True
         End Try
 
         Return cutData
@@ -465,7 +466,7 @@ Partial Public Class FrmRCU
             ' the command byte at offset 8. Checking this first keeps the reads up to i + 8 inside
             ' the data.
             If recvLength - i < 9 Then
-                ShowReceiveData(recvBuffer, CType(recvBuffer.Length, Short))
+                ShowReceiveData(recvBuffer, CType(recvLength, Short))
                 AppendTipText((String.Format("数据包长校验失败！{0}", vbCrLf)), Color.Red)
                 Return
             End If
@@ -479,7 +480,7 @@ Partial Public Class FrmRCU
                     ' that runs past the received data, ends processing of the datagram.
                     dataCurrentLength = recvBuffer(i + 2) + recvBuffer(i + 3) * 256
                     If dataCurrentLength < 9 OrElse dataCurrentLength + i > recvLength Then
-                        ShowReceiveData(recvBuffer, CType(recvBuffer.Length, Short))
+                        ShowReceiveData(recvBuffer, CType(recvLength, Short))
                         AppendTipText((String.Format("数据包长校验失败！{0}", vbCrLf)), Color.Red)
                         Return
                     End If
@@ -496,7 +497,7 @@ Partial Public Class FrmRCU
                     End If
 
                 Else
-                    ShowReceiveData(recvBuffer, recvBuffer.Length)
+                    ShowReceiveData(recvBuffer, recvLength)
                     AppendTipText((String.Format("数据校验失败！{0}", vbCrLf)), Color.Red)
                     Return
                 End If
@@ -504,7 +505,7 @@ Partial Public Class FrmRCU
                 dataCurrentLength = recvBuffer(i + 2) + recvBuffer(i + 3) * 256
                 System.Console.WriteLine($"[ReceivingDataProcessing] C1P packet cmd={Hex(recvBuffer(i + 8))} len={dataCurrentLength}")
                 If dataCurrentLength < 9 OrElse dataCurrentLength + i > recvLength Then
-                    ShowReceiveData(recvBuffer, CType(recvBuffer.Length, Short))
+                    ShowReceiveData(recvBuffer, CType(recvLength, Short))
                     AppendTipText((String.Format("数据包长校验失败！{0}", vbCrLf)), Color.Red)
                     Return
                 End If
@@ -519,7 +520,7 @@ Partial Public Class FrmRCU
                     Return
                 End If
             Else
-                ShowReceiveData(recvBuffer, recvBuffer.Length)
+                ShowReceiveData(recvBuffer, recvLength)
                 AppendTipText((String.Format("非RCU主机发送的数据！{0}", vbCrLf)), Color.Red)
                 Return
             End If
@@ -891,6 +892,11 @@ Partial Public Class FrmRCU
                 Case &HA7
                     _isInfraredreply = True
                     DealInfraredBurnData(databuff)
+                    Exit Select
+                Case &HA4
+                    ' Export answer: the infrared frame starts at 17, its data at 24.
+                    _addInfraredForm.ExportAnswer = databuff.Skip(24).Take(databuff(20) - 6).ToArray()
+                    _isInfraredreply = True
                     Exit Select
                 Case Else
                     Return False

@@ -394,6 +394,7 @@ Partial Public Class FrmRCU
     Private Function DecodeInit() As Boolean
 
         initComboBox()
+        initGrid2()
 
         Serialdatelist = New List(Of String)
 

@@ -934,7 +934,7 @@ Partial Class FrmRCU
         '
         Me.NudTimeOut2.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.NudTimeOut2.Location = New System.Drawing.Point(267, 157)
-        Me.NudTimeOut2.Maximum = New Decimal(New Integer() {1000, 0, 0, 0})
+        Me.NudTimeOut2.Maximum = New Decimal(New Integer() {255, 0, 0, 0})
         Me.NudTimeOut2.Name = "NudTimeOut2"
         Me.NudTimeOut2.Size = New System.Drawing.Size(113, 23)
         Me.NudTimeOut2.TabIndex = 7
@@ -1006,7 +1006,7 @@ Partial Class FrmRCU
         '
         Me.NudTimeOut1.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.NudTimeOut1.Location = New System.Drawing.Point(267, 73)
-        Me.NudTimeOut1.Maximum = New Decimal(New Integer() {10000, 0, 0, 0})
+        Me.NudTimeOut1.Maximum = New Decimal(New Integer() {255, 0, 0, 0})
         Me.NudTimeOut1.Name = "NudTimeOut1"
         Me.NudTimeOut1.Size = New System.Drawing.Size(113, 23)
         Me.NudTimeOut1.TabIndex = 7

@@ -2,7 +2,7 @@ Partial Public Class FrmRFFunction
     Inherits System.Windows.Forms.Form
     Implements IModuleForm
 
-    Private Sub FrmRFWiFiFunction_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRFWiFiFunction_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
         InitPage()
         InitRFConfigInfo()
         InitInsertCalorie()
@@ -17,6 +17,9 @@ Partial Public Class FrmRFFunction
 #Region "IModuleForm" '必须实现的借口函数和过程
 
     Public Sub ShowForm(ByVal parentControl As System.Windows.Forms.Control) Implements IModuleForm.ShowForm
+        ' The page is set up here, not in Load: Load runs only when the hidden page is first
+        ' displayed, and reports and the closing save come before that.
+        FrmRFWiFiFunction_Load(Me, EventArgs.Empty)
         Me.FormBorderStyle = FormBorderStyle.None
         ' TopLevel must be False before Parent is set, because WinForms refuses to put a top-level
         ' form inside another control.

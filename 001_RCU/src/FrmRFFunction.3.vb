@@ -776,7 +776,9 @@ Partial Public Class FrmRFFunction
 #Region "无线语音"
     ''' <summary>转发数据：把"配置数据"框中的十六进制字节经命令 06 转发给无线语音</summary>
     Private Sub BtnForwardingData_Click(sender As Object, e As EventArgs) Handles BtnForwardingData.Click
-        SendToDevice(&H8, _DevAddress, &H6, CType(FrmRCU.CuttingSendData(TxtForwardingData.Text), Byte()))
+        Dim refused As Boolean
+        Dim data As Byte() = CType(FrmRCU.CuttingSendData(TxtForwardingData.Text, refused), Byte())
+        If Not refused Then SendToDevice(&H8, _DevAddress, &H6, data)
     End Sub
 #End Region
 

@@ -77,6 +77,31 @@ Public Class FrmInfraredFunctionTests
     End Sub
 
     ''' <summary>
+    ''' 导出: blocks are read back (A4) up to the last one the device holds and saved as a .dat file that
+    ''' 导入 reads as the held code; a block that gets no answer ends the export with nothing saved.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportSavesTheHeldBlocksAsADatFile()
+        Using rig As New Rig(), user As New UserAtDialogs()
+            Dim page As FrmInfraredFunction = rig.Page
+            Dim held As Byte() = rig.DatFile("held.dat", 300)
+            rig.Responder = Function(f) New Byte() {f(7), f(8), 3}.Concat(held.Skip((f(8) - 1) * 128).Take(128)).ToArray()
+            user.FilePath = Path.Combine(rig.Folder, "exported.dat")
+            page.BtnAKeyToRead.PerformClick()
+            Assert.Equal({"A4 00 01 01", "A4 00 01 02", "A4 00 01 03"}, rig.Frames.Select(Function(f) BitConverter.ToString(f, 5, 4).Replace("-", " ")))
+            Dim readDat As MethodInfo = GetType(FrmInfraredFunction).GetMethod("ReadDATFile", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Assert.Equal(held, CType(readDat.Invoke(page, {user.FilePath}), Byte()))
+
+            File.Delete(user.FilePath)
+            rig.Responder = Function(f) If(f(8) = 1, New Byte() {f(7), 1, 3}.Concat(held.Take(128)).ToArray(), Nothing)
+            page.BtnAKeyToRead.PerformClick()
+            Assert.Contains("导出第2包数据失败!", rig.Form.RtxRecord.Text)
+            Assert.Equal(5, rig.Frames.Count)
+            Assert.False(File.Exists(user.FilePath))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' 数据入库: an empty field and a file name not of the form type_brand_model_version are refused; a
     ''' file goes into the database (again: overwritten after the prompt), its brand, model and version
     ''' fill the 空调 lists, it downloads with the MD5 it was stored with, and it is deleted after the
@@ -216,49 +241,6 @@ Public Class FrmInfraredFunctionTests
             _peer.Dispose()
             Directory.Delete(Folder, True)
             _settings.Dispose()
-        End Sub
-    End Class
-
-    ''' <summary>
-    ''' The user at the page's modal dialogs, checked on a timer of the test's thread: message boxes
-    ''' (Mono's own form) are kept in Messages and answered OK; the password form gets the database
-    ''' password; the file dialog gets FilePath typed in its file name box and Open.
-    ''' </summary>
-    Private NotInheritable Class UserAtDialogs
-        Implements IDisposable
-
-        Public ReadOnly Messages As New List(Of String)
-        Public FilePath As String
-        Private ReadOnly _timer As New System.Windows.Forms.Timer With {.Interval = 50}
-
-        Public Sub New()
-            AddHandler _timer.Tick, AddressOf Answer
-            _timer.Start()
-        End Sub
-
-        Private Sub Answer(sender As Object, e As EventArgs)
-            For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToArray()
-                Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                If text IsNot Nothing Then
-                    Messages.Add(CStr(text.GetValue(dialog)))
-                    dialog.DialogResult = DialogResult.OK
-                ElseIf TypeOf dialog Is FrmPassword Then
-                    CType(dialog, FrmPassword).TxtPassword.Text = "rcu"
-                    dialog.DialogResult = DialogResult.OK
-                Else
-                    Dim boxes = Controls(dialog).Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) dialog.PointToClient(c.PointToScreen(Drawing.Point.Empty)).Y)
-                    boxes.First().Text = FilePath
-                    Controls(dialog).OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
-                End If
-            Next
-        End Sub
-
-        Private Shared Function Controls(parent As Control) As IEnumerable(Of Control)
-            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Controls(c)))
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _timer.Dispose()
         End Sub
     End Class
 

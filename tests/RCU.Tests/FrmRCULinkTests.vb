@@ -24,6 +24,9 @@ Public Class FrmRCULinkTests
                 Dim from As IPEndPoint = Nothing
                 Dim request As Byte() = ReceiveCommand(peer, &H1, from)
                 Assert.Equal(New Byte() {&HAA, &H66}, request.Take(2).ToArray())
+                form.NudTimeOut1.Value = form.NudTimeOut1.Maximum    ' the largest timeout the control takes fits the frame's byte
+                form.BtnSet.PerformClick()
+                Assert.Equal(&HFF, ReceiveCommand(peer, &H2, from)(11))
                 Answer(peer, Reply(form, {&H70, 0, 0, 0, 0, 0, 1, 1, 3}), from)
                 Assert.True(Pump(Function() form.RdoStatus.Text.StartsWith("监控模式")), form.RtxRecord.Text)
 
@@ -61,6 +64,7 @@ Public Class FrmRCULinkTests
 
                 peer.Send(good.Take(6).ToArray(), 6, formEp)
                 Assert.True(Pump(Function() form.RtxRecord.Text.Contains("数据包长校验失败")), form.RtxRecord.Text)
+                Assert.Matches("\): AA 55 13 00 52 43\r?\n数据包长校验失败", form.RtxRecord.Text)    ' the bytes received, not the receive buffer
 
                 Dim foreign As Byte() = good.ToArray()
                 foreign(0) = &H55
@@ -122,6 +126,7 @@ Public Class FrmRCULinkTests
             Try
                 line.Open(form)
                 form.TabFunction.SelectedIndex = 1
+                Assert.Equal({"B7", "B0", "Val"}, {form.Grid2.Cell(0, 1).Text, form.Grid2.Cell(0, 8).Text, form.Grid2.Cell(0, 9).Text})
                 Dim capture As Byte() = Reply(form, New Byte() {&H71, 0, 0, 0, 0, 0, 1, 1, 0, &H55, &H55, &HEE, 10, 4, &HA8, 1, 0, &H26, 1, &HA})
                 For i As Integer = 1 To 3
                     line.Write(capture)
@@ -152,7 +157,7 @@ Public Class FrmRCULinkTests
         End Using
     End Sub
 
-    ''' <summary>485升级: App and Boot replies fill the upgrade list; the Flash check result lands in the device's row.</summary>
+    ''' <summary>485升级: App and Boot replies fill the upgrade list, shown when the page is first opened; the Flash check result lands in the device's row.</summary>
     <Fact>
     Public Sub UpgradeRepliesFillTheUpgradeList()
         Using line As New SerialPair(), kept As New SettingsKept()
@@ -165,6 +170,12 @@ Public Class FrmRCULinkTests
                 line.Write(UpgradeReply(&H77, 5, {0}))
                 Assert.True(Pump(Function() RCUModule._upgradeDevList("5").DevResult = "校验Flash失败"), RCUModule._upgradeDevList("5").DevResult)
 
+                Dim onClick As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+                For i As Integer = 1 To 5    ' the page is first shown after the replies
+                    onClick.Invoke(form.LblLocalIp, {EventArgs.Empty})
+                Next
+                form.TabFunction.SelectedIndex = 5
+                Application.DoEvents()
                 Dim page = CType(GetType(FrmRCU).GetProperty("_add485UpdateForm", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), Frm485Update)
                 Assert.Equal({"5", "App", "校验Flash失败"}, {page.GrdUpdateDev.Cell(1, 1).Text, page.GrdUpdateDev.Cell(1, 2).Text, page.GrdUpdateDev.Cell(1, 4).Text})
                 Assert.StartsWith("RCU-APP", page.GrdUpdateDev.Cell(1, 3).Text)

@@ -33,6 +33,49 @@ Public Class FrmRFFunctionTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Before the page is first shown (five clicks on 本地IP show it): a device-list report (15) is
+    ''' listed, and closing the program keeps the saved curtain command and data.
+    ''' </summary>
+    <Fact>
+    Public Sub PageIsReadyBeforeItIsFirstShown()
+        Using unit As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0)), kept As New SettingsKept()
+            Global.RCU.My.MySettings.Default.CurtainsCMD = "0A"
+            Global.RCU.My.MySettings.Default.CurtainsData = "27 03"
+            Global.RCU.My.MySettings.Default.Save()    ' FrmRCU reloads the saved settings
+            Dim form As New FrmRCU()
+            Try
+                ConnectUdp(form, unit)
+                Dim page = CType(GetType(FrmRCU).GetProperty("_addRFWifiForm", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), FrmRFFunction)
+                RCUModule._devList.Clear()
+                Dim report As Byte() = form.FillSendDataPacket(New Byte() {&H71, 0, 0, 0, 0, 0, 1, 1, 0}.Concat(RfPacket(0, 0, &H15, {0, 7, 2, 1})).ToArray())
+                unit.Send(report, report.Length, New IPEndPoint(IPAddress.Loopback, CInt(form.NudLocalPort.Value)))
+                Assert.True(Pump(Function() page.GrdRFcfg.Rows = 2), form.RtxRecord.Text)
+                Assert.Equal("开关面板_2", page.GrdRFcfg.Cell(1, 1).Text)
+                Assert.Equal({"0A", "27 03"}, {page.TextBox1.Text, page.TxtCurtainData.Text})    ' what the page's closing saves
+            Finally
+                form.Close()
+            End Try
+            Assert.Equal({"0A", "27 03"}, {Global.RCU.My.MySettings.Default.CurtainsCMD, Global.RCU.My.MySettings.Default.CurtainsData})
+        End Using
+    End Sub
+
+    ''' <summary>转发数据 on the voice page sends the typed bytes (06 data); input the program refuses sends nothing.</summary>
+    <Fact>
+    Public Sub ForwardingSendsNothingForRefusedInput()
+        Using rf As New RfPage(), user As New UserAtDialogs()
+            rf.ReadList({&H8, 3, 1})
+            rf.Choose(1)
+            rf.Page.TxtForwardingData.Text = "ZZ 01"
+            rf.Page.BtnForwardingData.PerformClick()
+            Assert.Equal("数据输入格式有误", user.Messages.Single())
+            rf.Page.TxtForwardingData.Text = "01 02"
+            rf.Page.BtnForwardingData.PerformClick()
+            Assert.Equal(New Byte() {&H8, 3}, rf.Sent().Skip(1).Take(2))    ' the first packet sent is the accepted one
+            Assert.Equal(New Byte() {&H6, 1, 2}, rf.Last.Skip(5))
+        End Using
+    End Sub
+
     ''' <summary>读取RF网络 (03) shows the network of the answer (13); 设置RF网络 sends the typed one (07) and shows the result (17).</summary>
     <Fact>
     Public Sub NetworkIsReadAndSet()

@@ -1,11 +1,13 @@
 Imports System.Configuration
 Imports System.Net
 Imports System.Net.Sockets
+Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
 ''' What the RCU tests share: waiting on the window, the RF packet a device sends, linking FrmRCU to
-''' a loopback UDP peer that plays the unit, and putting back the user's settings FrmRCU saves.
+''' a loopback UDP peer that plays the unit, putting back the user's settings FrmRCU saves, and the
+''' user at the modal dialogs.
 ''' </summary>
 Friend Module RcuTestSupport
 
@@ -58,6 +60,50 @@ Friend Module RcuTestSupport
                 If Not Global.RCU.My.MySettings.Default.Properties(value.Key).IsReadOnly Then Global.RCU.My.MySettings.Default(value.Key) = value.Value
             Next
             Global.RCU.My.MySettings.Default.Save()
+        End Sub
+    End Class
+
+
+    ''' <summary>
+    ''' The user at the page's modal dialogs, checked on a timer of the test's thread: message boxes
+    ''' (Mono's own form) are kept in Messages and answered OK; the password form gets the database
+    ''' password; a file dialog gets FilePath typed in its file name box and Open or Save.
+    ''' </summary>
+    Friend NotInheritable Class UserAtDialogs
+        Implements IDisposable
+
+        Public ReadOnly Messages As New List(Of String)
+        Public FilePath As String
+        Private ReadOnly _timer As New System.Windows.Forms.Timer With {.Interval = 50}
+
+        Public Sub New()
+            AddHandler _timer.Tick, AddressOf Answer
+            _timer.Start()
+        End Sub
+
+        Private Sub Answer(sender As Object, e As EventArgs)
+            For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToArray()
+                Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                If text IsNot Nothing Then
+                    Messages.Add(CStr(text.GetValue(dialog)))
+                    dialog.DialogResult = DialogResult.OK
+                ElseIf TypeOf dialog Is FrmPassword Then
+                    CType(dialog, FrmPassword).TxtPassword.Text = "rcu"
+                    dialog.DialogResult = DialogResult.OK
+                Else
+                    Dim boxes = Controls(dialog).Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) dialog.PointToClient(c.PointToScreen(Drawing.Point.Empty)).Y)
+                    boxes.First().Text = FilePath
+                    Controls(dialog).OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+                End If
+            Next
+        End Sub
+
+        Private Shared Function Controls(parent As Control) As IEnumerable(Of Control)
+            Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Controls(c)))
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _timer.Dispose()
         End Sub
     End Class
 
