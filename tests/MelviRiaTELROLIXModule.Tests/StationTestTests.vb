@@ -131,6 +131,7 @@ Public Class StationTestTests
     Public Sub StationTestRunsSetupMainAndPassOrFailSavesTheRecordAndRefusesAnExpiredPacket()
         Using db As New TestDb(), host As New Form With {.Size = New Size(1000, 700)}, form As New FrmStationTest
             Dim station As New ProcessStation(New ProjectInfo(5, TestDb.Unique("P")) With {.Index = 7}) With {.StationID = 3, .UserId = 5}
+            station.Packet.FileName = "TP_7_3_REV_01_20240101000000.telrolix"
             Dim plan = station.Packet.StationPlan
             Dim modules = plan.RowNodes.Cast(Of RowNode).ToDictionary(Function(n) n.Label)
             modules("Setup").RowNodes.Add(FlowStep("System", "Check_TELROLIX_Platform", "True"))
@@ -146,28 +147,28 @@ Public Class StationTestTests
             host.Show()
             Dim start = CType(form.Controls.Find("BtnStartTest", True)(0), Button)
             Dim grid = CType(form.Controls.Find("grdStepTestRecord", True)(0), FlexCell.Grid)
-            ' A run ends when the fixture is told the verdict.
-            Dim runTest = Sub(volt As String, verdict As String, recorded As String)
+            ' A run ends when the fixture is told the verdict. The button or the fixture's start key begins it.
+            Dim runTest = Sub(volt As String, verdict As String, recorded As String, press As Action)
                               _fixture.Store("volt") = volt
                               Dim sent = _fixture.Received.Count
-                              start.PerformClick()
+                              press()
                               Assert.True(FixtureLine.WaitFor(Function() ReceivedSince(sent).Contains($"00:01:TEST_STATUS:{verdict}") AndAlso start.Text = "Start(&S)", 15000))
                               Assert.Equal($"00:01:WRITE:verdict:{verdict}", ReceivedSince(sent).Last(Function(l) l.Contains("WRITE")))
                               Assert.Equal(recorded, grid.Cell(1, TestRecordGrid.ColNameEnum.Result).Text)
                           End Sub
 
             station.Packet.ValidDate = Now.AddDays(1)
-            runTest("5.02", "PASS", "5.02")
+            runTest("5.02", "PASS", "5.02", AddressOf start.PerformClick)
             Assert.Equal(TestStatusMonitor.TestStatusEnum.TestPass, TestStatusMonitor.TestStatus)
             ' Main stops at the failing measurement, so its record step does not run this time.
-            runTest("7", "FAIL", "")
+            runTest("7", "FAIL", "", Sub() _fixture.SendKey("START"))
             Assert.Equal(TestStatusMonitor.TestStatusEnum.TestFail, TestStatusMonitor.TestStatus)
             Using local = db.Local()
-                Dim records = local.ExecuteDataTable("select TestResult, Volt, UserID from TBL_7_3_TestLog order by StartTime")
-                Assert.Equal({"1|5.02|5", "0||5"}, records.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+                Dim records = local.ExecuteDataTable("select TestResult, Volt, UserID, TestPlan, CAST(UsedTime AS REAL) > 0 from TBL_7_3_TestLog order by StartTime")
+                Assert.Equal({$"1|5.02|5|{station.Packet.FileName}|1", $"0||5|{station.Packet.FileName}|1"}, records.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
             End Using
 
-            ' Past its valid date the packet is refused with a message, and nothing is sent.
+            ' Past its valid date the packet is refused with a message, by the button and the start key alike, and nothing but the key's answer is sent.
             station.Packet.ValidDate = Now.AddMinutes(-1)
             Dim refusals = 0
             Using closeMessage As New Timer With {.Interval = 200}
@@ -177,11 +178,15 @@ Public Class StationTestTests
                 closeMessage.Start()
                 Dim sent = _fixture.Received.Count
                 start.PerformClick()
+                _fixture.SendKey("START")
+                Assert.True(FixtureLine.WaitFor(Function() refusals = 2, 3000))
                 Threading.Thread.Sleep(600)
-                Assert.Equal(1, refusals)
-                Assert.All(ReceivedSince(sent), Sub(l) Assert.Contains("TEST_STATUS", l))
+                Assert.Equal(2, refusals)
+                Assert.All(ReceivedSince(sent), Sub(l) Assert.Matches("TEST_STATUS|KEY_EVENT:TRUE", l))
             End Using
             Assert.Equal(TestStatusMonitor.TestStatusEnum.TestFail, TestStatusMonitor.TestStatus)
+            ' Closing it ends its listening to the start key, which the other tests send.
+            form.Close()
         End Using
     End Sub
 End Class

@@ -37,6 +37,7 @@ Public Class FrmStationTest
         ExecuteFixedModule(StationPlan.FixedModuleEnum.Cleanup)
         TestProcessStation = processStation
         _testResult.InitTestResult(TestProcessStation.UserId)
+        _testResult.TestPlan = TestProcessStation.Packet.FileName
         ' 初始化测试记录表格 
         TestRecordGrid.InitStepTestRecord(grdStepTestRecord, TestProcessStation.Packet.StationPlan)
         ' 请示图片初始化 
@@ -68,11 +69,18 @@ Public Class FrmStationTest
     Private Sub FrmStationTest_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Defaults to stopping a module at its first failing step.
         TestFailMode = TestFailModeEnum.StepFail
+        AddHandler TelrolixKeyValueMonitor.TelrolixKeyDown, AddressOf TelrolixKeyDownCallback
     End Sub
 
     Private Sub FrmStationTest_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' 窗体关闭，清除测试资源 
         ExecuteFixedModule(StationPlan.FixedModuleEnum.Cleanup)
+        RemoveHandler TelrolixKeyValueMonitor.TelrolixKeyDown, AddressOf TelrolixKeyDownCallback
+    End Sub
+
+    ' 治具 Start 按键：在界面线程上与 Start 按钮相同处理（按键事件来自串口线程）
+    Private Sub TelrolixKeyDownCallback(sender As Object, e As TelrolixKeyDownEventArgs)
+        If e.KeyValue = TelrolixKeyValueMonitor.TelrolixKeyValueEnum.Start Then BeginInvoke(New EventHandler(AddressOf Btn_StartTest_Click), BtnStartTest, EventArgs.Empty)
     End Sub
 
     ' Start 按键控制模块
@@ -360,6 +368,7 @@ Public Class FrmStationTest
             ExecuteFixedModule(StationPlan.FixedModuleEnum.Fail)
         End If
 
+        _testResult.UsedTime = Now - _testResult.StartTime
         ' A failed save shows TestFail on screen even though the Pass module has already run and p
         ' stays Pass.
         If Not SaveTestLogToDatabase(_testResult) Then
