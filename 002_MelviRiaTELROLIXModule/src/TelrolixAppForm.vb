@@ -283,13 +283,13 @@ Public Class TelrolixAppForm
         Using dlg As New DlgLoadStation
             dlg.UserInfo = Account
             If dlg.InitProjectStationWithoutShow(projectName, stationName) Then
-                _processStation = dlg.ProcessStation
                 ' An empty packet file name means a new packet is created instead of loaded.
-                If String.IsNullOrEmpty(ProcessStation.Packet.FileName) Then
-                    ProcessStation.Packet.CreatePacket()
+                If String.IsNullOrEmpty(dlg.ProcessStation.Packet.FileName) Then
+                    dlg.ProcessStation.Packet.CreatePacket()
                 Else
-                    ProcessStation.Packet.LoadPacket()
+                    dlg.ProcessStation.Packet.LoadPacket()
                 End If
+                _processStation = dlg.ProcessStation
                 StationChanged(ProcessStation)
             End If
         End Using
@@ -307,12 +307,12 @@ Public Class TelrolixAppForm
                     Return
                 End If
             End If
-            _processStation = dlg.ProcessStation
-            If String.IsNullOrEmpty(ProcessStation.Packet.FileName) Then
-                ProcessStation.Packet.CreatePacket()
+            If String.IsNullOrEmpty(dlg.ProcessStation.Packet.FileName) Then
+                dlg.ProcessStation.Packet.CreatePacket()
             Else
-                ProcessStation.Packet.LoadPacket()
+                dlg.ProcessStation.Packet.LoadPacket()
             End If
+            _processStation = dlg.ProcessStation
             StationChanged(ProcessStation)
         End Using
     End Sub

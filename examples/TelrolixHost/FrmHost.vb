@@ -22,7 +22,14 @@ Public Class FrmHost
         Size = New Drawing.Size(1280, 800)
         Dim tabs As New TabControl With {.Dock = DockStyle.Fill}
         Dim btnChangeStation As New Button With {.Text = "Change Station", .Dock = DockStyle.Top}
-        AddHandler btnChangeStation.Click, Sub() _app.ChangeStation()
+        ' A station that fails to load (its packet file missing, say) is reported; the session keeps the old one.
+        AddHandler btnChangeStation.Click, Sub()
+                                               Try
+                                                   _app.ChangeStation()
+                                               Catch ex As Exception
+                                                   MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                                               End Try
+                                           End Sub
         Controls.Add(tabs)
         Controls.Add(btnChangeStation)
         For Each tabName In {"Project", "Station Design", "Station Plan", "Station Test"}

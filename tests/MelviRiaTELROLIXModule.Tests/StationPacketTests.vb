@@ -98,12 +98,16 @@ Public Class StationPacketTests
     End Sub
 
     <Fact>
-    Public Sub AMissingPacketFileIsReported()
-        Dim project = ReleasedProject()
-        Dim station = project.Station(0)
-        station.Packet.FileName = "TP_missing.telrolix"
-        Dim ex = Assert.ThrowsAny(Of Exception)(Sub() station.Packet.LoadPacket())
+    Public Sub AMissingPacketFileIsReportedAndTheSessionKeepsItsStation()
+        Dim project = ProjectTests.NewProject(TestDb.Unique("Proj"))
+        project.Station(0).Packet.FileName = "TP_missing.telrolix"
+        project.Release(TelrolixPath.ProjectFilePath(project.Name))
+        SyncDatabase()
+        Dim app = NewSession()
+        app.LoadStation(project.Name, "Final")
+        Dim ex = Assert.ThrowsAny(Of Exception)(Sub() app.LoadStation(project.Name, "Assembly"))
         Assert.Contains("TP_missing.telrolix", ex.Message)
+        Assert.Equal("Final", app.ProcessStation.Name)
     End Sub
 
 End Class
