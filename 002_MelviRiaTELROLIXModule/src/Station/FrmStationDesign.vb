@@ -50,7 +50,7 @@ Public Class FrmStationDesign
         TxtProjectName.Text = StationPacket.ParentProcessStation.ParentProject.Name
         TxtTestStation.Text = StationPacket.ParentProcessStation.Name
         TxtEditPwd.Text = StationPacket.PassWord
-        NudStationVersion.Text = StationPacket.StationVersion
+        NudStationVersion.Value = StationPacket.StationVersion
         PicStation.Image = StationPacket.StationImage
         RtxHistoryImprint.Text = StationPacket.PacketImprintsToString(StationPacket.HistoryImprints)
         RtxCurrentImprint.Text = StationPacket.CurrentImprint.ToString
