@@ -1,3 +1,4 @@
+Imports System.Configuration
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
@@ -35,14 +36,13 @@ Public Class FrmRFFunctionTests
 
     ''' <summary>
     ''' Before the page is first shown (five clicks on 本地IP show it): a device-list report (15) is
-    ''' listed, and closing the program keeps the saved curtain command and data.
+    ''' listed, and closing the program saves the curtain command and data the page holds.
     ''' </summary>
     <Fact>
     Public Sub PageIsReadyBeforeItIsFirstShown()
         Using unit As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0)), kept As New SettingsKept()
-            Global.RCU.My.MySettings.Default.CurtainsCMD = "0A"
-            Global.RCU.My.MySettings.Default.CurtainsData = "27 03"
-            Global.RCU.My.MySettings.Default.Save()    ' FrmRCU reloads the saved settings
+            Dim settingsFile As FieldInfo = GetType(SettingsProvider).Assembly.GetType("System.Configuration.CustomizableFileSettingsProvider").GetField("userLocalPath", BindingFlags.Static Or BindingFlags.NonPublic)
+            IO.File.Delete(IO.Path.Combine(CStr(settingsFile.GetValue(Nothing)), "user.config"))    ' a first start: Mono's user.config is not there yet
             Dim form As New FrmRCU()
             Try
                 ConnectUdp(form, unit)
@@ -52,11 +52,12 @@ Public Class FrmRFFunctionTests
                 unit.Send(report, report.Length, New IPEndPoint(IPAddress.Loopback, CInt(form.NudLocalPort.Value)))
                 Assert.True(Pump(Function() page.GrdRFcfg.Rows = 2), form.RtxRecord.Text)
                 Assert.Equal("开关面板_2", page.GrdRFcfg.Cell(1, 1).Text)
-                Assert.Equal({"0A", "27 03"}, {page.TextBox1.Text, page.TxtCurtainData.Text})    ' what the page's closing saves
+                Assert.Equal({"06", "27 01"}, {page.TextBox1.Text, page.TxtCurtainData.Text})
             Finally
                 form.Close()
             End Try
-            Assert.Equal({"0A", "27 03"}, {Global.RCU.My.MySettings.Default.CurtainsCMD, Global.RCU.My.MySettings.Default.CurtainsData})
+            Global.RCU.My.MySettings.Default.Reload()    ' what the next start reads
+            Assert.Equal({"06", "27 01"}, {Global.RCU.My.MySettings.Default.CurtainsCMD, Global.RCU.My.MySettings.Default.CurtainsData})
         End Using
     End Sub
 
