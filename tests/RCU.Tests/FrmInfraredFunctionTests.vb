@@ -114,10 +114,7 @@ Public Class FrmInfraredFunctionTests
             rig.DatFile("空调_TestBrand_T1_V9.dat", 150)
             rig.DatFile("bad-name.dat", 10)
             Dim rows = Function() Enumerable.Range(1, page.GrdSqlData.Rows - 1).Count(Function(r) page.GrdSqlData.Cell(r, 2).Text = "TestBrand")
-            Dim onClick As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic)
-            For i As Integer = 1 To 5    ' the page shows after five clicks on 电视品牌
-                onClick.Invoke(page.Label89, {EventArgs.Empty})
-            Next
+            ClickOn(page.Label89, 5)    ' the page shows after five clicks on 电视品牌
             page.TabControl3.SelectedTab = page.TabPage2
             Try
                 page.BtnEntry.PerformClick()

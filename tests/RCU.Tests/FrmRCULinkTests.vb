@@ -87,10 +87,7 @@ Public Class FrmRCULinkTests
             Dim form As New FrmRCU()
             Try
                 line.Open(form)
-                Dim onClick As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic)
-                For i As Integer = 1 To 5
-                    onClick.Invoke(form.LblLocalIp, {EventArgs.Empty})
-                Next
+                ClickOn(form.LblLocalIp, 5)
                 form.TabFunction.SelectedIndex = 4    ' RF无线功能, whose grid shows the device list
                 RCUModule._devList.Clear()
                 line.Write(RfPacket(&H5, 3, &H51, {0, 1, 9, 9, 9, 9, 9, 9}))
@@ -170,10 +167,7 @@ Public Class FrmRCULinkTests
                 line.Write(UpgradeReply(&H77, 5, {0}))
                 Assert.True(Pump(Function() RCUModule._upgradeDevList("5").DevResult = "校验Flash失败"), RCUModule._upgradeDevList("5").DevResult)
 
-                Dim onClick As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic)
-                For i As Integer = 1 To 5    ' the page is first shown after the replies
-                    onClick.Invoke(form.LblLocalIp, {EventArgs.Empty})
-                Next
+                ClickOn(form.LblLocalIp, 5)    ' the page is first shown after the replies
                 form.TabFunction.SelectedIndex = 5
                 Application.DoEvents()
                 Dim page = CType(GetType(FrmRCU).GetProperty("_add485UpdateForm", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), Frm485Update)

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class FrmRCUTests
 
     ''' <summary>
@@ -21,10 +19,7 @@ Public Class FrmRCUTests
             Assert.Equal("C1P", form.CboProtocol.Text)
             Assert.Equal({"基础设置", "红外解码", "红外功能", "C43功能"}, pages())
 
-            Dim onClick As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic)
-            For i As Integer = 1 To 5
-                onClick.Invoke(form.LblLocalIp, {EventArgs.Empty})
-            Next
+            ClickOn(form.LblLocalIp, 5)
             Assert.Equal({"基础设置", "红外解码", "红外功能", "C43功能", "RF无线功能", "485升级"}, pages())
         Finally
             form.Close()

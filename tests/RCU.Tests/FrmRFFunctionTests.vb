@@ -207,10 +207,7 @@ Public Class FrmRFFunctionTests
 
         Public Sub New()
             ConnectUdp(Form, _unit)
-            Dim onClick As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic)
-            For i As Integer = 1 To 5
-                onClick.Invoke(Form.LblLocalIp, {EventArgs.Empty})
-            Next
+            ClickOn(Form.LblLocalIp, 5)
             Form.TabFunction.SelectedIndex = 4
             Page = CType(GetType(FrmRCU).GetProperty("_addRFWifiForm", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Form), FrmRFFunction)
             RCUModule._devList.Clear()
@@ -254,7 +251,7 @@ Public Class FrmRFFunctionTests
         ''' <summary>A click on a row of the device list, which opens that device's page.</summary>
         Public Sub Choose(row As Integer)
             Page.GrdRFcfg.Cell(row, 1).SetFocus()
-            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Page.GrdRFcfg, {EventArgs.Empty})
+            ClickOn(Page.GrdRFcfg)
             Application.DoEvents()
         End Sub
 

@@ -5,7 +5,7 @@ Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
-''' What the RCU tests share: waiting on the window, the RF packet a device sends, linking FrmRCU to
+''' What the RCU tests share: waiting on the window, a user's clicks, the RF packet a device sends, linking FrmRCU to
 ''' a loopback UDP peer that plays the unit, putting back the user's settings FrmRCU saves, and the
 ''' user at the modal dialogs.
 ''' </summary>
@@ -21,6 +21,13 @@ Friend Module RcuTestSupport
         Loop While Now < stopAt
         Return False
     End Function
+
+    ''' <summary>A user's clicks on a control that has no PerformClick (the labels that show the hidden pages, a grid).</summary>
+    Public Sub ClickOn(target As Control, Optional times As Integer = 1)
+        For i As Integer = 1 To times
+            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {EventArgs.Empty})
+        Next
+    End Sub
 
     ''' <summary>An RF device packet: 01, type, address, sum check, length, command, data.</summary>
     Public Function RfPacket(devType As Byte, devAddr As Byte, command As Byte, data As Byte()) As Byte()
