@@ -265,9 +265,10 @@ Partial Public Class FrmRCU
         My.Settings.CboSerialBaud = (CboSerialBaud.Text)
         My.Settings.CboSerialPort = (CboSerialPort.Text)
         My.Settings.CboProtocol = (CboProtocol.Text)
-        ' The RF page's curtain command and data, restored by its FrmRFWiFiFunction_Load at the next start.
+        ' The page's curtain command and data are kept here too: a page never shown gets no FormClosing.
         My.Settings.CurtainsCMD = _addRFWifiForm.TextBox1.Text
         My.Settings.CurtainsData = _addRFWifiForm.TxtCurtainData.Text
+        _addRFWifiForm.Close()
 
         ' If either list is Nothing, the previously stored JSON for both is kept.
         If Not IsNothing(DecodeDevBrand) AndAlso Not IsNothing(DecodeDevType) Then

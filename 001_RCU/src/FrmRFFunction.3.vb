@@ -886,6 +886,11 @@ Partial Public Class FrmRFFunction
     Private Sub BtnCurtainData_Click(sender As Object, e As EventArgs) Handles BtnCurtainData.Click
         SendToDevice(&HB, _DevAddress, CByte($"&H{TextBox1.Text}"), CType(FrmRCU.CuttingSendData(TxtCurtainData.Text), Byte()))
     End Sub
+    ''' <summary>关闭时保存窗帘命令和数据，下次由 FrmRFWiFiFunction_Load 恢复</summary>
+    Private Sub FrmRFFunction_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        My.Settings.CurtainsCMD = TextBox1.Text
+        My.Settings.CurtainsData = TxtCurtainData.Text
+    End Sub
 #End Region
 
 #Region "通讯测试"
