@@ -401,6 +401,7 @@ Public Class DbExecutor
         ' Needs an open connection; only the latest transaction is kept, so a second call replaces
         ' the stored reference.
         _transaction = _connection.BeginTransaction()
+        _command.Transaction = _transaction
         Return _transaction
     End Function
 
