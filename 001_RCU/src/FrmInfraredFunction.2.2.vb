@@ -115,9 +115,9 @@ Partial Public Class FrmInfraredFunction
                 conn.Close()
             End Using
         Catch ex As Exception
-            ' Failures are written to the console only, so the user sees no message when an upload
-            ' fails.
+            ' Failures are written to the console and shown to the user in a message.
             Console.WriteLine($"Error:{ex.Message}")
+            MsgBox($"录入失败: {ex.Message}")
         End Try
     End Sub
 
@@ -221,7 +221,7 @@ Partial Public Class FrmInfraredFunction
             If getDel Then
                 DelRecord(types, brand, model, version)
                 Console.WriteLine("删除完成")
-                GrdSqlData.Selection.DeleteByRow()
+                RefreshDataTable()
             Else
                 '密码错误
                 MsgBox("密码错误")
@@ -264,6 +264,7 @@ Partial Public Class FrmInfraredFunction
             End Using
         Catch ex As Exception
             Console.WriteLine($"Start Delete Record Error:{ex.Message}")
+            MsgBox($"删除失败: {ex.Message}")
         End Try
     End Sub
 
@@ -282,8 +283,8 @@ Partial Public Class FrmInfraredFunction
     Private Function DoenloadProtect() As Boolean
         ' Empty text or a single space counts as nothing selected.
         If CBoAirBrand.Text = "" Or CBoAirBrand.Text = " " Then Return False
-        If CBoAirType.Text = "" Or CBoAirBrand.Text = " " Then Return False
-        If CboVersion.Text = "" Or CBoAirBrand.Text = " " Then Return False
+        If CBoAirType.Text = "" Or CBoAirType.Text = " " Then Return False
+        If CboVersion.Text = "" Or CboVersion.Text = " " Then Return False
         Return True
     End Function
 
