@@ -215,7 +215,7 @@ Partial Public Class FrmInfraredFunction
 				Else
 					PrgAirBurn.Value = 0
 					AppendTipText("停止导出!" & vbCrLf, Color.Blue)
-					Exit For
+					Exit Sub
 				End If
 			Next
 		Else
@@ -374,7 +374,7 @@ Partial Public Class FrmInfraredFunction
 		End If
 
 		Dim minVer As Integer = -1
-		Integer.TryParse(Label6.Text, minVer)
+		If Not Integer.TryParse(Label6.Text, minVer) AndAlso Label6.Text.Trim <> "" Then minVer = -1
 		If (Fw_Ver = -1 OrElse minVer = -1) Then
 			MsgBox(String.Format("获取版本异常！！烧录停止！所需最低固件版本{0}，红外目前版本{1}", minVer, Fw_Ver))
 			Exit Sub
