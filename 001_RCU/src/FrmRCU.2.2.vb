@@ -265,7 +265,14 @@ Partial Public Class FrmRCU
             ' RdoPort_CheckedChanged reads it to tell whether UDP is active.
             _isReceiving = True
             _socket = New Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp)
-            _socket.Bind(ipEpLocal)
+            Try
+                _socket.Bind(ipEpLocal)
+            Catch ex As SocketException
+                _isReceiving = False
+                _socket.Close()
+                MsgBox($"本地端口绑定失败,原因:{ex.Message}")
+                Return
+            End Try
             _connectStatus = EnConnectStatus.Connect
             '设置接收数据线程
             _receiveThread = New Thread(AddressOf UdpRecviveData)
@@ -277,7 +284,10 @@ Partial Public Class FrmRCU
             '结束监听
             _isReceiving = False
             _connectStatus = EnConnectStatus.DisConnect
-            _socket.Shutdown(SocketShutdown.Both)
+            Try
+                _socket.Shutdown(SocketShutdown.Both)
+            Catch ex As SocketException
+            End Try
             _socket.Close()
             Timer1.Stop()
         End If
@@ -492,7 +502,7 @@ Partial Public Class FrmRCU
                 ReDim newData(_recvOffset - 1)
                 Call Array.Copy(_recvBuffer, 0, newData, 0, newData.Length)
                 Call ShowPortReceData(newData)
-                Call AnalyticalData(_recvBuffer)
+                Call AnalyticalData(newData)
             End If
         Catch ex As Exception
             AppendTipText($"串口接收数据失败,原因:{ex.Message}", Color.Red)
