@@ -676,6 +676,7 @@ Partial Public Class FrmRCU
         Select Case databuff(13)
             Case &H0
                 WirelessVoiceAirControl0x00(databuff)
+                Exit Sub
             Case &H21
                 text = "温度调高"
             Case &HF
