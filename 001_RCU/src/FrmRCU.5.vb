@@ -251,7 +251,10 @@ Partial Public Class FrmRCU
         ' The socket and the serial port are closed only when the status is Connect.
         If _connectStatus = EnConnectStatus.Connect Then
             _connectStatus = EnConnectStatus.DisConnect
-            _socket.Shutdown(System.Net.Sockets.SocketShutdown.Both)
+            Try
+                _socket.Shutdown(System.Net.Sockets.SocketShutdown.Both)
+            Catch ex As SocketException
+            End Try
             _socket.Close()
             SerialPort.Close()
         End If
@@ -413,6 +416,10 @@ Partial Public Class FrmRCU
         End If
         ' The target cell comes from the tag set by Grid1_Click, not from the active cell. The
         ' value in Grid2 column 9 is written there.
+        If String.IsNullOrEmpty(Grid2.Cell(1, 1).Tag) Then
+            MsgBox("保存失败！未选择修改数值")
+            Exit Sub
+        End If
         Dim point() As String = Grid2.Cell(1, 1).Tag.Split(New String() {","}, System.StringSplitOptions.RemoveEmptyEntries)
 
         Dim value As String = Grid1.Cell(CInt(point(0)), 0).Text
@@ -498,6 +505,7 @@ Partial Public Class FrmRCU
         TextBox2check = True
         ' Blank input is invalid even though the loop below finds no bad character.
         If String.IsNullOrEmpty(TextBox2.Text.Trim) Then TextBox2check = False
+        TextBox2.ForeColor = Color.Black
 
         For index As Integer = 0 To TextBox2.Text.Length - 1
 
@@ -510,7 +518,7 @@ Partial Public Class FrmRCU
                 Console.WriteLine($"【{c}】:{ ((c >= "0") And (c <= "9"))}")
                 Console.WriteLine($"【{c}】:{ ((c.ToUpper >= "A") And (c.ToUpper <= "F"))}")
                 Console.WriteLine($"【{c}】:{ c.Equals(" ")}")
-            Else
+            ElseIf TextBox2check Then
                 TextBox2.ForeColor = Color.Black
             End If
         Next
@@ -557,7 +565,7 @@ Partial Public Class FrmRCU
     Private Sub ToolStripButton1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButton1.Click
         Dim i As Integer = 1
 
-        If Not Integer.TryParse(C_Version.Text, i) Then
+        If Not Integer.TryParse(C_Version.Text, i) OrElse i < 1 OrElse i > 255 Then
             MsgBox("红外解码版本号输入错误")
             Exit Sub
         End If
@@ -580,8 +588,8 @@ Partial Public Class FrmRCU
             If tnOne.Text = "红外编码版本号" Then
 
                 ' Each value becomes two hex digits. For example brand 1, type 2 and version 10
-                ' give "01 02 0A". PadLeft only widens, so a value above 255 gives more than two
-                ' digits.
+                ' give "01 02 0A". The version is checked above to be 1 to 255; PadLeft only
+                ' widens, so a brand or type above 255 would still give more than two digits.
                 str = $"{Hex(DecodeDevBrand(C_DecodeDevBrand.Text)).PadLeft(2, "0")} {Hex(DecodeDevType(C_DecodeDevType.Text)).PadLeft(2, "0")} {Hex(i).PadLeft(2, "0")}"
                 If tnOne.Nodes.Count > 0 Then
                     tnOne.Nodes(0).Text = $"{C_DecodeDevBrand.Text}_{C_DecodeDevType.Text}_{i}"
@@ -608,7 +616,7 @@ Partial Public Class FrmRCU
             For Each item As System.Windows.Forms.TreeNode In tnOne.Nodes
                 temp = $"{item.Name.Trim}"
                 Dim cell As String() = temp.Split(" ")
-                If cell.Length > Grid1.Cols Then
+                If cell.Length >= Grid1.Cols Then
                     ' Column 0 holds the alias, so one extra column is needed. Columns only ever
                     ' grow here.
                     Grid1.Cols = cell.Length + 1
@@ -670,7 +678,7 @@ Partial Public Class FrmRCU
             ' stays empty for file rows.
             Dim cell As String() = lines(index).Split(New String() {","},
                 StringSplitOptions.RemoveEmptyEntries)
-            If cell.Length > Grid1.Cols Then
+            If cell.Length >= Grid1.Cols Then
                 Grid1.Cols = cell.Length + 1
             End If
             For j As Integer = 0 To cell.Length - 1
@@ -690,8 +698,8 @@ Partial Public Class FrmRCU
             .Cols = 10
 
             For I As Integer = 0 To 7
-                .Column(I).Width = 30
-                .Column(I).Alignment = FlexCell.AlignmentEnum.CenterCenter
+                .Column(I + 1).Width = 30
+                .Column(I + 1).Alignment = FlexCell.AlignmentEnum.CenterCenter
                 .Cell(0, I + 1).Text = $"B{7 - I}"
             Next
             .Column(9).Width = 30
@@ -715,9 +723,10 @@ Partial Public Class FrmRCU
         If str.Length < 2 Then
             str = str.PadLeft(2, "0")
         End If
-        ' Values longer than two characters are not decoded, so Grid2 keeps the bits and tag of
-        ' the previous cell.
-        If str.Length = 2 Then
+        ' Values that are not exactly two hex digits are not decoded, so Grid2 keeps the bits
+        ' and tag of the previous cell.
+        Dim parsed As Byte
+        If str.Length = 2 AndAlso Byte.TryParse(str, System.Globalization.NumberStyles.HexNumber, Nothing, parsed) Then
             Dim b As Byte = HexStrToByte(str)
 
             For i As Integer = 0 To 7
