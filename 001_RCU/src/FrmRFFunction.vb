@@ -212,6 +212,7 @@ Partial Public Class FrmRFFunction
                 ' updated.
                 For i = 1 To GrdRFcfg.Rows - 1
                     If GrdRFcfg.Cell(i, 2).Text = devType And GrdRFcfg.Cell(i, 3).Text = devAddr Then
+                        _devList(devName).DevControlCount += 1
                         GrdRFcfg.Cell(i, 5).Text = _devList(devName).DevControlCount.ToString
                         GrdRFcfg.Cell(i, 6).Text = _devList(devName).DevControlInfo
                         If GrdRFcfg.Cell(i, 2).Text = "无线温控" Then
@@ -230,7 +231,6 @@ Partial Public Class FrmRFFunction
                         End If
                         Exit Sub
                     End If
-                    _devList(devName).DevControlCount += 1
                 Next
             Catch ex As Exception
                 Console.WriteLine(String.Format("上报数据：{0}", ex.Message))
@@ -345,9 +345,8 @@ Partial Public Class FrmRFFunction
             sector(0) = &H0
         ElseIf CboInsertSet.Text = _rfInsertSector(1) Then
             sector(0) = &H1
-            ' There is no Hex() here, so the decimal digits are read as hex. For example, 10
-            ' becomes "&H10" = 16, and 100 or more overflows the Byte.
-            sector(1) = String.Format("&H{0}", NudRFSector.Value)
+            ' Hex() first converts the decimal value, so 10 becomes "&HA" and is stored as 10.
+            sector(1) = String.Format("&H{0}", Hex(NudRFSector.Value))
         End If
         Return sector
     End Function
