@@ -119,15 +119,15 @@ Public Class SqliteDataParam
             Case DataTypeEnum.Varchar, DataTypeEnum.Nchar, DataTypeEnum.Nvarchar
                 builder.Append(String.Format(" {0}({1}) ", DataType, DataTypeLength))
             Case DataTypeEnum.Int, DataTypeEnum.[Integer]
-                builder.Append(String.Format(" {0}", DataType))
+                builder.Append(String.Format(" {0}", IIf(IsAutoIncrement AndAlso IsPrimaryKey, "Integer", DataType)))
             Case Else
                 builder.Append(String.Format(" {0}", DataType))
         End Select
-        ' Added for any data type whenever IsAutoIncrement is set, before the null and key
-        ' clauses.
-        If IsAutoIncrement Then builder.Append(" AUTOINCREMENT")
         builder.Append(IIf(IsNull, " Default Null", " Not Null"))
         If IsPrimaryKey Then builder.Append(" PRIMARY KEY")
+        ' Added after PRIMARY KEY, only for an Int or Integer key column written as Integer,
+        ' when IsAutoIncrement is set.
+        If IsAutoIncrement AndAlso IsPrimaryKey AndAlso (DataType = DataTypeEnum.Int OrElse DataType = DataTypeEnum.[Integer]) Then builder.Append(" AUTOINCREMENT")
         Return builder.ToString()
     End Function
 
