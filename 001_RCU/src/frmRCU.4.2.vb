@@ -79,7 +79,7 @@ Partial Public Class FrmRCU
         Dim _serialPortDataArrayTX As Byte() = {1, 2, 3}
         ' Byte 1 of the command is the port number 1 to 3 and picks the log box and the TX label.
         Dim portIndex As Integer = data(1)
-        If (data(1) = _serialPortDataArrayTX(portIndex - 1) AndAlso data(1) <= 3) Then
+        If (data(1) >= 1 AndAlso data(1) <= 3 AndAlso data(1) = _serialPortDataArrayTX(portIndex - 1)) Then
             Dim str As String = BitConverter.ToString(data)
             Dim res As String = str.Replace("-", " ")
             Dim strTime As String = String.Format("{0}", Math.Round(_timeInterbval.TotalMilliseconds, 0))
@@ -283,18 +283,18 @@ Partial Public Class FrmRCU
         While (startOffset < recvLength)
             '数据头未齐，不做处理
             If startOffset + 8 > recvLength Then
-                ShowReceiveData(recvBuffer, recvBuffer.Length)
+                ShowReceiveData(recvBuffer, recvLength)
                 AppendTipText(String.Format("数据包长校验失败！{0}", vbCrLf), Color.Red)
                 Exit Sub
             End If
             If recvBuffer(startOffset) <> _fixedHead(0) OrElse recvBuffer(startOffset + 1) <> _fixedHead(1) Then
-                ShowReceiveData(recvBuffer, recvBuffer.Length)
+                ShowReceiveData(recvBuffer, recvLength)
                 AppendTipText(String.Format("非RCU主机发送的数据！{0}", vbCrLf), Color.Red)
                 Exit Sub
             End If
             '类型不满足，不做处理
             If recvBuffer(startOffset + 4) <> _fixeSystemId(0) OrElse recvBuffer(startOffset + 5) <> _fixeSystemId(1) OrElse recvBuffer(startOffset + 6) <> _fixeSystemId(2) OrElse recvBuffer(startOffset + 7) <> _fixeSystemId(3) Then
-                ShowReceiveData(recvBuffer, recvBuffer.Length)
+                ShowReceiveData(recvBuffer, recvLength)
                 AppendTipText(String.Format("数据校验失败！{0}", vbCrLf), Color.Red)
 
                 Exit Sub
@@ -304,7 +304,7 @@ Partial Public Class FrmRCU
             Dim dataPacketLength As Integer = recvBuffer(startOffset + 2) + recvBuffer(startOffset + 3) * 256
             '长度校验
             If dataPacketLength < 19 OrElse (startOffset + dataPacketLength) > recvLength Then
-                ShowReceiveData(recvBuffer, recvBuffer.Length)
+                ShowReceiveData(recvBuffer, recvLength)
                 AppendTipText(String.Format("数据包长校验失败！{0}", vbCrLf), Color.Red)
                 Exit Sub
             End If
@@ -564,7 +564,7 @@ Partial Public Class FrmRCU
                     AppendTipTextOne(strOutTime, Color.BlueViolet)
                     AppendTipTextOne("):", Color.Black)
                     AppendTipTextOne(strOutString + vbCrLf, Color.Blue)
-                    _countPort1RXData += strOutString.Length
+                    _countPort1RXData += databuff.Length - 19
                 Case 2
                     AppendTipText(_dataCmd71PassthroughCommand(1) + vbCrLf, Color.Green)
                     AppendTipTextTwo("UDP-RX:", Color.Red)
@@ -572,14 +572,14 @@ Partial Public Class FrmRCU
                     AppendTipTextTwo(strOutTime, Color.BlueViolet)
                     AppendTipTextTwo("):", Color.Black)
                     AppendTipTextTwo(strOutString + vbCrLf, Color.Blue)
-                    _countPort2RXData += strOutString.Length
+                    _countPort2RXData += databuff.Length - 19
                 Case 3
                     AppendTipTextThree("UDP-RX:", Color.Red)
                     AppendTipTextThree("(" + strOutDate + "-", Color.Black)
                     AppendTipTextThree(strOutTime, Color.BlueViolet)
                     AppendTipTextThree("):", Color.Black)
                     AppendTipTextThree(strOutString + vbCrLf, Color.Blue)
-                    _countPort3RXData += strOutString.Length
+                    _countPort3RXData += databuff.Length - 19
 
             End Select
 
@@ -604,9 +604,9 @@ Partial Public Class FrmRCU
         If databuff.Length <= 22 Then
             Return False
         End If
-        ' Or evaluates all three tests and any single match is enough. The length check above has
+        ' All three header bytes must match. The length check above has
         ' already made bytes 17 to 22 valid.
-        If (databuff(17) = &H55 Or databuff(18) = &H55 Or databuff(19) = &HEE) Then
+        If (databuff(17) = &H55 AndAlso databuff(18) = &H55 AndAlso databuff(19) = &HEE) Then
             ' Byte 22 selects the reply: 1 air conditioner, 2 TV, 163 (0xA3) search, 166 (0xA6)
             ' prepare, 167 (0xA7) burn.
             Select Case databuff(22)
