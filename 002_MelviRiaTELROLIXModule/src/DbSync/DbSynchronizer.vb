@@ -36,10 +36,12 @@ Namespace DbSync
             If Nothing Is localDb Then Exit Sub
 
             remoteDb.BeginTransaction()
+            localDb.BeginTransaction()
 
             UploadCacheData(remoteDb, localDb)
 
             remoteDb.CommitTransaction()
+            localDb.CommitTransaction()
 
             ApplicationLog.WriteLog(ApplicationLog.LogType.Trace, $"UploadCacheData Successded!")
             ApplicationLog.WriteLog(ApplicationLog.LogType.Trace, $"Begin Download Puclic SyncTable Successded!,publicDb：{publicDb}，TbName:{Manage.SyncListTable.TableName}")
@@ -179,7 +181,7 @@ Namespace DbSync
             syncTables = CompareVersionTable(remoteDb, localDb, dbName, tbName)
 
             If dbName = "telrolix_dtl" Then
-                syncTables.Add(New SyncTableScheme With {.TableName = "TBL_3_20_TestLog", .SyncType = "All", .RevisionID = "0", .IsExistsTable = False})
+                syncTables.Add(New SyncTableScheme With {.TableName = "TBL_3_20_TestLog", .SyncType = "All", .RevisionID = "0", .IsExistsTable = True})
             End If
 
             UpdateTables(remoteDb, localDb, dbName, syncTables)
@@ -256,6 +258,8 @@ Namespace DbSync
 
         Private Sub UpdateTables(remoteDb As DbExecutor, localDb As DbExecutor, dbName As String, tables As List(Of SyncTableScheme))
             For Each table As SyncTableScheme In tables
+                ' A table that fails is rolled back to its state before the drop; the others still sync.
+                localDb.ExecuteNonQuery("SAVEPOINT SyncTable")
                 Try
                     If String.Compare(table.SyncType, "all", True) = 0 Then
                         UpdateTableForAll(remoteDb, localDb, dbName, table)
@@ -266,9 +270,11 @@ Namespace DbSync
                         UpdateTableForAll(remoteDb, localDb, dbName, table)
                     End If
                     UpdateVersionTable(localDb, table)
-
+                    localDb.ExecuteNonQuery("RELEASE SAVEPOINT SyncTable")
                 Catch ex As Exception
                     ApplicationLog.WriteLog(ApplicationLog.LogType.Error, $"UpdateTables Error:{ex.Message}")
+                    localDb.ExecuteNonQuery("ROLLBACK TO SAVEPOINT SyncTable")
+                    localDb.ExecuteNonQuery("RELEASE SAVEPOINT SyncTable")
                 End Try
             Next
         End Sub
