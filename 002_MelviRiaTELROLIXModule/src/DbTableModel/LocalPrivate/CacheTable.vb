@@ -57,7 +57,8 @@ Public Class CacheTable
     End Sub
 
     Public Shared Sub SaveCommandToCacheTable(ByVal command As DbCommand, ByVal tbName As String, ByVal commandText As String)
-        CreateCacheTableWhenNotExists(command)
+        command.CommandText = CreateTableString().Replace(String.Format("`{0}`", TableName), String.Format("`{0}`", tbName))
+        command.ExecuteNonQuery()
         CacheTableInsertCommand(command, tbName, commandText)
     End Sub
 
