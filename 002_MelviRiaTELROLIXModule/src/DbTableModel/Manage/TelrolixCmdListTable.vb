@@ -79,6 +79,7 @@ Namespace DbTableModel.Manage
             sb.Append(String.Format("`{0}` varchar(254) NOT NULL,", ColNamesEnum.CmdType))
             sb.Append(String.Format("`{0}` varchar(254) NOT NULL,", ColNamesEnum.CmdName))
             sb.Append(String.Format("`{0}` varchar(254) DEFAULT NULL,", ColNamesEnum.CmdDesc))
+            sb.Append(String.Format("`{0}` int(11) NOT NULL DEFAULT 0,", ColNamesEnum.ParamCount))
             sb.Append(String.Format("`{0}` varchar(254) DEFAULT NULL,", ColNamesEnum.ParamDesc1))
             sb.Append(String.Format("`{0}` varchar(254) DEFAULT NULL,", ColNamesEnum.ParamType1))
             ' Bounds and values are stored as text, not numbers, so a reader that compares limits
