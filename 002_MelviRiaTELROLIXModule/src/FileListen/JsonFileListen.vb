@@ -189,7 +189,7 @@ Namespace FileListen
                 Return True
             End If
 
-            Using sr As StreamReader = New StreamReader(path)
+            Using sr As StreamReader = New StreamReader(New FileStream(path, FileMode.Open, FileAccess.ReadWrite, FileShare.Read))
                 While sr.Peek <> -1
                     Dim json As String = sr.ReadLine
                     If String.IsNullOrWhiteSpace(json) Then
@@ -265,12 +265,13 @@ Namespace FileListen
                     End Try
                 End While
 
+                ' Emptied through the reader's own handle before it closes, so no other writer
+                ' can append between the read loop and the truncation. Emptying the file marks
+                ' its lines as consumed, so the next call returns at the empty-file check. Lines
+                ' that failed above are not kept.
+                sr.BaseStream.SetLength(0)
                 sr.Close()
             End Using
-            ' Runs only after Using has closed the reader; writing while the StreamReader still
-            ' holds the file open fails. Emptying the file marks its lines as consumed, so the
-            ' next call returns at the empty-file check. Lines that failed above are not kept.
-            File.WriteAllText(path, String.Empty)
 
             Return True
         End Function
