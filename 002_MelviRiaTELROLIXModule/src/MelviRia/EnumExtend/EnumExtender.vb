@@ -6,6 +6,7 @@ Namespace Global.MelviRia.EnumExtend
 Public Class EnumExtender
     Public Shared Function GetEnumDescription(ByVal enumValue As [Enum]) As String
         Dim enumField As FieldInfo = enumValue.GetType().GetField(enumValue.ToString())
+        If enumField Is Nothing Then Return enumValue.ToString()
         Dim attributes As DescriptionAttribute() = DirectCast(enumField.GetCustomAttributes(GetType(DescriptionAttribute), False), DescriptionAttribute())
 
         If attributes.Length > 0 Then
