@@ -79,7 +79,7 @@ Public Class StringExpression
                 End While
 
                 ''将数字转换为doubler类型并且进入栈中
-                numberStack.Push([Double].Parse(num))
+                numberStack.Push([Double].Parse(num, System.Globalization.CultureInfo.InvariantCulture))
                 i += n - 1
             Else
                 ''这个是运算符号
@@ -132,7 +132,8 @@ Public Class StringExpression
         Dim num2 As Int32
         Dim priority As Int32
 
-        For Each tempChar As Char In str
+        For idx As Int32 = 0 To str.Length - 1
+            Dim tempChar As Char = str(idx)
             If tempChar >= "0"c AndAlso tempChar <= "9"c Then
                 If isConcatNumber Then
                     Dim num As Int32 = numberStack.Pop()
@@ -168,7 +169,7 @@ Public Class StringExpression
 
             End If
 
-            If tempChar = str(str.Length - 1) Then ''最后一位数据，但是最后一位是数字
+            If idx = str.Length - 1 Then ''最后一位数据，但是最后一位是数字
                 priority = GetCharacterPriority(tempChar)
 
                 While operatorStack.Count > 0 AndAlso GetCharacterPriority(operatorStack.Peek()) < 9 AndAlso priority <= GetCharacterPriority(operatorStack.Peek())
@@ -212,6 +213,8 @@ Public Class StringExpression
                                     Else
                                         value = 0
                                     End If
+                                Else
+                                    value = GetResult(CInt(num1), CInt(num2), c)
                                 End If
                             End If
                         End If
@@ -352,7 +355,7 @@ Public Class StringExpression
     Public Shared Function CheckExpressionString(ByVal str As String) As Boolean
         For i As Int32 = 0 To str.Length - 1
             If CheckCharValidity(str(i)) = -1 Then
-                Debug.Print($"CheckCharValidity Error:{str}", True)
+                Debug.Print("CheckCharValidity Error:{0}", str)
                 Return False
             End If
         Next
