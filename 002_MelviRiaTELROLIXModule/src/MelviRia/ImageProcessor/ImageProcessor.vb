@@ -48,7 +48,7 @@ Public Class ImageProcessor
             Return New Byte() {}
         End If
         img.Save(ms, ImageFormat.Jpeg)
-        Return ms.GetBuffer()
+        Return ms.ToArray()
     End Function
 
     ''' <summary>
@@ -81,7 +81,7 @@ Public Class ImageProcessor
 
         Using ms As New MemoryStream()
             img.Save(ms, ImageFormat.Jpeg)
-            Dim bytes As Byte() = ms.GetBuffer()
+            Dim bytes As Byte() = ms.ToArray()
             Return Convert.ToBase64String(bytes)
         End Using
     End Function
@@ -98,7 +98,7 @@ Public Class ImageProcessor
 
         Using ms As New MemoryStream()
             img.Save(ms, format)
-            Dim bytes As Byte() = ms.GetBuffer()
+            Dim bytes As Byte() = ms.ToArray()
             Return Convert.ToBase64String(bytes)
         End Using
     End Function
@@ -111,9 +111,7 @@ Public Class ImageProcessor
     Public Shared Function StringToImage(ByVal imgString As String) As Image
         If String.IsNullOrEmpty(imgString) Then Return Nothing
 
-        Using ms As New MemoryStream(Convert.FromBase64String(imgString))
-            Return Image.FromStream(ms, True)
-        End Using
+        Return Image.FromStream(New MemoryStream(Convert.FromBase64String(imgString)), True)
     End Function
 
     ''' <summary>
@@ -214,10 +212,11 @@ Public Class ImageProcessor
         Dim ptSrc As New Point(0, 0)
         Dim ptDst As New Point(0, 0)
         Dim captureSize As New Size(Screen.PrimaryScreen.Bounds.Width, Screen.PrimaryScreen.Bounds.Height)
-        Dim bmp As New Bitmap(captureSize.Width, captureSize.Height)
-        Using g As Graphics = Graphics.FromImage(bmp)
-            g.CopyFromScreen(ptSrc, ptDst, captureSize)
-            bmp.Save(path, ImageFormat.Jpeg)
+        Using bmp As New Bitmap(captureSize.Width, captureSize.Height)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.CopyFromScreen(ptSrc, ptDst, captureSize)
+                bmp.Save(path, ImageFormat.Jpeg)
+            End Using
         End Using
     End Sub
 End Class
