@@ -36,13 +36,14 @@ Public Class FrmProject
     End Sub
 
     Private Sub LoadProjectInitForm(project As ProjectInfo)
+        ' NudPrice.Value throws if Price is outside the control's Minimum to Maximum range. For
+        ' load and clone, that error is caught and shown; it is set first, so the form still
+        ' shows the previous project.
+        NudPrice.Value = project.Price
         TxtProjectName.Text = project.Name
         TxtDescription.Text = project.Description
         TxtRemark.Text = project.Remark
         PicProject.Image = project.PreviewImage
-        ' NudPrice.Value throws if Price is outside the control's Minimum to Maximum range. For
-        ' load and clone, that error is caught and shown.
-        NudPrice.Value = project.Price
 
         ' Save, release and the station grid stay disabled until a project is shown here, so those
         ' handlers can assume _userProject is set.
@@ -67,8 +68,9 @@ Public Class FrmProject
                 Exit Sub
             End If
             Try
-                _userProject = New ProjectInfo(_userInfo.UserId, dlgLoadProject.ProjectName, dlgLoadProject.LoadMode)
-                LoadProjectInitForm(_userProject)
+                Dim loadedProject As ProjectInfo = New ProjectInfo(_userInfo.UserId, dlgLoadProject.ProjectName, dlgLoadProject.LoadMode)
+                LoadProjectInitForm(loadedProject)
+                _userProject = loadedProject
             Catch ex As Exception
                 MsgBox($"Load Project Error:{ex.Message}")
             End Try
@@ -82,11 +84,12 @@ Public Class FrmProject
             End If
 
             Try
-                _userProject = New ProjectInfo(_userInfo.UserId, dlgLoadProject.ProjectName, dlgLoadProject.LoadMode)
-                LoadProjectInitForm(_userProject)
+                Dim clonedProject As ProjectInfo = New ProjectInfo(_userInfo.UserId, dlgLoadProject.ProjectName, dlgLoadProject.LoadMode)
+                LoadProjectInitForm(clonedProject)
                 ' Index is reset after the source project is loaded, so the clone does not carry
                 ' the source's Index.
-                _userProject.Index = -1
+                clonedProject.Index = -1
+                _userProject = clonedProject
             Catch ex As Exception
                 MsgBox($"Clone Project Error:{ex.Message}")
             End Try
@@ -240,9 +243,10 @@ Public Class FrmProject
         ' A station row with an empty name is dropped without asking. A named row needs
         ' confirmation and is also queued in DeleteStation, so the stored station is removed too,
         ' not just hidden from the list.
+        Dim delIndex As Integer = GrdStations.Selection.FirstRow - 1
         If GrdStations.Cell(GrdStations.Selection.FirstRow, 1).Text.Length = 0 Then
             GrdStations.Selection.DeleteByRow()
-            _userProject.Station.RemoveAt(GrdStations.Selection.FirstRow - 1)
+            _userProject.Station.RemoveAt(delIndex)
         Else
             Dim mbrResult As MsgBoxResult
             mbrResult = MsgBox("数据库会删除对应测试站，该操作不可逆，是否继续此操作？", MsgBoxStyle.OkCancel)
@@ -251,11 +255,11 @@ Public Class FrmProject
             End If
 
             GrdStations.Selection.DeleteByRow()
-            ' The grid row is deleted before the list is touched, so Selection.FirstRow is read
-            ' after the grid has changed. Any reordering here must keep the grid and the Station
+            ' The list index is read before the grid row is deleted, since Selection.FirstRow can
+            ' change afterwards. Any reordering here must keep the grid and the Station
             ' list pointing at the same station.
-            _userProject.DeleteStation.Add(_userProject.Station(GrdStations.Selection.FirstRow - 1)) '接下一条删除语句，RemoveAt后，Selection.FirstRow会发生改变
-            _userProject.Station.RemoveAt(GrdStations.Selection.FirstRow - 1)
+            _userProject.DeleteStation.Add(_userProject.Station(delIndex))
+            _userProject.Station.RemoveAt(delIndex)
         End If
     End Sub
 
