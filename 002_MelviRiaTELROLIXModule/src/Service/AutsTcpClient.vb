@@ -49,6 +49,7 @@ Public Class AutsTcpClient
     Public Function ReadJsonString(Optional timeout As Integer = 1000) As String
         Dim respBuilder As New System.Text.StringBuilder()
         Dim readTime = Now
+        Dim decoder = Text.Encoding.UTF8.GetDecoder()
 
         ' Polls without sleeping until CRLF arrives or timeout milliseconds pass. On timeout,
         ' whatever arrived is returned, possibly empty or partial.
@@ -56,8 +57,10 @@ Public Class AutsTcpClient
             If _tcpClient.Available > 0 Then
                 Dim recvLen = _tcpClient.Available
                 Dim bytes(recvLen - 1) As Byte
-                _tcpClient.GetStream().Read(bytes, 0, recvLen)
-                respBuilder.Append(Text.Encoding.UTF8.GetString(bytes))
+                Dim readLen = _tcpClient.GetStream().Read(bytes, 0, recvLen)
+                Dim chars(decoder.GetCharCount(bytes, 0, readLen) - 1) As Char
+                decoder.GetChars(bytes, 0, readLen, chars, 0)
+                respBuilder.Append(chars)
                 ' The whole accumulated text is checked, so a CRLF split across two reads still
                 ' ends the loop.
                 If respBuilder.ToString().EndsWith(vbCrLf) Then Exit Do
