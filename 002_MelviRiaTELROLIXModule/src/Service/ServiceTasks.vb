@@ -34,7 +34,7 @@ Public Class ServiceTasks
         If Not _tasks.ContainsKey(task.TaskName) Then Exit Sub
         ' Stops the task before dropping it, so its loop exits rather than running with nothing
         ' referring to it by name.
-        task.Stop()
+        _tasks(task.TaskName).Stop()
         _tasks.Remove(task.TaskName)
     End Sub
 
