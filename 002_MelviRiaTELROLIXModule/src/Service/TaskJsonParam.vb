@@ -53,23 +53,17 @@ Public Class TaskJsonParam
     <JsonIgnore>
     Public IsReply As Boolean = False
     <JsonIgnore>
-    Public Shared Property JsonFilter As Boolean
+    Public Shared Property JsonFilter As Boolean = True
     <JsonIgnore>
-    Public Shared Property JsonFormat As Formatting
+    Public Shared Property JsonFormat As Formatting = Formatting.None
 
     Public Sub New()
-        ' JsonFilter and JsonFormat are Shared. Every constructor, including the one used during
-        ' deserialization, resets them for all instances.
-        JsonFilter = True
-        JsonFormat = Formatting.None
         TasksName = New List(Of String)
         TasksInfo = New List(Of Dictionary(Of String, String))
     End Sub
 
     Public Sub New(reply As Boolean)
         IsReply = reply
-        JsonFilter = True
-        JsonFormat = Formatting.None
         TasksName = New List(Of String)
         TasksInfo = New List(Of Dictionary(Of String, String))
     End Sub
