@@ -27,6 +27,7 @@ Public Class DlgLoadStation
         ' UserInfo must be assigned before this call.
         _projectInfo = New Project.ProjectInfo(UserInfo.UserId, projectName, Project.ProjectInfo.InitializeModeEnum.LocalDatabaseLoad)
 
+        Me.ProcessStation = Nothing
         For Each item In _projectInfo.Station
 
             ' The first station with a matching name is taken.
@@ -140,7 +141,7 @@ Public Class DlgLoadStation
 
                     ' One line per station, in list order, so line numbers match combo indexes for
                     ' the highlighting.
-                    .AppendText(String.Format("{0}:{1}{2}", item.Name, item.Description, vbCrLf))
+                    .AppendText(String.Format("{0}:{1}{2}", item.Name, (item.Description & "").Replace(vbCrLf, " ").Replace(vbCr, " ").Replace(vbLf, " "), vbCrLf))
                 Next
 
                 .ResumeLayout(False)
@@ -169,9 +170,11 @@ Public Class DlgLoadStation
 
         '更新项目描述及项目图片
         RtxProjectDesc.Text = _projectInfo.Description
-        ' When the new project has no image, the previous project's image stays shown.
+        ' When the new project has no image, the preview is cleared.
         If _projectInfo.PreviewImage IsNot Nothing Then
             PicStationPreview.Image = _projectInfo.PreviewImage
+        Else
+            PicStationPreview.Image = Nothing
         End If
 
         UpdateProjectStation(_projectInfo.Station)
