@@ -50,6 +50,7 @@ Public Class FrmStationDesign
         TxtProjectName.Text = StationPacket.ParentProcessStation.ParentProject.Name
         TxtTestStation.Text = StationPacket.ParentProcessStation.Name
         TxtEditPwd.Text = StationPacket.PassWord
+        If StationPacket.StationVersion > NudStationVersion.Maximum Then NudStationVersion.Maximum = StationPacket.StationVersion
         NudStationVersion.Value = StationPacket.StationVersion
         PicStation.Image = StationPacket.StationImage
         RtxHistoryImprint.Text = StationPacket.PacketImprintsToString(StationPacket.HistoryImprints)
@@ -119,14 +120,16 @@ Public Class FrmStationDesign
     Private Sub AfterReleasePacketSuccess()
         RtxCurrentImprint.Text = StationPacket.CurrentImprint.ToString
         RtxHistoryImprint.Text = StationPacket.PacketImprintsToString(StationPacket.HistoryImprints)
-        ' The spinner keeps NumericUpDown's default 0 to 100 range, and setting a Value outside
-        ' that range throws.
+        ' The spinner starts with NumericUpDown's default 0 to 100 range, and setting a Value outside
+        ' that range throws, so the maximum is raised to fit the stored version.
+        If StationPacket.StationVersion > NudStationVersion.Maximum Then NudStationVersion.Maximum = StationPacket.StationVersion
         NudStationVersion.Value = StationPacket.StationVersion
         ShowFormTitle(StationPacket.Name)
     End Sub
     Private Sub AfterReleasePacketFail()
         RtxCurrentImprint.Text = StationPacket.CurrentImprint.ToString
         RtxHistoryImprint.Text = StationPacket.PacketImprintsToString(StationPacket.HistoryImprints)
+        If StationPacket.StationVersion > NudStationVersion.Maximum Then NudStationVersion.Maximum = StationPacket.StationVersion
         NudStationVersion.Value = StationPacket.StationVersion
         ShowFormTitle(StationPacket.Name)
     End Sub
