@@ -499,6 +499,10 @@ Public Class FrmStationPlan
         If Not rowInfo.CanChangeLever Then
             Exit Sub
         End If
+        ' A row above that cannot hold children, such as a Flow row, leaves it in place.
+        If Not rowInfo.ParentNode.RowNodes(index - 1).CanAddChildNode Then
+            Exit Sub
+        End If
 
         Dim movCommand = New RowNodeCommand2(rowInfo.ParentNode, rowInfo, RowNodeCommand2.ChangeType.MoveRight, 0)
         Manager.RunCommand(movCommand)

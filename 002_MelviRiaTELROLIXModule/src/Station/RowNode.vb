@@ -207,9 +207,11 @@ Namespace Station
             ' The first row has no earlier sibling to nest under.
             If RowIndex = 0 Then Return
             If Not CanChangeLever Then Return
-            If Not Remove() Then Return
-            ' The row is appended as the last child of the row just above it.
+            ' The row is appended as the last child of the row just above it; a row above that
+            ' cannot hold children, such as a Flow row, leaves it in place.
             Dim parent As RowNode = ParentNode.RowNodes(RowIndex - 1)
+            If Not parent.CanAddChildNode Then Return
+            If Not Remove() Then Return
             parent.RowNodes.Add(Me)
         End Sub
 
