@@ -114,11 +114,13 @@ Namespace Station
                     _owner.TreeNode.Nodes.Add(newBlock.TreeNode)
                 End If
             Catch ex As Exception
+                If _owner.Children.Count > 0 AndAlso _owner.Children(_owner.Children.Count - 1) Is value Then
+                    _owner.Children.RemoveAt(_owner.Children.Count - 1)
+                End If
                 Return -1
             End Try
-            ' Returns the new count, one more than the added item's RowIndex; the first add
-            ' returns 1.
-            Return _owner.Children.Count
+            ' Returns the added item's RowIndex; the first add returns 0.
+            Return _owner.Children.Count - 1
         End Function
 
         Public Function Contains(value As Object) As Boolean Implements IList.Contains
@@ -150,9 +152,11 @@ Namespace Station
                 Return _owner.Children(index)
             End Get
             Set(ByVal value As Object)
-                ' Only the Children entry is replaced; tree nodes, ParentNode and RowIndex are
-                ' left unchanged.
-                _owner.Children(index) = CType(value, RowNode)
+                ' The old entry and its tree node are removed, then the new block is inserted at
+                ' the same position in both lists.
+                Dim newBlock As RowNode = CType(value, RowNode)
+                RemoveAt(index)
+                Insert(index, newBlock)
             End Set
         End Property
 
@@ -164,7 +168,7 @@ Namespace Station
 
         Public ReadOnly Property SyncRoot As Object Implements ICollection.SyncRoot
             Get
-                Return False
+                Return _owner.Children
             End Get
         End Property
 
