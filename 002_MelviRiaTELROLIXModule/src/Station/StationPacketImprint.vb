@@ -15,7 +15,7 @@ Namespace Station
         ''' Gives one entry per LF-separated line; text that ends with LF gives a final empty entry.
         ''' </summary>
         Public Sub New(ByVal imprintString As String)
-            imprintString = imprintString.Replace(ControlChars.Cr, ControlChars.NullChar)
+            imprintString = imprintString.Replace(vbCr, String.Empty)
             Imprints = imprintString.Split(New String() {ControlChars.Lf}, System.StringSplitOptions.None).ToList
         End Sub
 
