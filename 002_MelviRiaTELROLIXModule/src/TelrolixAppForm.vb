@@ -157,7 +157,7 @@ Public Class TelrolixAppForm
     End Sub
 #Region "Test Result"
     Private Sub InitializeTestResult()
-        _testResult.UserID = Account.UserId
+        If Account IsNot Nothing Then _testResult.UserID = Account.UserId
         _testResult.ServiceID = _serviceIndex
         _testResult.AppName = _appName
     End Sub
