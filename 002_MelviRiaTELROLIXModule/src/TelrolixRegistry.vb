@@ -22,18 +22,21 @@ Public Class TelrolixRegistry
     ''' Checks only that the key exists, not that Path is set.
     ''' </summary>
     Public Shared Function RootDirExists() As Boolean
-        Dim autsKey As RegistryKey = Registry.LocalMachine.OpenSubKey(AutsRegistryRootPath)
-        Return Not autsKey Is Nothing
+        Using autsKey As RegistryKey = Registry.LocalMachine.OpenSubKey(AutsRegistryRootPath)
+            Return Not autsKey Is Nothing
+        End Using
     End Function
     Public Shared Property RootPath As String
         Get
             ' Every access reads the registry again; nothing is cached.
-            Return Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}").
-                GetValue("Path", "").ToString()
+            Using rootKey As RegistryKey = Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}")
+                Return rootKey.GetValue("Path", "").ToString()
+            End Using
         End Get
         Set(value As String)
-            Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}").SetValue("Path",
-                                                                      value, RegistryValueKind.String)
+            Using rootKey As RegistryKey = Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}")
+                rootKey.SetValue("Path", value, RegistryValueKind.String)
+            End Using
         End Set
     End Property
 
@@ -58,23 +61,27 @@ Public Class TelrolixRegistry
 #Region "Data Service"
     Public Shared Property DataServiceName As String
         Get
-            Return Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}").
-                GetValue("Name", "").ToString()
+            Using serviceKey As RegistryKey = Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}")
+                Return serviceKey.GetValue("Name", "").ToString()
+            End Using
         End Get
         Set(value As String)
-            Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}").SetValue("Name",
-                                                                      value, RegistryValueKind.String)
+            Using serviceKey As RegistryKey = Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}")
+                serviceKey.SetValue("Name", value, RegistryValueKind.String)
+            End Using
         End Set
     End Property
 
     Public Shared Property DataServiceVersion As String
         Get
-            Return Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}").
-                GetValue("Version", "").ToString()
+            Using serviceKey As RegistryKey = Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}")
+                Return serviceKey.GetValue("Version", "").ToString()
+            End Using
         End Get
         Set(value As String)
-            Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}").SetValue("Version",
-                                                                      value, RegistryValueKind.String)
+            Using serviceKey As RegistryKey = Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}")
+                serviceKey.SetValue("Version", value, RegistryValueKind.String)
+            End Using
         End Set
     End Property
     ''' <summary>
@@ -82,12 +89,14 @@ Public Class TelrolixRegistry
     ''' </summary>
     Public Shared Property DataServiceIndex As String
         Get
-            Return Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}").
-                GetValue("Index", "-1").ToString()
+            Using serviceKey As RegistryKey = Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}")
+                Return serviceKey.GetValue("Index", "-1").ToString()
+            End Using
         End Get
         Set(value As String)
-            Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}").SetValue("Index",
-                                                                      value, RegistryValueKind.String)
+            Using serviceKey As RegistryKey = Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}")
+                serviceKey.SetValue("Index", value, RegistryValueKind.String)
+            End Using
         End Set
     End Property
 
@@ -97,22 +106,26 @@ Public Class TelrolixRegistry
     ''' </summary>
     Public Shared Property DataServicePort As String
         Get
-            Return Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}").
-                GetValue("Port", "55533").ToString()
+            Using serviceKey As RegistryKey = Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}")
+                Return serviceKey.GetValue("Port", "55533").ToString()
+            End Using
         End Get
         Set(value As String)
-            Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}").SetValue("Port",
-                                                                      value, RegistryValueKind.String)
+            Using serviceKey As RegistryKey = Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}")
+                serviceKey.SetValue("Port", value, RegistryValueKind.String)
+            End Using
         End Set
     End Property
     Public Shared Property DataServiceAlias As String
         Get
-            Return Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}").
-                GetValue("Alias", "").ToString()
+            Using serviceKey As RegistryKey = Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}")
+                Return serviceKey.GetValue("Alias", "").ToString()
+            End Using
         End Get
         Set(value As String)
-            Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}").SetValue("Alias",
-                                                                      value, RegistryValueKind.String)
+            Using serviceKey As RegistryKey = Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_DataService}")
+                serviceKey.SetValue("Alias", value, RegistryValueKind.String)
+            End Using
         End Set
     End Property
 
@@ -138,23 +151,27 @@ Public Class TelrolixRegistry
 #Region "Update Service"
     Public Shared Property UpdateServiceName As String
         Get
-            Return Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_UpdateService}").
-                GetValue("Name", "").ToString()
+            Using serviceKey As RegistryKey = Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_UpdateService}")
+                Return serviceKey.GetValue("Name", "").ToString()
+            End Using
         End Get
         Set(value As String)
-            Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_UpdateService}").SetValue("Name",
-                                                                      value, RegistryValueKind.String)
+            Using serviceKey As RegistryKey = Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_UpdateService}")
+                serviceKey.SetValue("Name", value, RegistryValueKind.String)
+            End Using
         End Set
     End Property
 
     Public Shared Property UpdateServiceVersion As String
         Get
-            Return Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_UpdateService}").
-                GetValue("Version", "").ToString()
+            Using serviceKey As RegistryKey = Registry.LocalMachine.OpenSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_UpdateService}")
+                Return serviceKey.GetValue("Version", "").ToString()
+            End Using
         End Get
         Set(value As String)
-            Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_UpdateService}").SetValue("Version",
-                                                                      value, RegistryValueKind.String)
+            Using serviceKey As RegistryKey = Registry.LocalMachine.CreateSubKey($"{AutsRegistryRootPath}\{RegistryDirNameEnum.AUTS_UpdateService}")
+                serviceKey.SetValue("Version", value, RegistryValueKind.String)
+            End Using
         End Set
     End Property
 
