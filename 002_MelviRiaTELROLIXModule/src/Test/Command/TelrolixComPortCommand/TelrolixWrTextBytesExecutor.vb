@@ -117,6 +117,9 @@ Namespace Test.Command.TelrolixComPortCommand
             Dim SubExpression As String = ""
             For Index As Integer = 0 To expressionString.Length - 1
                 If expressionString.Chars(Index) = "B"c Then
+                    If Index + 1 >= expressionString.Length Then
+                        Return ""
+                    End If
                     Dim temp As Char = expressionString.Chars(Index + Count + 1)
                     Do While IsNumeric(temp)
                         Count = Count + 1
