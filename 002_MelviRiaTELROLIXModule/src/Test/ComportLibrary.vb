@@ -116,11 +116,14 @@ Public Class ComportLibrary
                 ' A line that fails to parse is logged and skipped, and the remaining lines are
                 ' still queued.
                 Try
-                    CacheData.Enqueue(TelrolixComportData.ConvertFromString(tR, ":"c))
-                    ' Caps the queue at 64 entries by dropping the oldest.
-                    If CacheData.Count > 64 Then
-                        CacheData.Dequeue()
-                    End If
+                    Dim parsed = TelrolixComportData.ConvertFromString(tR, ":"c)
+                    SyncLock CacheData
+                        CacheData.Enqueue(parsed)
+                        ' Caps the queue at 64 entries by dropping the oldest.
+                        If CacheData.Count > 64 Then
+                            CacheData.Dequeue()
+                        End If
+                    End SyncLock
                 Catch ex As Exception
                     Console.WriteLine(String.Format("ComportData ConvertString Error,String:{0} Error:{1}", tR, ex.Message))
                 End Try
