@@ -48,6 +48,10 @@ Public Class TelrolixInputBox
         AddHandler TelrolixKeyValueMonitor.TelrolixKeyDown, AddressOf TelrolixKeyDownCallback
     End Sub
 
+    Private Sub TelrolixInputBox_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler TelrolixKeyValueMonitor.TelrolixKeyDown, AddressOf TelrolixKeyDownCallback
+    End Sub
+
     Private Sub TelrolixInputBox_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Enter Then
             BtnOk.PerformClick()
