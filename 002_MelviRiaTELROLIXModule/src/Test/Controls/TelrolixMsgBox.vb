@@ -53,5 +53,9 @@ Public Class TelrolixMsgBox
         AddHandler TelrolixKeyValueMonitor.TelrolixKeyDown, AddressOf TelrolixKeyDownCallback
     End Sub
 
+    Private Sub TelrolixMsgBox_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler TelrolixKeyValueMonitor.TelrolixKeyDown, AddressOf TelrolixKeyDownCallback
+    End Sub
+
 End Class
 End Namespace
