@@ -74,6 +74,11 @@ Public Class FrmStationTest
 
     Private Sub FrmStationTest_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' 窗体关闭，清除测试资源 
+        If _testThread IsNot Nothing AndAlso _testThread.IsAlive Then
+            MsgBox("测试线程未完全退出，请稍等后重试！")
+            e.Cancel = True
+            Return
+        End If
         ExecuteFixedModule(StationPlan.FixedModuleEnum.Cleanup)
         RemoveHandler TelrolixKeyValueMonitor.TelrolixKeyDown, AddressOf TelrolixKeyDownCallback
     End Sub
