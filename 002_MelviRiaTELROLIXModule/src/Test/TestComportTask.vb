@@ -143,7 +143,10 @@ Public Class TestComportTask
 
                 Private Shared Sub TelrolixComportTask()
                     Static elapsed As TimeSpan
-                    DealPriorityData()
+                    ' The port's receive thread adds to the queue under the same lock.
+                    SyncLock Conn.CacheData
+                        DealPriorityData()
+                    End SyncLock
 
                     Select Case ComportTaskStatus
                         ' Idle priority: pending test command, key acknowledgement, changed test
@@ -168,7 +171,10 @@ Public Class TestComportTask
                                     End If
                                 End If
                             Else
-                                ' Any state other than Connected leads to a port search.
+                                ' Any state other than Connected fails a waiting test command and leads to a port search.
+                                If TestCommandStatusMonitor.TestCommandStatus = TestCommandStatusMonitor.TestCommandStatusEnum.WaitingToSend Then
+                                    TestCommandStatusMonitor.TestCommandStatus = TestCommandStatusMonitor.TestCommandStatusEnum.SendingFailure
+                                End If
                                 ComportTaskStatus = ComportStatusEnum.GetComport
                             End If
 
@@ -277,8 +283,8 @@ Public Class TestComportTask
                                     TestCommandStatusMonitor.TestCommandStatus = TestCommandStatusMonitor.TestCommandStatusEnum.ReceiveTimeout
                                 End If
 
-                                ' Counts unanswered messages in a row; a matching reply or a
-                                ' TEST_STATUS reply resets it. With the limit of 2, two timeouts
+                                ' Counts unanswered messages in a row; a matching reply, a TEST_STATUS
+                                ' or identity reply resets it. With the limit of 2, two timeouts
                                 ' in a row mark the port disconnected.
                                 ComportWriteFailCount += 1
 
@@ -294,7 +300,10 @@ Public Class TestComportTask
                             ' One message per tick. A message matching none of the branches is
                             ' discarded and the wait goes on.
                             If Conn.CacheData.Count > 0 Then
-                                Dim telrolixDs As TelrolixComportData = Conn.CacheData.Dequeue()
+                                Dim telrolixDs As TelrolixComportData
+                                SyncLock Conn.CacheData
+                                    telrolixDs = Conn.CacheData.Dequeue()
+                                End SyncLock
 
                                 If String.Compare(telrolixDs.Command, ExpectReplyTestCommand, True) = 0 Then
                                     TestCommandStatusMonitor.TestCommandStatus = TestCommandStatusMonitor.TestCommandStatusEnum.ReceiveCompleted
@@ -310,6 +319,7 @@ Public Class TestComportTask
                                     ' identity keeps waiting until the timeout counts as a
                                     ' failure.
                                     If String.Compare(telrolixDs.Params(0), "telrolix-hw03-rev10a", True) = 0 Then
+                                        ComportWriteFailCount = 0
                                         ComportTaskStatus = ComportStatusEnum.ComportConnected
                                     End If
                                 Else
