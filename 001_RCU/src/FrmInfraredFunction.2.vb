@@ -277,6 +277,8 @@ Partial Public Class FrmInfraredFunction
             If last Then
                 AppendTipText("导出电视包数据成功!" & vbCrLf, Color.Green)
                 SaveExportedDAT(exported)
+            ElseIf Not _isRead Then
+                Return
             Else
                 AppendTipText("导出电视包数据失败!" & vbCrLf, Color.Red)
             End If
@@ -409,8 +411,8 @@ Partial Public Class FrmInfraredFunction
             Return
         End If
         Dim FileFwMin As Integer = -1 '本地文件最小版本
-        ' If Label5 holds no number, TryParse leaves FileFwMin at 0, not -1.
-        Integer.TryParse(Label5.Text, FileFwMin)
+        ' An empty Label5 means no minimum (0); text that is not a number gives -1.
+        If Not Integer.TryParse(Label5.Text, FileFwMin) AndAlso Label5.Text.Trim <> "" Then FileFwMin = -1
         ' -1 in either version stops the burn before anything is sent.
         If Fw_Ver = -1 OrElse FileFwMin = -1 Then  '其中一个版本号获取失败
             MsgBox($"获取版本异常！！烧录停止！所需最低固件版本{FileFwMin}，红外目前版本{Fw_Ver}")
@@ -991,8 +993,7 @@ Partial Public Class FrmInfraredFunction
         Dim md5 As String = GetFileMd5(filePath)
         Dim remark As String = TboRemark.Text
         Dim fwVersion As String = TextBox4.Text
-        ' Database errors inside this block are only written to the console. No message box
-        ' reports them.
+        ' Database errors inside this block are written to the console and shown in a message box.
         Try
             Dim connStr As String = ConnSQLString()
             Using dbe = New DbExecutor(RemoteDbType, connStr)
@@ -1066,6 +1067,7 @@ Partial Public Class FrmInfraredFunction
             End Using
         Catch ex As Exception
             Console.WriteLine(String.Format("Error:{0}", ex.Message))
+            MsgBox($"录入失败: {ex.Message}")
         End Try
 
     End Sub

@@ -126,6 +126,7 @@ Partial Public Class FrmInfraredFunction
             End Using
         Catch ex As Exception
             Console.WriteLine($"Start Delete Record Error:{ex.Message}")
+            MsgBox($"删除失败: {ex.Message}")
         End Try
     End Sub
 
