@@ -243,7 +243,14 @@ Partial Public Class FrmRCU
             ' be torn down when switching to the serial panel.
             _isReceiving = True
             _socket = New Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp)
-            _socket.Bind(myIPEndPoint)
+            Try
+                _socket.Bind(myIPEndPoint)
+            Catch ex As SocketException
+                _isReceiving = False
+                _socket.Close()
+                MsgBox($"本地端口绑定失败,原因:{ex.Message}")
+                Exit Sub
+            End Try
 
             _connectStatus = EnConnectStatus.Connect
 
@@ -256,7 +263,10 @@ Partial Public Class FrmRCU
             ' The receive flag is cleared before the socket is shut down and closed.
             _isReceiving = False
             _connectStatus = EnConnectStatus.DisConnect
-            _socket.Shutdown(SocketShutdown.Both)
+            Try
+                _socket.Shutdown(SocketShutdown.Both)
+            Catch ex As SocketException
+            End Try
             _socket.Close()
             Timer1.Stop()
         End If

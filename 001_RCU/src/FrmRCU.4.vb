@@ -177,7 +177,7 @@ Partial Public Class FrmRCU
         ' counter.
         num = data(1)
 
-        If data(1) <> _PortNumer(num - 1) OrElse data(1) > 3 Then
+        If data(1) < 1 OrElse data(1) > 3 OrElse data(1) <> _PortNumer(num - 1) Then
         Else
 
 
@@ -814,9 +814,8 @@ Partial Public Class FrmRCU
                 AppendTipTextOne(totalMs, Color.BlueViolet)
                 AppendTipTextOne("):", Color.Black)
                 AppendTipTextOne(str + vbCrLf, Color.Blue)
-                ' The counters add the length of the hex text, three characters per byte, so 3
-                ' data bytes add 9.
-                _countPort1RXData += str.Length
+                ' Each data byte is three characters of the hex text, so the counters add the byte count.
+                _countPort1RXData += str.Length \ 3
 
             Case &H2
                 AppendTipText(_dataCmd71PassthroughCommand(1) & vbCrLf, Color.Green)
@@ -827,7 +826,7 @@ Partial Public Class FrmRCU
                 AppendTipTextTwo("):", Color.Black)
                 AppendTipTextTwo(str + vbCrLf, Color.Blue)
 
-                _countPort2RXData += str.Length
+                _countPort2RXData += str.Length \ 3
 
             Case &H3
 
@@ -838,7 +837,7 @@ Partial Public Class FrmRCU
                 AppendTipTextThree(str + vbCrLf, Color.Blue)
 
 
-                _countPort3RXData += str.Length
+                _countPort3RXData += str.Length \ 3
 
         End Select
     End Sub
