@@ -148,6 +148,8 @@ Namespace FlexCell
                 If value > 0 AndAlso dgv.ColumnCount = 0 Then Cols = 1
                 Quietly(Sub()
                             If value > dgv.RowCount Then dgv.Rows.Add(value - dgv.RowCount)
+                            ' Mono's grid fails to move a current cell off rows being removed.
+                            If dgv.RowCount > Math.Max(value, 0) Then dgv.CurrentCell = Nothing
                             While dgv.RowCount > Math.Max(value, 0)
                                 dgv.Rows.RemoveAt(dgv.RowCount - 1)
                             End While
