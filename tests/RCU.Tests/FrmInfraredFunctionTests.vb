@@ -41,6 +41,13 @@ Public Class FrmInfraredFunctionTests
             Assert.Equal(packet, frames.Skip(3).SelectMany(Function(f) f.Skip(4).Take(f.Length - 6)).ToArray())
             Assert.Equal(12, page.Fw_Ver)
             Assert.Contains("开始发送第3包数据", rig.Form.RtxRecord.Text)
+
+            ' A minimum version that is not a number stops the burn before the file goes out.
+            Dim sent As Integer = rig.Frames.Count
+            page.Label6.Text = "V1"
+            page.BtnAirBurn.PerformClick()
+            Assert.True(Pump(Function() user.Messages.Any(Function(m) m.StartsWith("获取版本异常"))), String.Join("|", user.Messages))
+            Assert.DoesNotContain(rig.Frames.Skip(sent), Function(f) f(5) = &HA6)
         End Using
     End Sub
 

@@ -77,6 +77,31 @@ Public Class FrmRCULinkTests
         End Using
     End Sub
 
+    ''' <summary>UDP: a local address this host lacks is refused with a message; a link closed, or a window closed, before any traffic lets the socket go.</summary>
+    <Fact>
+    Public Sub UdpLinkOpensAndClosesWithoutTraffic()
+        Using peer As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0)), kept As New SettingsKept(), user As New UserAtDialogs()
+            Dim form As New FrmRCU()
+            Try
+                ConnectUdp(form, peer)
+                Assert.False(form.NudLocalPort.Enabled)
+                form.BtnNetworkConnect.PerformClick()
+                Assert.True(form.NudLocalPort.Enabled)
+
+                form.CboLocalIp.Text = "192.0.2.1"
+                form.BtnNetworkConnect.PerformClick()
+                Assert.Contains(user.Messages, Function(m) m.StartsWith("本地端口绑定失败"))
+                Assert.True(form.NudLocalPort.Enabled)
+
+                form.CboLocalIp.Text = "127.0.0.1"
+                form.BtnNetworkConnect.PerformClick()
+                Assert.False(form.NudLocalPort.Enabled)
+            Finally
+                form.Close()
+            End Try
+        End Using
+    End Sub
+
     ''' <summary>
     ''' Serial: RF and RS-485 reports after a longer frame and after an infrared action, into the log
     ''' and the device list; an RF report with a wrong sum check is dropped.
@@ -145,6 +170,12 @@ Public Class FrmRCULinkTests
                     Assert.True(form.ParsSelectedUpgradeFile(file))
                     Assert.Equal(4, form.Grid1.Rows)
                     Assert.Equal("0B", form.Grid1.Cell(3, 3).Text)
+
+                    ' A line with as many values as the grid has columns widens the grid.
+                    Dim count As Integer = form.Grid1.Cols
+                    IO.File.WriteAllText(file, String.Join(",", Enumerable.Range(1, count).Select(Function(v) $"0x{v:X2}")) & vbCrLf)
+                    Assert.True(form.ParsSelectedUpgradeFile(file))
+                    Assert.Equal($"{count:X2}", form.Grid1.Cell(1, count).Text)
                 Finally
                     IO.File.Delete(file)
                 End Try
