@@ -47,5 +47,14 @@ Public Class CompareFunctionTests
         Assert.Equal(1000.0, StringExpression.GetExpressionResult("3*256+232"))
         Assert.Equal(9.0, StringExpression.GetExpressionResult("(1+2)*3"))
         Assert.Equal(-1.5, StringExpression.GetExpressionResult("-3/2"))
+        Assert.Equal(1000.0, StringExpression.GetExpressionResult("3<<8|232"))
+        ' A station whose culture writes decimals with a comma reads the expression's points alike.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Assert.Equal(1.5, StringExpression.GetExpressionResult("0.75*2"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 End Class

@@ -60,6 +60,32 @@ Public Class DataJobsTests
     End Sub
 
     <Fact>
+    Public Sub TheServersTestLogIsCopiedWholeOnEachSyncAndTheLocalOneKeptWhileTheServerLacksIt()
+        Const testLog As String = "TBL_3_20_TestLog"
+        Using local = _db.Local()
+            DbConnector.TelrolixCreateTestLogTableToLocal(local, testLog)
+            local.ExecuteNonQuery($"insert into `{testLog}` (`DUT_SN`) values ('local')")
+        End Using
+        SyncDatabase()
+        Assert.Equal(1L, LocalCount(testLog, "[DUT_SN] = 'local'"))
+
+        Using remote = _db.Remote()
+            remote.ExecuteNonQuery(DbTableModel.Customer.TestLogTable.CreateTableString(TelrolixDb.RemotePrivateDb, testLog))
+            remote.ExecuteNonQuery($"insert into `{TelrolixDb.RemotePrivateDb}`.`{testLog}` (`DUT_SN`) values ('remote')")
+        End Using
+        Try
+            SyncDatabase()
+            SyncDatabase()
+            Assert.Equal(1L, LocalCount(testLog, ""))
+            Assert.Equal(1L, LocalCount(testLog, "[DUT_SN] = 'remote'"))
+        Finally
+            Using remote = _db.Remote()
+                remote.ExecuteNonQuery($"drop table `{TelrolixDb.RemotePrivateDb}`.`{testLog}`")
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AppRegistrationHeartbeatAndLogAreKeptLocallyAndQueuedForTheServer()
         Dim appName = TestDb.Unique("App")
         AppRegister.CreateAppListTable()

@@ -104,6 +104,12 @@ Public Class StationPlanTests
 
         Click("TsBtnMoveUp")
         Assert.Equal(0, delay.RowIndex)
+        ' A Flow row holds no children: the row below it stays where it is.
+        SelectRow(powerOn)
+        Click("TsBtnMoveRight")
+        Assert.Same(main, powerOn.ParentNode)
+        Assert.Equal(0, delay.RowNodes.Count)
+        SelectRow(delay)
         Click("TsBtnMoveDown")
         Click("TsBtnMoveRight")
         Assert.Same(powerOn, delay.ParentNode)

@@ -120,6 +120,8 @@ Public Class StationTestTests
         Dim bytes = Run(FlowStep(port, "TELROLIX_WR_Text_Bytes", "01", "BYTES", "volt", "500", "B0*256+B1", "1000", "1000"))
         Assert.Equal("03 E8", bytes.RecordValue)
         Assert.True(bytes.ExecuteResult)
+        ' A final B with no byte number gives no value, so the step fails instead of throwing.
+        Assert.False(Run(FlowStep(port, "TELROLIX_WR_Text_Bytes", "01", "BYTES", "volt", "500", "B0*256+B", "1000", "1000")).ExecuteResult)
         ' A name the fixture never kept reads back as no value, and BYTES of it gets no reply at all.
         Assert.False(Run(FlowStep(port, "TELROLIX_WR_Text_Double", "01", "READ", "current", "500", "0", "1")).ExecuteResult)
         Dim missing = Run(FlowStep(port, "TELROLIX_WR_Text_Bytes", "01", "BYTES", "current", "300", "B0", "0", "1"))
