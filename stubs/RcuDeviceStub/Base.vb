@@ -3,7 +3,7 @@
 ''' <summary>
 ''' Host commands 01 (status of a port: heartbeat and Read), 02 (set a port's baud, timeout and mode:
 ''' Set and Monitoring) and 03 (pass data through a port: Send, and every page's device frames),
-''' answered with the host replies the program decodes (FrmRCU.4.vb DealDataForCmd70/71):
+''' answered with the host replies the program decodes (FrmRCU.UdpLinkAndFraming.vb DealDataForCmd70/71):
 ''' 70 = {70, id(6), kind, result} with kind 1 status (result = mode 1 normal, 2 pass-through,
 ''' 3 monitoring), 2 set (1 success, 2 failure), 3 pass-through (1 answered, 2 wrong, 3 timeout);
 ''' 71 = {71, id(6), port, 0, data}: what the device on that port sent.

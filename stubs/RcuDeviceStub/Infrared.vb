@@ -2,9 +2,9 @@
 
 ''' <summary>
 ''' Infrared frames: 55 55 EE, length (the bytes from it to the CRC, CRC included), 04, command,
-''' address, data, CRC16/MODBUS of the bytes from the length on (FrmInfraredFunction.2.vb
+''' address, data, CRC16/MODBUS of the bytes from the length on (FrmInfraredFunction.TvPageAndFileEntry.vb
 ''' FillInfraredPackage). The module answers with a frame of the same command and address, laid out
-''' as the program's decoders read it (FrmRCU.2.vb from the frame's start, FrmRCU.4/5.vb 17 bytes on
+''' as the program's decoders read it (FrmRCU.SetupAndSerialLink.vb from the frame's start, FrmRCU.UdpLinkAndFraming.vb and .LogAndDecodePage.vb 17 bytes on
 ''' in the host's 71 report): data byte 0 is at frame byte 7.
 ''' A3 search / firmware query (content 1 air, 2 TV, 0 firmware): content, the firmware version (3 bytes).
 ''' A6 download enquiry (kind 1 air, 2 TV, block count, length high, low): kind, status 0 ready, 2 refused.

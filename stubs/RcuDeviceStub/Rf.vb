@@ -2,7 +2,7 @@
 Imports System.Threading
 
 ''' <summary>
-''' RF packets (FrmRFFunction.2.vb FillRFGatewayDataPackage, decoded by FrmRCU.2.vb AnalyRFData):
+''' RF packets (FrmRFFunction.SetupAndPackets.vb FillRFGatewayDataPackage, decoded by FrmRCU.SetupAndSerialLink.vb AnalyRFData):
 ''' 485 address, device type, device address, sum check, data length, command, data. The sum check
 ''' is the low byte of the sum of all bytes, taken while the check byte is 0.
 ''' The gateway (type 0, address 0) answers with its command + 10: 03 read network → 13 (0, devices,

@@ -2,7 +2,7 @@
 
 ''' <summary>
 ''' Frames of the room's RS-485 devices that the program decodes from the serial line
-''' (FrmRCU.2.vb AnalyRS485Data, FrmRCU.3.vb AnalySerialPortUpgrade). Their layouts beyond the
+''' (FrmRCU.SetupAndSerialLink.vb AnalyRS485Data, FrmRCU.RFReportDecoding.vb AnalySerialPortUpgrade). Their layouts beyond the
 ''' bytes the decoders read are the stand-in's own choice:
 ''' RS-485 reply: 03, device address, 29, 00, 00, data length, command, data, sum check of all before;
 ''' upgrade reply: A5, command, frame length (low byte first), device address, 4 bytes 0, data,
