@@ -393,12 +393,12 @@ Public Class FrmStationPlan
         ' Parameter rows show the command's parameter tip only while a command name is set;
         ' otherwise the tip comes from the column name.
         If row >= 12 Then
-            Dim commadType As String = GrdRowNode.Cell(10, 2).Text
-            Dim commark As String = GrdRowNode.Cell(11, 2).Text
-            If String.IsNullOrEmpty(commark) Then
+            Dim commandType As String = GrdRowNode.Cell(10, 2).Text
+            Dim commandName As String = GrdRowNode.Cell(11, 2).Text
+            If String.IsNullOrEmpty(commandName) Then
                 UpdatePlanColNameTip(colName)
             Else
-                UpdateCommandTip(colName, commadType, commark, row - 12)
+                UpdateCommandTip(colName, commandType, commandName, row - 12)
             End If
         Else
             UpdatePlanColNameTip(colName)

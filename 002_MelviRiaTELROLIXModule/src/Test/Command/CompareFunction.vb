@@ -48,14 +48,14 @@ Public Class CompareFunction
     ''' on both.
     ''' </summary>
     Public Shared Function ParamStringListCompare(param As List(Of String), lowerLimit As String, upperLimit As String) As Boolean
-        Dim linterLimitArray As String() = lowerLimit.Split(":")
+        Dim lowerLimitArray As String() = lowerLimit.Split(":")
         Dim upperLimitArray As String() = upperLimit.Split(":")
 
         ' An empty list is checked as a single empty value against the first limits. It passes
         ' unless the lower limit is non-blank.
         If param.Count = 0 Then
 
-            If Not StringCompare("", linterLimitArray(0), upperLimitArray(0)) Then
+            If Not StringCompare("", lowerLimitArray(0), upperLimitArray(0)) Then
                 Return False
             End If
         End If
@@ -63,12 +63,12 @@ Public Class CompareFunction
         For i As Integer = 0 To param.Count - 1
 
 
-            Dim linterValue As String
+            Dim lowerValue As String
             Dim upperValue As String
-            If i >= linterLimitArray.Count Then
-                linterValue = String.Empty
+            If i >= lowerLimitArray.Count Then
+                lowerValue = String.Empty
             Else
-                linterValue = linterLimitArray(i)
+                lowerValue = lowerLimitArray(i)
             End If
 
             If i >= upperLimitArray.Count Then
@@ -77,7 +77,7 @@ Public Class CompareFunction
                 upperValue = upperLimitArray(i)
             End If
 
-            If Not StringCompare(param(i), linterValue, upperValue) Then
+            If Not StringCompare(param(i), lowerValue, upperValue) Then
                 Return False
             End If
         Next
@@ -129,13 +129,13 @@ Public Class CompareFunction
     End Function
 
     Public Shared Function ParamDoubleListCompare(param As List(Of String), lowerLimit As String, upperLimit As String) As Boolean
-        Dim linterLimitArray As String() = lowerLimit.Split(":")
+        Dim lowerLimitArray As String() = lowerLimit.Split(":")
         Dim upperLimitArray As String() = upperLimit.Split(":")
 
         ' DoubleCompare fails on "", so an empty parameter list always fails here.
         If param.Count = 0 Then
 
-            If Not DoubleCompare("", linterLimitArray(0), upperLimitArray(0)) Then
+            If Not DoubleCompare("", lowerLimitArray(0), upperLimitArray(0)) Then
                 Return False
             End If
         End If
@@ -143,12 +143,12 @@ Public Class CompareFunction
         For i As Integer = 0 To param.Count - 1
 
 
-            Dim linterValue As String
+            Dim lowerValue As String
             Dim upperValue As String
-            If i >= linterLimitArray.Count Then
-                linterValue = String.Empty
+            If i >= lowerLimitArray.Count Then
+                lowerValue = String.Empty
             Else
-                linterValue = linterLimitArray(i)
+                lowerValue = lowerLimitArray(i)
             End If
 
             If i >= upperLimitArray.Count Then
@@ -157,7 +157,7 @@ Public Class CompareFunction
                 upperValue = upperLimitArray(i)
             End If
 
-            If Not DoubleCompare(param(i), linterValue, upperValue) Then
+            If Not DoubleCompare(param(i), lowerValue, upperValue) Then
                 Return False
             End If
         Next
@@ -208,13 +208,13 @@ Public Class CompareFunction
     End Function
 
     Public Shared Function ParamIntegerListCompare(param As List(Of String), lowerLimit As String, upperLimit As String) As Boolean
-        Dim linterLimitArray As String() = lowerLimit.Split(":")
+        Dim lowerLimitArray As String() = lowerLimit.Split(":")
         Dim upperLimitArray As String() = upperLimit.Split(":")
 
         ' IntegerCompare fails on "", so an empty parameter list always fails here.
         If param.Count = 0 Then
 
-            If Not IntegerCompare("", linterLimitArray(0), upperLimitArray(0)) Then
+            If Not IntegerCompare("", lowerLimitArray(0), upperLimitArray(0)) Then
                 Return False
             End If
         End If
@@ -222,12 +222,12 @@ Public Class CompareFunction
         For i As Integer = 0 To param.Count - 1
 
 
-            Dim linterValue As String
+            Dim lowerValue As String
             Dim upperValue As String
-            If i >= linterLimitArray.Count Then
-                linterValue = String.Empty
+            If i >= lowerLimitArray.Count Then
+                lowerValue = String.Empty
             Else
-                linterValue = linterLimitArray(i)
+                lowerValue = lowerLimitArray(i)
             End If
 
             If i >= upperLimitArray.Count Then
@@ -236,7 +236,7 @@ Public Class CompareFunction
                 upperValue = upperLimitArray(i)
             End If
 
-            If Not IntegerCompare(param(i), linterValue, upperValue) Then
+            If Not IntegerCompare(param(i), lowerValue, upperValue) Then
                 Return False
             End If
         Next
