@@ -27,5 +27,5 @@ Partial Public Class FrmInfraredFunction
     ''' stays 0.
     ''' </summary>
     Private ReadOnly _relayTimeout As Int32
-    Public cntinde As Integer
+    Public BrandLabelClickCount As Integer
 End Class

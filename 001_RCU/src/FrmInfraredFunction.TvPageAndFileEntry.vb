@@ -855,10 +855,10 @@ Partial Public Class FrmInfraredFunction
     ''' 数据入库页在载入时隐藏：连续点击"电视品牌"标签五次后显示，其间的点击把它隐藏（与 FrmRCU 的本地IP标签相同）
     ''' </summary>
     Private Sub Label89_Click(sender As Object, e As EventArgs) Handles Label89.Click
-        cntinde += 1
-        If cntinde = 5 Then
+        BrandLabelClickCount += 1
+        If BrandLabelClickCount = 5 Then
             TabPage2.Parent = TabControl3
-            cntinde = 0
+            BrandLabelClickCount = 0
         Else
             TabPage2.Parent = Nothing
         End If

@@ -215,12 +215,12 @@ Partial Public Class FrmRCU
 
     Public Sub SendData(ByVal dataBuff As Byte())
         '检测网络是否异常 赋值发送标志位
-        _isSendByUdp = CheckNetWorkDisConnect()
+        _isSendByUdp = IsNetworkConnected()
         '区分udp串口发送 
         SendDataMode(dataBuff)
     End Sub
 
-    Private Function CheckNetWorkDisConnect() As Boolean
+    Private Function IsNetworkConnected() As Boolean
         '网络异常
         If _connectStatus = EnConnectStatus.DisConnect Then Return False
         Return True
@@ -243,7 +243,7 @@ Partial Public Class FrmRCU
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        cntit = 0
+        _localIpClickCount = 0
         Timer1.Stop()
         ' This is set before the socket closes, so the Append*Text methods stop touching controls
         ' that are being disposed.
@@ -298,17 +298,17 @@ Partial Public Class FrmRCU
 
 
     Private Sub LblLocalIp_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LblLocalIp.Click
-        ' The click that finds cntit at 5 attaches both tabs. cntit then ends at 1, so the fifth
+        ' The click that finds _localIpClickCount at 5 attaches both tabs. _localIpClickCount then ends at 1, so the fifth
         ' click after that shows them again. Any click in between detaches them.
-        If (cntit = 5) Then
+        If (_localIpClickCount = 5) Then
             tpfrm3.Parent = TabFunction
             tpfrm4.Parent = TabFunction
-            cntit = 0
+            _localIpClickCount = 0
         Else
             tpfrm3.Parent = Nothing
             tpfrm4.Parent = Nothing
         End If
-        cntit = cntit + 1
+        _localIpClickCount = _localIpClickCount + 1
     End Sub
 
     ''' <summary>
@@ -424,9 +424,9 @@ Partial Public Class FrmRCU
 
         Dim value As String = Grid1.Cell(CInt(point(0)), 0).Text
         Grid1.Cell(CInt(point(0)), CInt(point(1))).Text = Grid2.Cell(1, 9).Text
-        Dim sss As String = String.Empty
+        Dim commandText As String = String.Empty
         For i As Integer = 1 To Grid1.Cols - 1
-            sss = sss + Grid1.Cell(CInt(point(0)), i).Text.Trim + " "
+            commandText = commandText + Grid1.Cell(CInt(point(0)), i).Text.Trim + " "
         Next
 
         ' Every command node in every device type whose alias matches column 0 gets the rebuilt
@@ -435,7 +435,7 @@ Partial Public Class FrmRCU
 
             For Each item As System.Windows.Forms.TreeNode In tnOne.Nodes
                 If item.Text = value Then
-                    item.Name = sss.Trim
+                    item.Name = commandText.Trim
                 End If
             Next
         Next

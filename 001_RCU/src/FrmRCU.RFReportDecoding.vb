@@ -256,19 +256,19 @@ Partial Public Class FrmRCU
     ''' &gt;&gt; n) And 3.
     ''' </summary>
     Private Function KeyText(dataBuff() As Byte) As String
-        Dim key3Byte As Byte = dataBuff(8)
-        Dim key6Byte As Byte = dataBuff(9)
-        Dim key8Byte As Byte = dataBuff(10)
-        Dim key1 As Byte = key3Byte And &H3
-        Dim key2 As Byte = key3Byte >> 2 And &H3
-        Dim key3 As Byte = key3Byte >> 4 And &H3
-        Dim key4 As Byte = key3Byte >> 6 And &H3
-        Dim key5 As Byte = key6Byte And &H3
-        Dim key6 As Byte = key6Byte >> 2 And &H3
-        Dim key7 As Byte = key6Byte >> 4 And &H3
-        Dim key8 As Byte = key6Byte >> 6 And &H3
-        Dim key9 As Byte = key8Byte And &H3
-        Dim key10 As Byte = key8Byte >> 2 And &H3
+        Dim keys1To4Byte As Byte = dataBuff(8)
+        Dim keys5To8Byte As Byte = dataBuff(9)
+        Dim keys9To10Byte As Byte = dataBuff(10)
+        Dim key1 As Byte = keys1To4Byte And &H3
+        Dim key2 As Byte = keys1To4Byte >> 2 And &H3
+        Dim key3 As Byte = keys1To4Byte >> 4 And &H3
+        Dim key4 As Byte = keys1To4Byte >> 6 And &H3
+        Dim key5 As Byte = keys5To8Byte And &H3
+        Dim key6 As Byte = keys5To8Byte >> 2 And &H3
+        Dim key7 As Byte = keys5To8Byte >> 4 And &H3
+        Dim key8 As Byte = keys5To8Byte >> 6 And &H3
+        Dim key9 As Byte = keys9To10Byte And &H3
+        Dim key10 As Byte = keys9To10Byte >> 2 And &H3
 
         Dim keyInfo As String = String.Empty
 

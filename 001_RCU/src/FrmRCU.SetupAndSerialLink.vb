@@ -506,7 +506,7 @@ Partial Public Class FrmRCU
     Dim _isShowLog As Boolean = True
     Dim _isShowTip As Boolean = True
     Dim _isClosing As Boolean = False
-    Dim cntit As Integer = 0
+    Dim _localIpClickCount As Integer = 0
     Dim _isInfraredDecodeEnabled As Boolean = True
     Dim cIndex As Integer = 0
 

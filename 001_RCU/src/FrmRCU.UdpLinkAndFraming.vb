@@ -126,9 +126,9 @@ Partial Public Class FrmRCU
         ' Calls from other threads are marshalled to the UI thread, and Invoke blocks the caller
         ' until the control has been updated.
         If c.InvokeRequired Then
-            Dim weee As Deleg_OutputLogsToTheControl
-            weee = New Deleg_OutputLogsToTheControl(AddressOf OutputLogsToTheControl)
-            c.Invoke(weee, New Object() {c, config, Controltype})
+            Dim invoker As Deleg_OutputLogsToTheControl
+            invoker = New Deleg_OutputLogsToTheControl(AddressOf OutputLogsToTheControl)
+            c.Invoke(invoker, New Object() {c, config, Controltype})
         Else
             ' Type 1 appends a timestamped line to a RichTextBox in the given colour and font. Any
             ' other value replaces the control's text.

@@ -547,10 +547,10 @@ Partial Public Class FrmRFFunction
 
     End Sub
     Private Function GetLightValue()
-        Dim d111 As Byte = &H1                  ' 1亮0不变
-        Dim d000 As Byte = &H0                  ' 不变
+        Dim bitOn As Byte = &H1                  ' 1亮0不变
+        Dim bitOff As Byte = &H0                  ' 不变
         Dim state1 As Byte = &H24
-        Dim state2 As Byte = BitSign(d111, d000, d000, d000, d000, d000, d000, d000)
+        Dim state2 As Byte = BitSign(bitOn, bitOff, bitOff, bitOff, bitOff, bitOff, bitOff, bitOff)
         ' The transition time comes from NumericUpDown1 and is sent as the same number. A value
         ' above 255 throws OverflowException.
         Dim state3 As Byte = CByte($"&H{Hex(NumericUpDown1.Value)}")
