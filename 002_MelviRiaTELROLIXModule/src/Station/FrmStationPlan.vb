@@ -277,7 +277,7 @@ Public Class FrmStationPlan
         If _cellChanged = GridCellChangedEnum.RowNodeInfo Then
             ' Only column 2, the value column, is editable data. The grid row number is passed as
             ' the field index of the RowNode.
-            If e.Col = 2 Then
+            If e.Col = RowNodeGrid.ColNameEnum.ColValue Then
                 Dim command = New RowNodeCommand(SelectRowNode, e.Row, GrdRowNode.Cell(e.Row, e.Col).Text)
                 Manager.RunCommand(command)
             End If
@@ -298,17 +298,17 @@ Public Class FrmStationPlan
             For Each tempParam As CommandParam In command.Params
                 SelectRowNode.Parameters.Add(tempParam.Clone)
             Next
-            GrdRowNode.Rows = 12 + command.Params.Count
+            GrdRowNode.Rows = RowNodeGrid.RowNameEnum.Parameters + command.Params.Count
             For i As Integer = 0 To command.Params.Count - 1
-                Dim rowIndex As Integer = 12 + i
-                GrdRowNode.Cell(rowIndex, 1).Text = command.Params(i).Desc
-                GrdRowNode.Cell(rowIndex, 2).Text = command.Params(i).Value
+                Dim rowIndex As Integer = RowNodeGrid.RowNameEnum.Parameters + i
+                GrdRowNode.Cell(rowIndex, RowNodeGrid.ColNameEnum.ColName).Text = command.Params(i).Desc
+                GrdRowNode.Cell(rowIndex, RowNodeGrid.ColNameEnum.ColValue).Text = command.Params(i).Value
             Next
         Else
             ' With no command found, a single placeholder parameter row is left at row 12.
-            GrdRowNode.Rows = 13
-            GrdRowNode.Cell(12, 1).Text = RowNodeGrid.RowNameEnum.Parameters.ToString()
-            GrdRowNode.Cell(12, 2).Text = ""
+            GrdRowNode.Rows = RowNodeGrid.RowNameEnum.Max
+            GrdRowNode.Cell(RowNodeGrid.RowNameEnum.Parameters, RowNodeGrid.ColNameEnum.ColName).Text = RowNodeGrid.RowNameEnum.Parameters.ToString()
+            GrdRowNode.Cell(RowNodeGrid.RowNameEnum.Parameters, RowNodeGrid.ColNameEnum.ColValue).Text = ""
         End If
     End Sub
 
@@ -321,20 +321,20 @@ Public Class FrmStationPlan
         ' The row comes from the last ComboDropDown event. Row 10 is the command type, row 11 the
         ' command name and row 1 the row type.
         Select Case _grdSingleRowDropRow
-            Case 10
-                Dim commandType As String = GrdRowNode.Cell(10, 2).Text
+            Case RowNodeGrid.RowNameEnum.CommandType
+                Dim commandType As String = GrdRowNode.Cell(RowNodeGrid.RowNameEnum.CommandType, RowNodeGrid.ColNameEnum.ColValue).Text
                 If String.Compare(SelectRowNode.CommandType, commandType) <> 0 Then
                     ' A new command type clears the command name, and the parameters are reset
                     ' with an empty name.
-                    GrdRowNode.Cell(11, 2).Text = ""
+                    GrdRowNode.Cell(RowNodeGrid.RowNameEnum.Command, RowNodeGrid.ColNameEnum.ColValue).Text = ""
                     GrdSingleRowInfoCommandChanged(commandType, "")
                 End If
-            Case 11
-                Dim commandName As String = GrdRowNode.Cell(11, 2).Text
+            Case RowNodeGrid.RowNameEnum.Command
+                Dim commandName As String = GrdRowNode.Cell(RowNodeGrid.RowNameEnum.Command, RowNodeGrid.ColNameEnum.ColValue).Text
                 If String.Compare(SelectRowNode.Command, commandName) <> 0 Then
                     GrdSingleRowInfoCommandChanged(SelectRowNode.CommandType, commandName)
                 End If
-            Case 1
+            Case RowNodeGrid.RowNameEnum.RowType
                 Exit Sub
         End Select
     End Sub
@@ -343,15 +343,15 @@ Public Class FrmStationPlan
         _grdSingleRowDropRow = e.Row
         _grdSingleRowDropCol = e.Col
         Select Case e.Row
-            Case 10
+            Case RowNodeGrid.RowNameEnum.CommandType
                 ' ComboBox(0) is shared by all combo rows, so it is refilled for each row before
                 ' the list drops down.
                 GrdRowNode.ComboBox(0).Items.Clear()
                 GrdRowNode.ComboBox(0).Items.AddRange(Me.StationPlanCommand.GetCommandTypes())
-            Case 11
+            Case RowNodeGrid.RowNameEnum.Command
                 GrdRowNode.ComboBox(0).Items.Clear()
                 GrdRowNode.ComboBox(0).Items.AddRange(Me.StationPlanCommand.GetCommandNames(SelectRowNode.CommandType))
-            Case 1
+            Case RowNodeGrid.RowNameEnum.RowType
                 GrdRowNode.ComboBox(0).Items.Clear()
                 GrdRowNode.ComboBox(0).Items.Add(RowNode.RowTypeEnum.Control)
                 GrdRowNode.ComboBox(0).Items.Add(RowNode.RowTypeEnum.Flow)
@@ -389,16 +389,16 @@ Public Class FrmStationPlan
     End Sub
 
     Private Sub UpdateSingleRowTip(ByVal row As Integer)
-        Dim colName As String = GrdRowNode.Cell(row, 1).Text
+        Dim colName As String = GrdRowNode.Cell(row, RowNodeGrid.ColNameEnum.ColName).Text
         ' Parameter rows show the command's parameter tip only while a command name is set;
         ' otherwise the tip comes from the column name.
-        If row >= 12 Then
-            Dim commandType As String = GrdRowNode.Cell(10, 2).Text
-            Dim commandName As String = GrdRowNode.Cell(11, 2).Text
+        If row >= RowNodeGrid.RowNameEnum.Parameters Then
+            Dim commandType As String = GrdRowNode.Cell(RowNodeGrid.RowNameEnum.CommandType, RowNodeGrid.ColNameEnum.ColValue).Text
+            Dim commandName As String = GrdRowNode.Cell(RowNodeGrid.RowNameEnum.Command, RowNodeGrid.ColNameEnum.ColValue).Text
             If String.IsNullOrEmpty(commandName) Then
                 UpdatePlanColNameTip(colName)
             Else
-                UpdateCommandTip(colName, commandType, commandName, row - 12)
+                UpdateCommandTip(colName, commandType, commandName, row - RowNodeGrid.RowNameEnum.Parameters)
             End If
         Else
             UpdatePlanColNameTip(colName)
@@ -414,9 +414,9 @@ Public Class FrmStationPlan
         ' The grid may have fewer rows since the last selection, for example after a command
         ' change cuts it to 13 rows, so the old row is reset only if it still exists.
         If _lastSingleRowSelRow < GrdRowNode.Rows Then
-            GrdRowNode.Cell(_lastSingleRowSelRow, 1).FontBold = False
+            GrdRowNode.Cell(_lastSingleRowSelRow, RowNodeGrid.ColNameEnum.ColName).FontBold = False
         End If
-        GrdRowNode.Cell(row, 1).FontBold = True
+        GrdRowNode.Cell(row, RowNodeGrid.ColNameEnum.ColName).FontBold = True
         UpdateSingleRowTip(row)
         _lastSingleRowSelRow = row
     End Sub

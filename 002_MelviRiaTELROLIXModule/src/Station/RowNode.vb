@@ -606,20 +606,20 @@ Namespace Station
             ' Parameters(0) and row 14 is Parameters(2). A row past the last parameter, or below
             ' 1, gives "".
             Select Case row
-                Case 1 : info = RowType.ToString
-                Case 2 : info = Label
-                Case 3 : info = Description
-                Case 4 : info = Action.ToString
-                Case 5 : info = RecordName
-                Case 6 : info = Retry.ToString
-                Case 7 : info = RetryInterval.ToString
-                Case 8 : info = ErrorCode
-                Case 9 : info = ErrorMessage
-                Case 10 : info = CommandType
-                Case 11 : info = Command
-                Case Is >= 12
-                    If row - 12 > Parameters.Count - 1 Then Return ""
-                    info = Parameters(row - 12).Value
+                Case RowNodeGrid.RowNameEnum.RowType : info = RowType.ToString
+                Case RowNodeGrid.RowNameEnum.Label : info = Label
+                Case RowNodeGrid.RowNameEnum.Description : info = Description
+                Case RowNodeGrid.RowNameEnum.Action : info = Action.ToString
+                Case RowNodeGrid.RowNameEnum.RecordName : info = RecordName
+                Case RowNodeGrid.RowNameEnum.Retry : info = Retry.ToString
+                Case RowNodeGrid.RowNameEnum.RetryInterval : info = RetryInterval.ToString
+                Case RowNodeGrid.RowNameEnum.ErrorCode : info = ErrorCode
+                Case RowNodeGrid.RowNameEnum.ErrorMessage : info = ErrorMessage
+                Case RowNodeGrid.RowNameEnum.CommandType : info = CommandType
+                Case RowNodeGrid.RowNameEnum.Command : info = Command
+                Case Is >= RowNodeGrid.RowNameEnum.Parameters
+                    If row - RowNodeGrid.RowNameEnum.Parameters > Parameters.Count - 1 Then Return ""
+                    info = Parameters(row - RowNodeGrid.RowNameEnum.Parameters).Value
                 Case Else
                     info = ""
                     Console.WriteLine($"GetRowInfoFromRow Unknown Row:{row}")
@@ -631,22 +631,22 @@ Namespace Station
             Select Case row
                 ' Changing the type here also resets the permission flags through the RowType
                 ' setter.
-                Case 1 : RowType = CType([Enum].Parse(GetType(RowTypeEnum), value), RowTypeEnum)
-                Case 2 : Me.Label = value
-                Case 3 : Me.Description = value
-                Case 4 : Me.Action = value
-                Case 5 : Me.RecordName = value
-                Case 6 : Me.Retry = value
-                Case 7 : Me.RetryInterval = value
-                Case 8 : Me.ErrorCode = value
-                Case 9 : Me.ErrorMessage = value
-                Case 10 : Me.CommandType = value
-                Case 11 : Me.Command = value
-                Case Is >= 12
+                Case RowNodeGrid.RowNameEnum.RowType : RowType = CType([Enum].Parse(GetType(RowTypeEnum), value), RowTypeEnum)
+                Case RowNodeGrid.RowNameEnum.Label : Me.Label = value
+                Case RowNodeGrid.RowNameEnum.Description : Me.Description = value
+                Case RowNodeGrid.RowNameEnum.Action : Me.Action = value
+                Case RowNodeGrid.RowNameEnum.RecordName : Me.RecordName = value
+                Case RowNodeGrid.RowNameEnum.Retry : Me.Retry = value
+                Case RowNodeGrid.RowNameEnum.RetryInterval : Me.RetryInterval = value
+                Case RowNodeGrid.RowNameEnum.ErrorCode : Me.ErrorCode = value
+                Case RowNodeGrid.RowNameEnum.ErrorMessage : Me.ErrorMessage = value
+                Case RowNodeGrid.RowNameEnum.CommandType : Me.CommandType = value
+                Case RowNodeGrid.RowNameEnum.Command : Me.Command = value
+                Case Is >= RowNodeGrid.RowNameEnum.Parameters
                     ' An out-of-range parameter row returns before UpdateTreeNode, so the tree
                     ' entry is not refreshed.
-                    If row - 12 > Parameters.Count - 1 Then Return
-                    Parameters(row - 12).Value = value
+                    If row - RowNodeGrid.RowNameEnum.Parameters > Parameters.Count - 1 Then Return
+                    Parameters(row - RowNodeGrid.RowNameEnum.Parameters).Value = value
                 Case Else
                     Console.WriteLine($"UpdateRowInfoFromRow Unknown Row:{row}")
             End Select

@@ -256,15 +256,15 @@ Namespace Station
                 If rowNodeInfo.Parameters.Count > 0 Then
                     ' Parameters start at row 12, the Parameters row, with one row each, so 3
                     ' parameters give 15 rows. The name cell shows each parameter's Desc.
-                    .Rows = 12 + rowNodeInfo.Parameters.Count
+                    .Rows = RowNodeGrid.RowNameEnum.Parameters + rowNodeInfo.Parameters.Count
                     For rowp As Integer = 0 To rowNodeInfo.Parameters.Count - 1
-                        .Cell(12 + rowp, RowNodeGrid.ColNameEnum.ColName).Text = rowNodeInfo.Parameters(rowp).Desc
-                        .Cell(12 + rowp, col).Text = rowNodeInfo.Parameters(rowp).Value
+                        .Cell(RowNodeGrid.RowNameEnum.Parameters + rowp, RowNodeGrid.ColNameEnum.ColName).Text = rowNodeInfo.Parameters(rowp).Desc
+                        .Cell(RowNodeGrid.RowNameEnum.Parameters + rowp, col).Text = rowNodeInfo.Parameters(rowp).Value
                     Next
                 Else
                     ' Restores the Parameters caption, because a previous node's parameter Desc
                     ' may still be in that cell.
-                    .Rows = 13
+                    .Rows = RowNodeGrid.RowNameEnum.Max
                     .Cell(RowNodeGrid.RowNameEnum.Parameters, RowNodeGrid.ColNameEnum.ColName).Text = RowNodeGrid.RowNameEnum.Parameters.ToString
                     .Cell(RowNodeGrid.RowNameEnum.Parameters, col).Text = ""
                 End If
