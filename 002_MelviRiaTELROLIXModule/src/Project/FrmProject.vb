@@ -102,8 +102,8 @@ Public Class FrmProject
         End If
 
         For i As Integer = 1 To GrdStations.Rows - 1
-            If String.IsNullOrEmpty(GrdStations.Cell(i, 1).Text) Then
-                GrdStations.Cell(i, 1).SetFocus()
+            If String.IsNullOrEmpty(GrdStations.Cell(i, ProjectStationGrid.ColNameEnum.Name).Text) Then
+                GrdStations.Cell(i, ProjectStationGrid.ColNameEnum.Name).SetFocus()
                 ' The first empty station name gets focus. The exception is caught by the save or
                 ' release handler and shown to the user.
                 Throw New Exception("项目站名不能为空，如若未使用，请右键删除该站！")
@@ -150,40 +150,40 @@ Public Class FrmProject
 
                 ' Grid columns: 1 name, 2 type, 3 preview image, 4 description, 5 DevType, 6
                 ' DevApp, 7 packet file name.
-                Dim flxName As String = GrdStations.Cell(i, 1).Text
+                Dim flxName As String = GrdStations.Cell(i, ProjectStationGrid.ColNameEnum.Name).Text
                 If String.Compare(.Name, flxName) <> 0 Then
                     .Name = flxName
                     .InfoChanged = True
                 End If
 
-                Dim flxText As String = GrdStations.Cell(i, 4).Text
-                If String.Compare(.Description, flxText) <> 0 Then
-                    .Description = flxText
+                Dim flxDescription As String = GrdStations.Cell(i, ProjectStationGrid.ColNameEnum.Description).Text
+                If String.Compare(.Description, flxDescription) <> 0 Then
+                    .Description = flxDescription
                     .InfoChanged = True
                 End If
 
                 ' Column 2 must hold a StationTypeEnum member name. Any other text makes
                 ' Enum.Parse throw, and the save or release handler reports it.
                 Dim flxType As ProcessStation.StationTypeEnum = [Enum].Parse(GetType(ProcessStation.StationTypeEnum),
-                                                                 GrdStations.Cell(i, 2).Text)
+                                                                 GrdStations.Cell(i, ProjectStationGrid.ColNameEnum.Type).Text)
                 If Not .StationType = flxType Then
                     .StationType = flxType
                     .InfoChanged = True
                 End If
 
-                Dim flxDevType As String = GrdStations.Cell(i, 5).Text
+                Dim flxDevType As String = GrdStations.Cell(i, ProjectStationGrid.ColNameEnum.DevType).Text
                 If String.Compare(.DevType, flxDevType) <> 0 Then
                     .DevType = flxDevType
                     .InfoChanged = True
                 End If
 
-                Dim flxDevApp As String = GrdStations.Cell(i, 6).Text
+                Dim flxDevApp As String = GrdStations.Cell(i, ProjectStationGrid.ColNameEnum.DevApp).Text
                 If String.Compare(.DevApp, flxDevApp) <> 0 Then
                     .DevApp = flxDevApp
                     .InfoChanged = True
                 End If
 
-                Dim flxFileName As String = GrdStations.Cell(i, 7).Text
+                Dim flxFileName As String = GrdStations.Cell(i, ProjectStationGrid.ColNameEnum.PacketName).Text
                 If String.Compare(.Packet.FileName, flxFileName) <> 0 Then
                     .Packet.FileName = flxFileName
                     .InfoChanged = True
@@ -226,7 +226,7 @@ Public Class FrmProject
 
     Private Sub GrdStations_ButtonClick(sender As Object, e As FlexCell.Grid.ButtonClickEventArgs) Handles GrdStations.ButtonClick
         Select Case e.Col
-            Case 7
+            Case ProjectStationGrid.ColNameEnum.PacketName
         End Select
     End Sub
 
@@ -244,7 +244,7 @@ Public Class FrmProject
         ' confirmation and is also queued in DeleteStation, so the stored station is removed too,
         ' not just hidden from the list.
         Dim delIndex As Integer = GrdStations.Selection.FirstRow - 1
-        If GrdStations.Cell(GrdStations.Selection.FirstRow, 1).Text.Length = 0 Then
+        If GrdStations.Cell(GrdStations.Selection.FirstRow, ProjectStationGrid.ColNameEnum.Name).Text.Length = 0 Then
             GrdStations.Selection.DeleteByRow()
             _userProject.Station.RemoveAt(delIndex)
         Else
@@ -362,14 +362,14 @@ Public Class FrmProject
                 ' A cell with no image gets a new key equal to the current image count, for
                 ' example "2" when two images exist. An existing key is reused after its old image
                 ' is removed, because Add would otherwise clash with it.
-                If String.IsNullOrEmpty(GrdStations.Cell(fRow, 3).ImageKey) Then
+                If String.IsNullOrEmpty(GrdStations.Cell(fRow, ProjectStationGrid.ColNameEnum.Preview).ImageKey) Then
                     imgKey = GrdStations.Images.Count().ToString()
                 Else
-                    imgKey = GrdStations.Cell(fRow, 3).ImageKey
+                    imgKey = GrdStations.Cell(fRow, ProjectStationGrid.ColNameEnum.Preview).ImageKey
                     GrdStations.Images.Remove(imgKey)
                 End If
                 GrdStations.Images.Add(_userProject.Station(fRow - 1).PreViewImage, imgKey)
-                GrdStations.Cell(fRow, 3).SetImage(imgKey)
+                GrdStations.Cell(fRow, ProjectStationGrid.ColNameEnum.Preview).SetImage(imgKey)
             End With
         End Using
     End Sub
