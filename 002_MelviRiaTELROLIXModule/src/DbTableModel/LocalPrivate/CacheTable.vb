@@ -19,8 +19,8 @@ Public Class CacheTable
     End Enum
 
     ''' <summary>
-    ''' SQL uses these strings, not the ColNamesEnum names. Index 1 is "Operator" while the enum
-    ''' says User, so columns are looked up by index.
+    ''' SQL uses these strings, not the ColNamesEnum names, which index them. Index 1 is "Operator"
+    ''' while the enum says User.
     ''' </summary>
     Public Shared ReadOnly TableColNames() As String = {"Sn", "Operator", "DateTime", "SqlCmd", "IsUpload", "ErrorCode", "ErrorMessage", "Remark"}
     ''' <summary>
@@ -37,14 +37,14 @@ Public Class CacheTable
         Dim str As New StringBuilder
         str.Append(String.Format("Create Table If Not Exists `{0}`", TableName))
         str.Append(" (")
-        str.Append(String.Format("`{0}` INTEGER PRIMARY KEY AUTOINCREMENT NOT NULL ,", TableColNames(0)))
-        str.Append(String.Format("`{0}` DateTime NOT NULL ,", TableColNames(2)))
-        str.Append(String.Format("`{0}` integer,", TableColNames(1)))
-        str.Append(String.Format("`{0}` text NOT NULL ,", TableColNames(3)))
-        str.Append(String.Format("`{0}` bit NOT NULL ,", TableColNames(4)))
-        str.Append(String.Format("`{0}` varchar(64) ,", TableColNames(5)))
-        str.Append(String.Format("`{0}` varchar(255) ,", TableColNames(6)))
-        str.Append(String.Format("`{0}` varchar(255)", TableColNames(7)))
+        str.Append(String.Format("`{0}` INTEGER PRIMARY KEY AUTOINCREMENT NOT NULL ,", TableColNames(ColNamesEnum.Sn)))
+        str.Append(String.Format("`{0}` DateTime NOT NULL ,", TableColNames(ColNamesEnum.DateTime)))
+        str.Append(String.Format("`{0}` integer,", TableColNames(ColNamesEnum.User)))
+        str.Append(String.Format("`{0}` text NOT NULL ,", TableColNames(ColNamesEnum.SqlCmd)))
+        str.Append(String.Format("`{0}` bit NOT NULL ,", TableColNames(ColNamesEnum.IsUpload)))
+        str.Append(String.Format("`{0}` varchar(64) ,", TableColNames(ColNamesEnum.ErrorCode)))
+        str.Append(String.Format("`{0}` varchar(255) ,", TableColNames(ColNamesEnum.ErrorMessage)))
+        str.Append(String.Format("`{0}` varchar(255)", TableColNames(ColNamesEnum.Remark)))
         str.Append(" );")
         Return str.ToString
     End Function
@@ -73,9 +73,9 @@ Public Class CacheTable
     ''' </summary>
     Private Shared Sub CacheTableInsertCommand(ByVal command As DbCommand, ByVal tbName As String, ByVal commandText As String)
         Dim colNames As New StringBuilder
-        colNames.Append(String.Format("{0},", TableColNames(2)))
-        colNames.Append(String.Format("{0},", TableColNames(3)))
-        colNames.Append(String.Format("{0}", TableColNames(4)))
+        colNames.Append(String.Format("{0},", TableColNames(ColNamesEnum.DateTime)))
+        colNames.Append(String.Format("{0},", TableColNames(ColNamesEnum.SqlCmd)))
+        colNames.Append(String.Format("{0}", TableColNames(ColNamesEnum.IsUpload)))
 
         Dim dataValues As New StringBuilder
         ' Local time, formatted to whole seconds.
