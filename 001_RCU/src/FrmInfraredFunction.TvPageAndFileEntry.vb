@@ -308,7 +308,7 @@ Partial Public Class FrmInfraredFunction
         ' &H2 searches, &H0 queries the version.
         Dim keyPress As Byte = &H2
         Dim address As Byte = CByte(String.Format("&H{0}", Hex(NudTVAddress.Value)))
-        Dim sendByte() As Byte = FillInfraredSearchPacket(keyPress, CByte(address))
+        Dim sendByte() As Byte = FillInfraredSearchPacket(keyPress, address)
         _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
         _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
         sendByte = FillPacket(sendByte)
@@ -325,7 +325,7 @@ Partial Public Class FrmInfraredFunction
         _InfraredReceProcessing = True
         Dim keyPress As Byte = &H0
         Dim address As Byte = CByte(String.Format("&H{0}", Hex(NudTVAddress.Value)))
-        Dim sendByte() As Byte = FillInfraredSearchPacket(keyPress, CByte(address))
+        Dim sendByte() As Byte = FillInfraredSearchPacket(keyPress, address)
         _port485 = CByte(String.Format("&H{0}", Hex(FrmRCU.NudSerialAppPort.Value)))
         _timeouts = CByte(String.Format("&H{0}", Hex(FrmRCU.NudTimeOut3.Value)))
         sendByte = FillPacket(sendByte)

@@ -60,9 +60,7 @@ Partial Public Class FrmRCU
     ''' with ToString, so both give the same key.
     ''' </summary>
     Private Function DealDevAddr(data As Byte) As String
-        Dim devAddr As String
-        devAddr = $"{data}"
-        Return devAddr
+        Return $"{data}"
     End Function
 
     ''' <summary>

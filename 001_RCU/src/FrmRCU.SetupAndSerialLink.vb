@@ -803,8 +803,7 @@ Partial Public Class FrmRCU
     Private Function AnalyRFDataPacket(ByVal databuff() As Byte) As Byte() '解包RF数据
         ' ToArray returns a new array, so callers can change the packet (as AnalyRFData does with
         ' byte 3) without touching databuff.
-        Dim packet As Byte() = databuff.ToArray
-        Return packet
+        Return databuff.ToArray
     End Function
 
     Private Sub AnalyRFData(ByVal databuff() As Byte) '分析RF数据

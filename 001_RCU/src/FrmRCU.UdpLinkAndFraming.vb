@@ -587,7 +587,7 @@ Partial Public Class FrmRCU
         crc16count = crc16count And &HFFFF
         ' Converting to UInt16 makes GetBytes return exactly two bytes, low byte first on
         ' little-endian Windows.
-        bcrc16 = BitConverter.GetBytes(UInt16.Parse(crc16count.ToString()))
+        bcrc16 = BitConverter.GetBytes(CUShort(crc16count))
 
 
         Return bcrc16

@@ -195,7 +195,7 @@ Namespace Project
                     Case "Type"
                         ' Accepts the enum name as written by ToString on save, or its number. Any
                         ' other text throws ArgumentException.
-                        processStation.StationType = CType(CInt([Enum].Parse(GetType(ProcessStation.StationTypeEnum), nodeElement.InnerText)), ProcessStation.StationTypeEnum)
+                        processStation.StationType = CType([Enum].Parse(GetType(ProcessStation.StationTypeEnum), nodeElement.InnerText), ProcessStation.StationTypeEnum)
                     Case "PreviewImage"
                         processStation.PreViewImage = ImageProcessor.ImageProcessor.CompressImageWithSize(ImageProcessor.ImageProcessor.StringToImage(nodeElement.InnerText), 400, 400)
                     Case "DevType"
@@ -228,7 +228,7 @@ Namespace Project
                     .ArtworkOrder = CInt(rowData(DbTableModel.Customer.StationListTable.ColNamesEnum.ArtworkOrder.ToString))
                     ' StationType is stored as the enum name text, matching what
                     ' InsertRowStationTable writes.
-                    .StationType = CType(CInt([Enum].Parse(GetType(ProcessStation.StationTypeEnum), CStr(rowData(DbTableModel.Customer.StationListTable.ColNamesEnum.StationType.ToString)))), ProcessStation.StationTypeEnum)
+                    .StationType = CType([Enum].Parse(GetType(ProcessStation.StationTypeEnum), CStr(rowData(DbTableModel.Customer.StationListTable.ColNamesEnum.StationType.ToString))), ProcessStation.StationTypeEnum)
                     .Name = rowData(DbTableModel.Customer.StationListTable.ColNamesEnum.StationName.ToString).ToString
                     .Description = rowData(DbTableModel.Customer.StationListTable.ColNamesEnum.StationDesc.ToString).ToString
                     .Packet.FileName = rowData(DbTableModel.Customer.StationListTable.ColNamesEnum.PacketName.ToString).ToString
@@ -667,8 +667,7 @@ Namespace Project
             '--ConditionStr
             Dim condition As String = $"`{DbTableModel.Customer.ProjectTable.ColNamesEnum.ProjectName}` = '{EscapeSqlText(projectName)}'"
             'SearchOne
-            Dim firstRowFirstColumnResult As Integer = CInt(db.ExecuteScalar(db.CmdHelper.DbSearch(dbName, targetCol, tableName, condition)))
-            Return firstRowFirstColumnResult
+            Return CInt(db.ExecuteScalar(db.CmdHelper.DbSearch(dbName, targetCol, tableName, condition)))
         End Function
 
         Private Sub UploadProjectTable(db As DbExecutor, dbName As String, project As ProjectInfo)
@@ -805,8 +804,7 @@ Namespace Project
             '--ConditionStr
             Dim condition As String = $"`{DbTableModel.Customer.StationListTable.ColNamesEnum.ProjectID}` = {processStation.ParentProject.Index} And `{DbTableModel.Customer.StationListTable.ColNamesEnum.StationName}` = '{EscapeSqlText(processStation.Name)}'"
             'SearchOne
-            Dim firstRowFirstColumnResult As Integer = CInt(db.ExecuteScalar(db.CmdHelper.DbSearch(dbName, targetCol, tableName, condition)))
-            Return firstRowFirstColumnResult
+            Return CInt(db.ExecuteScalar(db.CmdHelper.DbSearch(dbName, targetCol, tableName, condition)))
         End Function
 
         Private Sub UploadStationTable(db As DbExecutor, dbName As String, processStation As ProcessStation)

@@ -107,8 +107,7 @@ Public Class ServiceTasks
     Public Function GetServiceVersion() As String
         ' Application.ProductVersion comes from Windows Forms and reports the running executable's
         ' product version.
-        Dim verStr = Application.ProductVersion
-        Return verStr
+        Return Application.ProductVersion
     End Function
 End Class
 End Namespace

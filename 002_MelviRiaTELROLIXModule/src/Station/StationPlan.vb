@@ -61,19 +61,18 @@ Namespace Station
         End Sub
 
         Public Function CreateFixedRowNode(text As String, desc As String) As RowNode
-            Dim rowNodeFixedModuleChild As New RowNode(RowNode.RowTypeEnum.FixedModule, text, desc)
-            Return rowNodeFixedModuleChild
+            Return New RowNode(RowNode.RowTypeEnum.FixedModule, text, desc)
         End Function
 
         Public Sub CreateNewStationPlan()
             RowNodes.Clear()
             ' This call order, not the FixedModuleEnum order, sets the tree order and RowIndex
             ' 0–4: Setup, Main, Pass, Fail, Cleanup.
-            RowNodes.Add(CreateFixedRowNode(String.Format("{0}", FixedModuleEnum.Setup), "加载流程时运行"))
-            RowNodes.Add(CreateFixedRowNode(String.Format("{0}", FixedModuleEnum.Main), "执行测试时运行"))
-            RowNodes.Add(CreateFixedRowNode(String.Format("{0}", FixedModuleEnum.Pass), "测试通过时运行"))
-            RowNodes.Add(CreateFixedRowNode(String.Format("{0}", FixedModuleEnum.Fail), "测试失败时运行"))
-            RowNodes.Add(CreateFixedRowNode(String.Format("{0}", FixedModuleEnum.Cleanup), "卸载流程时运行"))
+            RowNodes.Add(CreateFixedRowNode(FixedModuleEnum.Setup.ToString, "加载流程时运行"))
+            RowNodes.Add(CreateFixedRowNode(FixedModuleEnum.Main.ToString, "执行测试时运行"))
+            RowNodes.Add(CreateFixedRowNode(FixedModuleEnum.Pass.ToString, "测试通过时运行"))
+            RowNodes.Add(CreateFixedRowNode(FixedModuleEnum.Fail.ToString, "测试失败时运行"))
+            RowNodes.Add(CreateFixedRowNode(FixedModuleEnum.Cleanup.ToString, "卸载流程时运行"))
         End Sub
 
         Public Sub ExportToXml(path As String)

@@ -175,8 +175,7 @@ Public Class ImageProcessor
         parameters.Param(0) = New EncoderParameter(Encoder.Quality, CType(quality, Int64))
         Dim ms As New MemoryStream()
         bitmap.Save(ms, encoding, parameters)
-        Dim outBitmap As New Bitmap(ms)
-        Return outBitmap
+        Return New Bitmap(ms)
     End Function
 
     Public Shared Function GetImageEncoders() As Dictionary(Of String, ImageCodecInfo)
