@@ -16,7 +16,7 @@ Public Class UserInfo
             Throw New Exception("未查询到匹配的账号与密码!")
         End If
 
-        InitializeFormDataTable(dataTable)
+        InitializeFromDataTable(dataTable)
 
         If (Not IsValid) Then
             Throw New Exception("账户已冻结!")
@@ -28,7 +28,7 @@ Public Class UserInfo
     ''' Only the first row is read and any further rows are ignored. A null ID or flag column makes
     ''' the conversion throw.
     ''' </summary>
-    Private Sub InitializeFormDataTable(dataTable As DataTable)
+    Private Sub InitializeFromDataTable(dataTable As DataTable)
         UserId = CInt(dataTable.Rows(0)($"{UserListTable.ColNamesEnum.UserID}"))
         CompanyId = CInt(dataTable.Rows(0)($"{UserListTable.ColNamesEnum.CompanyID}"))
         UserName = dataTable.Rows(0)($"{UserListTable.ColNamesEnum.UserName}").ToString

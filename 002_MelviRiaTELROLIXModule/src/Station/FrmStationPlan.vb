@@ -16,7 +16,7 @@ Public Class FrmStationPlan
     ''' inserts and check propagation, whose own selection and check events must not reach the
     ''' handlers.
     ''' </summary>
-    Private _stationPlanUploading As Boolean
+    Private _suppressTreeEvents As Boolean
 
     Private _cellChanged As GridCellChangedEnum = GridCellChangedEnum.None
 
@@ -54,10 +54,10 @@ Public Class FrmStationPlan
         If Me.StationPlan IsNot Nothing Then
             Me.GrpStationPlan.Controls.Clear()
             Me.GrpStationPlan.Controls.Add(Me.StationPlan.TreeView)
-            _stationPlanUploading = True
+            _suppressTreeEvents = True
             Me.InitializeTreeView(Me.StationPlan.TreeView)
             Me.StationPlan.UpdateTreeViewStyle()
-            _stationPlanUploading = False
+            _suppressTreeEvents = False
         End If
     End Sub
 
@@ -149,7 +149,7 @@ Public Class FrmStationPlan
         End With
     End Sub
 
-    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub FrmStationPlan_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         ' The grid starts with no row bound until a node is selected.
         RowNodeGrid.InitializeGrid(Me.GrdRowNode, Nothing)
     End Sub
@@ -253,7 +253,7 @@ Public Class FrmStationPlan
         End If
     End Sub
     Private Sub TvwStationPlan_AfterSelect(sender As Object, e As TreeViewEventArgs)
-        If _stationPlanUploading Then
+        If _suppressTreeEvents Then
             Return
         End If
         ' The order matters: restore the old node first, then highlight the new one, as explained
@@ -579,8 +579,8 @@ Public Class FrmStationPlan
 #End Region
 
 #Region "编辑-工具栏"
-    Private Sub LoadTreeViewFormXml()
-        _stationPlanUploading = True
+    Private Sub LoadTreeViewFromXml()
+        _suppressTreeEvents = True
         ' The selected row belongs to the plan being replaced.
         SelectNode = Nothing
         ' Always reloads Main.xml in the packet's test plan folder. Ctrl+O uses this method too,
@@ -598,10 +598,10 @@ Public Class FrmStationPlan
 
         End Try
 
-        _stationPlanUploading = False
+        _suppressTreeEvents = False
     End Sub
-    Private Sub LoadTreeViewFormXml(ByVal revStationPlanPath As String)
-        _stationPlanUploading = True
+    Private Sub LoadTreeViewFromXml(ByVal revStationPlanPath As String)
+        _suppressTreeEvents = True
         SelectNode = Nothing
         Try
             StationPlan.LoadFromXml(revStationPlanPath)
@@ -612,7 +612,7 @@ Public Class FrmStationPlan
 
         End Try
 
-        _stationPlanUploading = False
+        _suppressTreeEvents = False
     End Sub
     Private Sub ExportTreeViewToXml()
         Dim xmlPath As String = String.Format("{0}\Main.xml", TelrolixPath.StationPacketTestPlanDirPath(StationPlan.ParentPacket.Name))
@@ -631,13 +631,13 @@ Public Class FrmStationPlan
         If MsgBox("该操作无法撤销，是否继续清空节点？", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
             ' The confirmation is asked first, and a load already in progress makes the click do
             ' nothing.
-            If _stationPlanUploading Then
+            If _suppressTreeEvents Then
                 Return
             End If
-            _stationPlanUploading = True
+            _suppressTreeEvents = True
             ClearAllNode()
             Manager.ClearCommands()
-            _stationPlanUploading = False
+            _suppressTreeEvents = False
             ' The first node is selected after the guard is released, so AfterSelect runs and
             ' refills the grid.
             If Me.StationPlan.TreeView.Nodes.Count > 0 Then
@@ -687,14 +687,14 @@ Public Class FrmStationPlan
         Using dlg = New OpenFileDialog()
             dlg.Filter = "流程文件(*.xml)|*.xml"
             If dlg.ShowDialog() = DialogResult.OK Then
-                LoadTreeViewFormXml(dlg.FileName)
+                LoadTreeViewFromXml(dlg.FileName)
             End If
         End Using
 
     End Sub
 
     Private Sub TsBtnLoad_Click(sender As Object, e As EventArgs) Handles TsBtnLoad.Click
-        LoadTreeViewFormXml()
+        LoadTreeViewFromXml()
     End Sub
 
     Private Sub TsBtnSave_Click(sender As Object, e As EventArgs) Handles TsBtnSave.Click
@@ -739,12 +739,12 @@ Public Class FrmStationPlan
     End Sub
 
     Private Sub TvwStationPlan_AfterCheck(sender As Object, e As TreeViewEventArgs)
-        If _stationPlanUploading Then
+        If _suppressTreeEvents Then
             Return
         End If
         ' Held for the whole update, because setting Checked on children and parents raises
         ' AfterCheck again.
-        _stationPlanUploading = True
+        _suppressTreeEvents = True
         Dim currentRowNode As RowNode = FindRowInfo(e.Node)
         currentRowNode.Action = e.Node.Checked
         currentRowNode.UpdateTreeNodeText(e.Node)
@@ -756,7 +756,7 @@ Public Class FrmStationPlan
         AfterCheckUpdateChildRowNode(currentRowNode, e.Node)
         AfterCheckUpdateParentRowNode(currentRowNode, e.Node)
 
-        _stationPlanUploading = False
+        _suppressTreeEvents = False
     End Sub
 #End Region
 
@@ -799,7 +799,7 @@ Public Class FrmStationPlan
             If dlg.ShowDialog() = DialogResult.OK Then
                 ' The guard stops the insert's events from reaching the handlers while the loaded
                 ' subtree is added.
-                _stationPlanUploading = True
+                _suppressTreeEvents = True
                 Dim currentRowNode As RowNode = FindRowInfo(node)
                 Dim loadNode As New RowNode
                 loadNode.LoadFormXml(dlg.FileName)
@@ -809,7 +809,7 @@ Public Class FrmStationPlan
                 If Not node.IsExpanded Then
                     node.Expand()
                 End If
-                _stationPlanUploading = False
+                _suppressTreeEvents = False
             End If
         End Using
     End Sub
@@ -851,14 +851,14 @@ Public Class FrmStationPlan
 #End Region
 
 #Region "编程-复制-剪切-粘贴"
-    Private Property CloneRowNode As RowNode
+    Private Property ClipboardRowNode As RowNode
 
     Private Sub CopyNode(ByVal node As TreeNode)
         If node Is Nothing Then
             Exit Sub
         End If
         ' Copying clones at once, so later edits to the source do not change what is pasted.
-        CloneRowNode = FindRowInfo(node).Clone()
+        ClipboardRowNode = FindRowInfo(node).Clone()
     End Sub
 
     Private Sub CutNode(ByVal node As TreeNode)
@@ -868,12 +868,12 @@ Public Class FrmStationPlan
 
         If DeleteNode(node) Then
             ' Cut keeps the removed row itself, and only if the delete succeeded.
-            CloneRowNode = FindRowInfo(node)
+            ClipboardRowNode = FindRowInfo(node)
         End If
     End Sub
 
     Private Sub PasteNode(ByVal node As TreeNode)
-        If CloneRowNode Is Nothing Then
+        If ClipboardRowNode Is Nothing Then
             Exit Sub
         End If
         If node Is Nothing Then
@@ -882,7 +882,7 @@ Public Class FrmStationPlan
 
         Dim currentRowNode As RowNode = FindRowInfo(node)
         ' Each paste clones again, so repeated pastes give independent rows.
-        Dim loadNode As RowNode = CloneRowNode.Clone()
+        Dim loadNode As RowNode = ClipboardRowNode.Clone()
         AddNode(currentRowNode, loadNode)
         If Not node.IsExpanded Then
             node.Expand()
@@ -906,7 +906,7 @@ Public Class FrmStationPlan
     ''' <summary>
     ''' This runs at form level because the form's KeyPreview is on.
     ''' </summary>
-    Private Sub TvwStationPlan_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub FrmStationPlan_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.Modifiers = Keys.Control Then
             Select Case e.KeyCode
                 Case Keys.C
@@ -932,7 +932,7 @@ Public Class FrmStationPlan
                 Case Keys.Y
                     RedoNode()
                 Case Keys.O
-                    LoadTreeViewFormXml()
+                    LoadTreeViewFromXml()
                 Case Keys.S
                     ExportTreeViewToXml()
                 Case Keys.Up

@@ -38,7 +38,7 @@ Public Class TelrolixInputBox
     ''' Title, TipText and DefaultText are applied on Shown, so they must be set before the dialog
     ''' is shown.
     ''' </summary>
-    Private Sub TelrolixMsgBox_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub TelrolixInputBox_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Me.Text = Title
         LblTip.Text = TipText
         TxtInputText.Text = DefaultText

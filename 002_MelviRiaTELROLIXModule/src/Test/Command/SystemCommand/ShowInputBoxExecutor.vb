@@ -28,15 +28,15 @@ Public Class ShowInputBoxExecutor
     ''' 重写执行函数
     ''' </summary>
     Public Overrides Function Execute() As TestCommandReturn
-        Using uutIf As New TelrolixInputBox()
-            uutIf.DefaultText = _defaultText
-            uutIf.TipText = _tipText
-            uutIf.Title = _title
-            uutIf.StartPosition = FormStartPosition.CenterScreen
+        Using inputDialog As New TelrolixInputBox()
+            inputDialog.DefaultText = _defaultText
+            inputDialog.TipText = _tipText
+            inputDialog.Title = _title
+            inputDialog.StartPosition = FormStartPosition.CenterScreen
             ' Cancel or close records an empty string. That still goes through the limit check,
             ' and it passes only if the lower limit is blank.
-            If uutIf.ShowDialog() = DialogResult.OK Then
-                CommandReturn.RecordValue = uutIf.InputText
+            If inputDialog.ShowDialog() = DialogResult.OK Then
+                CommandReturn.RecordValue = inputDialog.InputText
             Else
                 CommandReturn.RecordValue = String.Empty
             End If

@@ -42,13 +42,13 @@ Public Class ShowMessageBoxExecutor
     ''' 重写执行函数
     ''' </summary>
     Public Overrides Function Execute() As TestCommandReturn
-        Using uutIf As New TelrolixMsgBox()
-            uutIf.MsgType = _msgType
-            uutIf.MsgTitle = _msgTitle
-            uutIf.MsgText = _msgText
-            uutIf.StartPosition = FormStartPosition.CenterScreen
+        Using messageDialog As New TelrolixMsgBox()
+            messageDialog.MsgType = _msgType
+            messageDialog.MsgTitle = _msgTitle
+            messageDialog.MsgText = _msgText
+            messageDialog.StartPosition = FormStartPosition.CenterScreen
             ' Any result other than OK, including closing the box, records "No".
-            If uutIf.ShowDialog() = DialogResult.OK Then
+            If messageDialog.ShowDialog() = DialogResult.OK Then
                 CommandReturn.RecordValue = "Yes"
             Else
                 CommandReturn.RecordValue = "No"
