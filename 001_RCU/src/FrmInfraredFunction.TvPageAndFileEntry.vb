@@ -374,7 +374,7 @@ Partial Public Class FrmInfraredFunction
         BtnTVFirmwareSearch_Click(sender, e)
         Dim burnThread As New Threading.Thread(Sub()
                                                    WaitFirmwareVersion()
-                                                   TVBThread()
+                                                   RunTvBurnOnUiThread()
                                                End Sub)
         burnThread.Start()
     End Sub
@@ -391,7 +391,7 @@ Partial Public Class FrmInfraredFunction
         Label2.Visible = known
     End Sub
 
-    Public Sub TVBThread() ' 红外板传线程
+    Public Sub RunTvBurnOnUiThread() ' 红外板传线程
         ' BtnTVBurnThread sets control text and shows message boxes, so a call from a worker
         ' thread is marshalled to the UI thread.
         If InvokeRequired Then

@@ -253,7 +253,7 @@ Partial Public Class FrmInfraredFunction
 		BtnAirFirmwareSearch_Click(sender, e)
 		Dim burnThread As New Threading.Thread(Sub()
 												   WaitFirmwareVersion()
-												   BtnAirBuThread()
+												   RunAirBurnOnUiThread()
 											   End Sub)
 		burnThread.Start()
 	End Sub
@@ -355,7 +355,7 @@ Partial Public Class FrmInfraredFunction
 	''' <summary>
 	''' The burn sequence updates controls and shows message boxes, so it is run on the UI thread.
 	''' </summary>
-	Public Sub BtnAirBuThread()
+	Public Sub RunAirBurnOnUiThread()
 		If Me.InvokeRequired Then
 			Dim d As New Action(AddressOf BtnAirBurnThread)
 			Me.Invoke(d)

@@ -442,7 +442,7 @@ Partial Public Class FrmRCU
     End Sub
     Private Sub TabFunction_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _
         TabFunction.SelectedIndexChanged
-        cIndex = TabFunction.SelectedIndex
+        _selectedTabIndex = TabFunction.SelectedIndex
     End Sub
 
     Private Sub Button5_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button5.Click

@@ -348,28 +348,28 @@ Partial Public Class FrmRCU
         Dim roomTemp As Byte = roomTempByte And &H1F
 
         '比如18度： 开关低电平，设置温度18是10000,室内温度18是1000,室内温度先记为: 18 * 8 = 144 (10010000），然后和10000做位或运算，让11付给设置温度的3个bit位
-        Dim setTempFirst As Byte = setTempByte And &H3
+        Dim setTempHigh As Byte = setTempByte And &H3
         ' The set temperature is 5 bits split across two bytes: its top 2 bits are bits 1-0 of
         ' byte 8, and its low 3 bits are bits 7-5 of byte 7. Example for room 18 and set 18
         ' (10010): byte 7 = &H52 (010 10010) and byte 8 bits 1-0 = 10, so (2 << 3) Or (&H52 >> 5)
         ' = 16 Or 2 = 18. The room temperature is limited to 0-31 by its 5-bit mask.
-        setTempFirst = setTempFirst << 3
+        setTempHigh = setTempHigh << 3
 
-        Dim roomTempLast As Byte = roomTempByte >> 5
-        Dim setTemp As Byte = setTempFirst Or roomTempLast
+        Dim setTempLow As Byte = roomTempByte >> 5
+        Dim setTemp As Byte = setTempHigh Or setTempLow
 
         'D4位
-        Dim cboOpenStatus As Byte = setTempByte >> 2 And &H1
+        Dim valveOpen As Byte = setTempByte >> 2 And &H1
         ' Byte 8 holds the remaining fields: bit 2 is the valve, bits 4-3 the fan speed (0 is
         ' auto), bits 6-5 the mode and bit 7 power.
-        Dim cboOpenStatusText As String = String.Empty
+        Dim valveText As String = String.Empty
 
         '风速
         Dim windSpeed As Byte = setTempByte >> 3 And &H3
-        If cboOpenStatus = 0 Then
-            cboOpenStatusText = "关阀"
-        ElseIf cboOpenStatus = 1 Then
-            cboOpenStatusText = "开阀"
+        If valveOpen = 0 Then
+            valveText = "关阀"
+        ElseIf valveOpen = 1 Then
+            valveText = "开阀"
         End If
 
         Dim windSpeedText As String = String.Empty
@@ -407,7 +407,7 @@ Partial Public Class FrmRCU
         End If
         Console.WriteLine($"开关:{switchState}{swTxt}")
 
-        Dim wkTempCtrlInfo = $"室内温度:{roomTemp}, 设置温度:{setTemp}, {cboOpenStatusText}, {windSpeedText}, {workModeText}, {swTxt}"
+        Dim wkTempCtrlInfo = $"室内温度:{roomTemp}, 设置温度:{setTemp}, {valveText}, {windSpeedText}, {workModeText}, {swTxt}"
 
         AppendTipText($"{wkTempCtrlInfo}{vbCrLf}", Color.Green)
 

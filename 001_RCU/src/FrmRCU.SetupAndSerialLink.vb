@@ -85,7 +85,7 @@ Partial Public Class FrmRCU
         DecodeInit()
         ShowFormTitle()
         UpdataCboEnabled(_connectStatus)
-        UpdataStaueShow()
+        UpdateStatusDisplay()
         ' The combo lists must be filled before SettingControls, which can only select a saved
         ' value that is already an item.
         BaudModeListData()
@@ -185,7 +185,7 @@ Partial Public Class FrmRCU
         UpdataConnectStatus(_connectStatus)      '根据按钮状态连接或断开
         UpdataBtnConnect(_connectStatus)         '更新按钮文本显示、颜色
         UpdataCboEnabled(_connectStatus)         '更新连接后下拉列表禁用状态
-        UpdataStaueShow()                        '更新连接信息显示
+        UpdateStatusDisplay()                        '更新连接信息显示
     End Sub
 
     ''' <summary>
@@ -201,7 +201,7 @@ Partial Public Class FrmRCU
         BtnMonitoring.Enabled = Not _btnConnectEnable(status)
     End Sub
 
-    Private Sub UpdataStaueShow()   '更新连接双方IP和端口显示，以及通讯状态颜色
+    Private Sub UpdateStatusDisplay()   '更新连接双方IP和端口显示，以及通讯状态颜色
         LblLocalIp1.Text = CboLocalIp.Text
         LblLocalIp1.ForeColor = Color.Orange
         LblLocalPort1.Text = NudLocalPort.Text
@@ -254,7 +254,7 @@ Partial Public Class FrmRCU
 
             _connectStatus = EnConnectStatus.Connect
 
-            _receiveThread = New Thread(AddressOf UdpRecviveData)
+            _receiveThread = New Thread(AddressOf UdpReceiveData)
             _receiveThread.Start()
 
             Timer1.Interval = 2000
@@ -508,7 +508,7 @@ Partial Public Class FrmRCU
     Dim _isClosing As Boolean = False
     Dim _localIpClickCount As Integer = 0
     Dim _isInfraredDecodeEnabled As Boolean = True
-    Dim cIndex As Integer = 0
+    Dim _selectedTabIndex As Integer = 0
 
     Public Sub SerialPort_DataReceived(ByVal sender As System.Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles SerialPort.DataReceived '串口接收数据事件
         Dim strdata As String = ""
@@ -547,7 +547,7 @@ Partial Public Class FrmRCU
                 Me.ShowPortReceData(tempBuffer)
 
                 '红外解码功能
-                If _isInfraredDecodeEnabled = True AndAlso cIndex = 1 AndAlso TabFunction.TabPages(cIndex).Text.Equals("红外解码") Then
+                If _isInfraredDecodeEnabled = True AndAlso _selectedTabIndex = 1 AndAlso TabFunction.TabPages(_selectedTabIndex).Text.Equals("红外解码") Then
                     ' ByteToString writes " XX" per byte, so after Trim the text is 3n-1
                     ' characters long for n bytes. Substring(75, Length-81) drops the first 25
                     ' bytes and the last 2. For example, 28 bytes give 83 characters and keep only

@@ -80,7 +80,7 @@ Partial Public Class FrmRCU
     End Sub
 
     '接收数据的循环
-    Private Sub UdpRecviveData()
+    Private Sub UdpReceiveData()
         Dim recvLength As Integer
         Dim ip As IPEndPoint
         Dim dataBuff(1024) As Byte
@@ -844,7 +844,7 @@ Partial Public Class FrmRCU
 
     '处理还原数据
     Private Sub DealRestoreData(dataBuff As Byte())
-        Dim restoredatalong As Integer
+        Dim restoredataLength As Integer
         Dim restoredata As Byte()
 
         Console.WriteLine(String.Format("回复数据为：{0}", ByteToString(dataBuff)))
@@ -854,8 +854,8 @@ Partial Public Class FrmRCU
         ' The restored data is the frame minus the 17-byte header and the 2-byte CRC. A 25-byte
         ' frame gives 6 bytes from offset 17, and a 19-byte frame gives an empty array that is
         ' still analysed.
-        restoredatalong = dataBuff.Length - 19
-        ReDim restoredata(restoredatalong - 1)
+        restoredataLength = dataBuff.Length - 19
+        ReDim restoredata(restoredataLength - 1)
 
         System.Array.Copy(dataBuff, 17, restoredata, 0, restoredata.Length)
         Console.WriteLine(String.Format("还原数据为：{0}", ByteToString(restoredata)))
