@@ -88,7 +88,7 @@ Public Class FrmRCULinkTests
                 form.BtnNetworkConnect.PerformClick()
                 Assert.True(form.NudLocalPort.Enabled)
 
-                form.CboLocalIp.Text = "192.0.2.1"
+                form.CboLocalIp.Text = "0.0.0.1"    ' an address no host holds
                 form.BtnNetworkConnect.PerformClick()
                 Assert.Contains(user.Messages, Function(m) m.StartsWith("本地端口绑定失败"))
                 Assert.True(form.NudLocalPort.Enabled)
