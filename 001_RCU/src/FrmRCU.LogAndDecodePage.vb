@@ -251,11 +251,7 @@ Partial Public Class FrmRCU
         ' The socket and the serial port are closed only when the status is Connect.
         If _connectStatus = EnConnectStatus.Connect Then
             _connectStatus = EnConnectStatus.DisConnect
-            Try
-                _socket.Shutdown(System.Net.Sockets.SocketShutdown.Both)
-            Catch ex As SocketException
-            End Try
-            _socket.Close()
+            CloseUdpSocket()
             SerialPort.Close()
         End If
 
@@ -298,8 +294,8 @@ Partial Public Class FrmRCU
 
 
     Private Sub LblLocalIp_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LblLocalIp.Click
-        ' The click that finds _localIpClickCount at 5 attaches both tabs. _localIpClickCount then ends at 1, so the fifth
-        ' click after that shows them again. Any click in between detaches them.
+        ' The click that finds _localIpClickCount at 5 attaches both tabs. _localIpClickCount then
+        ' ends at 1, so the fifth click after that shows them again. Any click in between detaches them.
         If (_localIpClickCount = 5) Then
             tpfrm3.Parent = TabFunction
             tpfrm4.Parent = TabFunction

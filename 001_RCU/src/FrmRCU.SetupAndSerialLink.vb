@@ -263,13 +263,21 @@ Partial Public Class FrmRCU
             ' The receive flag is cleared before the socket is shut down and closed.
             _isReceiving = False
             _connectStatus = EnConnectStatus.DisConnect
-            Try
-                _socket.Shutdown(SocketShutdown.Both)
-            Catch ex As SocketException
-            End Try
-            _socket.Close()
+            CloseUdpSocket()
             Timer1.Stop()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Shutdown throws on a UDP socket that has not sent or received yet; the socket is closed
+    ''' either way, which also ends the receive thread.
+    ''' </summary>
+    Private Sub CloseUdpSocket()
+        Try
+            _socket.Shutdown(SocketShutdown.Both)
+        Catch ex As SocketException
+        End Try
+        _socket.Close()
     End Sub
 
     Private Sub UpdataBtnConnect(ByVal status As EnConnectStatus) '给按钮赋值
