@@ -270,12 +270,12 @@ Namespace DbSync
                         UpdateTableForAll(remoteDb, localDb, dbName, table)
                     End If
                     UpdateVersionTable(localDb, table)
-                    localDb.ExecuteNonQuery("RELEASE SAVEPOINT SyncTable")
+
                 Catch ex As Exception
                     ApplicationLog.WriteLog(ApplicationLog.LogType.Error, $"UpdateTables Error:{ex.Message}")
                     localDb.ExecuteNonQuery("ROLLBACK TO SAVEPOINT SyncTable")
-                    localDb.ExecuteNonQuery("RELEASE SAVEPOINT SyncTable")
                 End Try
+                localDb.ExecuteNonQuery("RELEASE SAVEPOINT SyncTable")
             Next
         End Sub
 

@@ -50,8 +50,7 @@ Public Class FrmStationDesign
         TxtProjectName.Text = StationPacket.ParentProcessStation.ParentProject.Name
         TxtTestStation.Text = StationPacket.ParentProcessStation.Name
         TxtEditPwd.Text = StationPacket.PassWord
-        If StationPacket.StationVersion > NudStationVersion.Maximum Then NudStationVersion.Maximum = StationPacket.StationVersion
-        NudStationVersion.Value = StationPacket.StationVersion
+        ShowStationVersion()
         PicStation.Image = StationPacket.StationImage
         RtxHistoryImprint.Text = StationPacket.PacketImprintsToString(StationPacket.HistoryImprints)
         RtxCurrentImprint.Text = StationPacket.CurrentImprint.ToString
@@ -120,18 +119,22 @@ Public Class FrmStationDesign
     Private Sub AfterReleasePacketSuccess()
         RtxCurrentImprint.Text = StationPacket.CurrentImprint.ToString
         RtxHistoryImprint.Text = StationPacket.PacketImprintsToString(StationPacket.HistoryImprints)
-        ' The spinner starts with NumericUpDown's default 0 to 100 range, and setting a Value outside
-        ' that range throws, so the maximum is raised to fit the stored version.
-        If StationPacket.StationVersion > NudStationVersion.Maximum Then NudStationVersion.Maximum = StationPacket.StationVersion
-        NudStationVersion.Value = StationPacket.StationVersion
+        ShowStationVersion()
         ShowFormTitle(StationPacket.Name)
     End Sub
     Private Sub AfterReleasePacketFail()
         RtxCurrentImprint.Text = StationPacket.CurrentImprint.ToString
         RtxHistoryImprint.Text = StationPacket.PacketImprintsToString(StationPacket.HistoryImprints)
+        ShowStationVersion()
+        ShowFormTitle(StationPacket.Name)
+    End Sub
+    ''' <summary>
+    ''' The spinner starts with NumericUpDown's default 0 to 100 range, and setting a Value outside
+    ''' that range throws, so the maximum is raised to fit the stored version.
+    ''' </summary>
+    Private Sub ShowStationVersion()
         If StationPacket.StationVersion > NudStationVersion.Maximum Then NudStationVersion.Maximum = StationPacket.StationVersion
         NudStationVersion.Value = StationPacket.StationVersion
-        ShowFormTitle(StationPacket.Name)
     End Sub
     Private Sub TsBtnReleaseStation_Click(sender As Object, e As EventArgs) Handles TsBtnReleaseStation.Click
         Try
