@@ -8,7 +8,8 @@ Public Class FrmRCUTests
     <Fact>
     Public Sub OpensWithItsPagesAndRestoresTheSavedProtocol()
         Dim settings = Global.RCU.My.MySettings.Default
-        Dim oldProtocol As String = settings.CboProtocol
+        ' Every setting is read before the first Save: Mono writes a setting that was never read as empty.
+        Dim kept As New SettingsKept()
         settings.CboProtocol = "C1P"
         settings.Save()
 
@@ -23,8 +24,7 @@ Public Class FrmRCUTests
             Assert.Equal({"基础设置", "红外解码", "红外功能", "C43功能", "RF无线功能", "485升级"}, pages())
         Finally
             form.Close()
-            settings.CboProtocol = oldProtocol
-            settings.Save()
+            kept.Dispose()
         End Try
     End Sub
 
