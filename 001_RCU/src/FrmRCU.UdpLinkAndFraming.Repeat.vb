@@ -230,7 +230,9 @@ Partial Public Class FrmRCU
         If String.IsNullOrWhiteSpace(TxtSendSerialApp.Text) Then
             MessageBox.Show("请先输入要发送的内容！")
         Else
-            Dim strsend() As Byte = CuttingSendData(Me.TxtSendSerialApp.Text)
+            Dim refused As Boolean
+            Dim strsend() As Byte = CuttingSendData(Me.TxtSendSerialApp.Text, refused)
+            If refused Then Exit Sub
             Dim SerialAppLenth As Integer = strsend.Length
             ' Three leading bytes (command 3, port, timeout) come before the payload, so "AA 01"
             ' gives a 5-byte command.
@@ -249,7 +251,7 @@ Partial Public Class FrmRCU
         End If
 
     End Sub
-    Function CuttingSendData(sourceData As String)
+    Function CuttingSendData(sourceData As String, Optional ByRef refused As Boolean = False)
         ' The text is split on single spaces and the empty tokens from repeated spaces are
         ' skipped, so "0A  FF" yields 0A and FF.
         Dim arr() As String = sourceData.Split(" ")
@@ -261,7 +263,7 @@ Partial Public Class FrmRCU
             For ilop = 0 To arr.Length - 1
                 If arr(ilop) <> "" Then
                     ' Each token is read as a hex literal. A token that is not hex or is above FF
-                    ' throws, and the catch keeps the bytes parsed so far.
+                    ' throws, and the catch refuses the whole input.
                     dataArr1(dataindex1) = String.Format("&H{0}", arr(ilop))
                     Console.WriteLine("要发送的数据" & dataArr1(dataindex1))
                     dataindex1 = dataindex1 + 1
@@ -270,6 +272,7 @@ Partial Public Class FrmRCU
             Next
         Catch ex As Exception
             MsgBox("数据输入格式有误")
+            refused = True
         End Try
         ' Trims the array to the bytes actually parsed. If none were parsed the upper bound
         ' becomes -1 and an empty array is returned.

@@ -394,6 +394,7 @@ Partial Public Class FrmRCU
         Dim cutLength As Integer
         Dim dataArry As Byte()
         Dim sendData As Byte()
+        Dim refused As Boolean
         _sendTick = 0
 
         cmd = &H3
@@ -404,7 +405,8 @@ Partial Public Class FrmRCU
             MessageBox.Show("请先输入要发送的内容！")
             Exit Sub
         End If
-        cutData = CType(CuttingSendData(TxtSendSerialApp.Text), Byte())
+        cutData = CType(CuttingSendData(TxtSendSerialApp.Text, refused), Byte())
+        If refused Then Exit Sub
 
         cutLength = cutData.Length + 3
 
@@ -425,8 +427,9 @@ Partial Public Class FrmRCU
 
 
     ''' <summary>
-    ''' Tokens are hex digits without a prefix, separated by single spaces, and each must be 00 to
-    ''' FF. Empty tokens are skipped. Other input is refused with a message, and refused is set.
+    ''' Tokens are hex digits without a prefix, separated by spaces, and each must be 00 to FF.
+    ''' Empty tokens are skipped and add no byte. Other input is refused with a message, and refused
+    ''' is set.
     ''' </summary>
     Public Function CuttingSendData(sourceData As String, Optional ByRef refused As Boolean = False)
         ' 将16进制字符串按照空格分割
@@ -449,6 +452,7 @@ Partial Public Class FrmRCU
             refused = True
         End Try
 
+        ReDim Preserve cutData(i - 1)
         Return cutData
     End Function
 

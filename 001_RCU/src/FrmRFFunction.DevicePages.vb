@@ -884,7 +884,9 @@ Partial Public Class FrmRFFunction
     End Sub
     ''' <summary>发送：RF 命令取 TextBox1（十六进制），数据取"配置数据"框</summary>
     Private Sub BtnCurtainData_Click(sender As Object, e As EventArgs) Handles BtnCurtainData.Click
-        SendToDevice(&HB, _DevAddress, CByte($"&H{TextBox1.Text}"), CType(FrmRCU.CuttingSendData(TxtCurtainData.Text), Byte()))
+        Dim refused As Boolean
+        Dim data As Byte() = CType(FrmRCU.CuttingSendData(TxtCurtainData.Text, refused), Byte())
+        If Not refused Then SendToDevice(&HB, _DevAddress, CByte($"&H{TextBox1.Text}"), data)
     End Sub
     ''' <summary>关闭时保存窗帘命令和数据，下次由 FrmRFWiFiFunction_Load 恢复</summary>
     Private Sub FrmRFFunction_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

@@ -30,11 +30,18 @@ Public Class FrmRCULinkTests
                 Answer(peer, Reply(form, {&H70, 0, 0, 0, 0, 0, 1, 1, 3}), from)
                 Assert.True(Pump(Function() form.RdoStatus.Text.StartsWith("监控模式")), form.RtxRecord.Text)
 
-                ' Plain data that starts with 55 and has A3 at the infrared command's place
-                form.TxtSendSerialApp.Text = "55 00 00 00 00 A3 01 02 03"
+                ' A token the program refuses sends nothing
+                Using user As New UserAtDialogs()
+                    form.TxtSendSerialApp.Text = "ZZ 01"
+                    form.BtnSend.PerformClick()
+                    Assert.Equal("数据输入格式有误", user.Messages.Single())
+                End Using
+                ' Plain data that starts with 55 and has A3 at the infrared command's place; extra spaces add no bytes
+                form.TxtSendSerialApp.Text = "55 00 00 00 00 A3 01  02 03 "
                 form.BtnSend.PerformClick()
                 request = ReceiveCommand(peer, &H3, from)
                 Dim data As Byte() = request.Skip(11).Take(request.Length - 13).ToArray()
+                Assert.Equal(New Byte() {&H55, 0, 0, 0, 0, &HA3, 1, 2, 3}, data)
                 Answer(peer, Reply(form, {&H70, 0, 0, 0, 0, 0, 1, 3, 1}), from)
                 Answer(peer, Reply(form, New Byte() {&H71, 0, 0, 0, 0, 0, 1, 1, 0}.Concat(data).ToArray()), from)
                 Assert.True(Pump(Function() form.RtxCountOne.Text.Contains("): 55 00 00 00 00 A3 01 02 03")), form.RtxCountOne.Text)

@@ -145,7 +145,8 @@ Public Class FrmRFFunctionTests
     ''' <summary>
     ''' Thermostat keys send the panel's state in the report's layout (06 25) and the report updates
     ''' the panel; curtain (06 27) and lock (06 28) reports show in their rows; the one-key test asks
-    ''' every listed device (06 06) and shows each one's result; the curtain command is kept on closing.
+    ''' every listed device (06 06) and shows each one's result; the typed curtain command is sent, and
+    ''' kept on closing.
     ''' </summary>
     <Fact>
     Public Sub ThermostatCurtainLockAndCommTestsShowTheDevicesAnswers()
@@ -167,7 +168,13 @@ Public Class FrmRFFunctionTests
             rf.Answer(RfPacket(&HB, 6, &H16, New Byte() {&H27}.Concat(New Byte(12) {}).Concat({CByte(1)}).ToArray()))
             Assert.True(Pump(Function() rf.Page.GrdRFcfg.Cell(2, 6).Text = "窗帘打开"), rf.Log)
             rf.Page.TextBox1.Text = "06"
+            Using user As New UserAtDialogs()
+                rf.Page.TxtCurtainData.Text = "27 ZZ"
+                rf.Page.BtnCurtainData.PerformClick()    ' refused: nothing sent
+            End Using
             rf.Page.TxtCurtainData.Text = "27 02"
+            rf.Page.BtnCurtainData.PerformClick()
+            Assert.Equal(New Byte() {&H6, &H27, 2}, rf.Sent().Skip(5))
 
             rf.Choose(3)
             rf.Page.BtnOpenLock.PerformClick()
