@@ -81,7 +81,12 @@ Public Class ServiceTaskTests
             "{""StationName"":""Final"",""DUT_SN"":""SN3""}",
             "{""ProjectName"":""Lamp"",""StationName"":""Final"",""DUT_SN"":""SN4"",""OrderID"":""""}"})
 
+        ' The local file cannot be opened at first: the task goes on and reads once it can.
+        Dim localFile = TelrolixDb.LocalConnString
+        TelrolixDb.LocalConnString = $"Data Source={Path.Combine(_db.Root, "missing", "local.db")}"
         Dim task = AddTask("Type", "ListenJsonFile", "Name", "Listen", "Status", "Start", "Interval", "0", "Path", file)
+        Thread.Sleep(1500)
+        TelrolixDb.LocalConnString = localFile
         Assert.True(WaitFor(Function() New FileInfo(file).Length = 0))
         task.Stop()
         Thread.Sleep(1500)
@@ -92,6 +97,31 @@ Public Class ServiceTaskTests
             Assert.Equal({"SN1", "SN4"}, rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()))
             Assert.Equal("C:\Tools\Tester", rows(0)(1))
         End Using
+
+        ' A task saved while started (the module's Serializer) starts its loop again when loaded and started.
+        Dim saved = Path.Combine(_db.Root, "tasks.xml")
+        task.Start()
+        MelviRia.Serialize.Serializer.SerializeToXml(Of ServiceTask)(saved, task)
+        _tasks.Remove(task)
+        Thread.Sleep(1500)
+        task = MelviRia.Serialize.Serializer.DeserializeFormXml(Of ServiceTask)(saved)
+        _tasks.Add(task)
+        IO.File.WriteAllLines(file, {"{""ProjectName"":""Lamp"",""StationName"":""Final"",""DUT_SN"":""SN5""}"})
+        _tasks.StartAllTasks()
+        Assert.True(WaitFor(Function() New FileInfo(file).Length = 0))
+        task.Stop()
+        Thread.Sleep(1500)
+
+        ' A line that ends the read part way (null) keeps the whole file out of the table, and in the file.
+        IO.File.WriteAllLines(file, {"{""ProjectName"":""Lamp"",""StationName"":""Final"",""DUT_SN"":""SN6""}", "null"})
+        task.Start()
+        Thread.Sleep(2500)
+        task.Stop()
+        Thread.Sleep(1500)
+        Using local = _db.Local()
+            Assert.Equal({"SN1", "SN4", "SN5"}, local.ExecuteDataTable("select DUT_SN from TBL_3_7_TestLog order by ID").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()))
+        End Using
+        Assert.Equal(2, IO.File.ReadAllLines(file).Length)
     End Sub
 
     ''' <summary>Sends a command with names (String()) or one task's parameters and reads the reply.</summary>

@@ -94,7 +94,7 @@ Public Class DbSyncServiceTask
 
     Public Overrides Sub Start()
         DebugLog.ApplicationLog.WriteLog(DebugLog.ApplicationLog.LogType.Trace, $"Befor StartCallback")
-        If Me.TaskStatus = ServiceTaskStatusEnum.Start Then Return
+        If Me.TaskStatus = ServiceTaskStatusEnum.Start AndAlso _worker IsNot Nothing Then Return
         ' A stopped worker ends before the new one is queued, so only one loop runs.
         _worker?.Wait()
         ' Status is set before queuing so the worker's loop condition already sees Start.

@@ -33,16 +33,17 @@ Public Class ListenJsonFileServiceTask
         ' The loop exits only when another thread sets TaskStatus to something other than Start.
         While TaskStatus = ServiceTaskStatusEnum.Start
             Using db As New Database.DbExecutor(TelrolixDb.LocalDbType, TelrolixDb.LocalConnString)
-                db.Open()
-                ' The read and the commit share one transaction. A read error is only logged, and
-                ' the commit still runs.
-                db.BeginTransaction()
+                ' The read and the commit share one transaction. An open or read error is only
+                ' logged; the commit is skipped, so closing the connection rolls the read back and
+                ' the loop tries again after the interval.
                 Try
+                    db.Open()
+                    db.BeginTransaction()
                     _jsonFile.ReadFile(db, FilePath)
+                    db.CommitTransaction()
                 Catch ex As Exception
                     Console.WriteLine($"TaskName:{TaskName},SyncDatabase Error:{ex.Message}")
                 End Try
-                db.CommitTransaction()
                 db.Close()
             End Using
 
@@ -59,8 +60,9 @@ Public Class ListenJsonFileServiceTask
     End Sub
 
     Public Overrides Sub Start()
-        ' A task already at Start returns here, so a second loop is not queued for it.
-        If TaskStatus = ServiceTaskStatusEnum.Start Then Exit Sub
+        ' A task already at Start with its loop queued returns here, so a second loop is not
+        ' queued for it.
+        If TaskStatus = ServiceTaskStatusEnum.Start AndAlso _worker IsNot Nothing Then Exit Sub
         ' A stopped worker ends before the new one is queued, so only one loop runs.
         _worker?.Wait()
         TaskStatus = ServiceTaskStatusEnum.Start
