@@ -145,6 +145,10 @@ Public Class StationPlanTests
         GetType(FrmStationPlan).GetMethod("TvwStationPlan_DragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_form, {_plan.TreeView, drop})
         Assert.Same(copy, main.RowNodes(0))
         Assert.Equal(0, pass.RowNodes.Count)
+        ' A file dragged over the tree is not taken.
+        Dim fileOver As New DragEventArgs(New DataObject(DataFormats.FileDrop, {"plan.xml"}), 0, target.X, target.Y, DragDropEffects.All, DragDropEffects.None)
+        GetType(FrmStationPlan).GetMethod("TvwStationPlan_DragEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_form, {_plan.TreeView, fileOver})
+        Assert.Equal(DragDropEffects.None, fileOver.Effect)
         Dim edited = PlanXml()
 
         For i = 1 To 20
@@ -154,6 +158,15 @@ Public Class StationPlanTests
         For i = 1 To 20
             Click("MsiRedo")
         Next
+        Assert.Equal(edited, PlanXml())
+
+        ' Another station: its plan has no selected row, and no undo reaches the plan left behind.
+        SelectRow(copy)
+        Dim other As New ProcessStation(New ProjectInfo(1, TestDb.Unique("Project")))
+        other.Packet.CreatePacket()
+        _form.Station_Changed(other)
+        Click("TsBtnDeleteNode")
+        Click("MsiUndo")
         Assert.Equal(edited, PlanXml())
     End Sub
 

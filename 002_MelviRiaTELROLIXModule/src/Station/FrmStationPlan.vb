@@ -50,6 +50,9 @@ Public Class FrmStationPlan
     ''' </summary>
     Public Sub Station_Changed(ByVal processStation As ProcessStation)
         Me.StationPlan = processStation.Packet.StationPlan
+        ' The selected row and the undo history belong to the previous station's plan.
+        SelectNode = Nothing
+        Me.Manager.ClearCommands()
         Me.Enabled = Me.StationPlan IsNot Nothing
         If Me.StationPlan IsNot Nothing Then
             Me.GrpStationPlan.Controls.Clear()
@@ -165,7 +168,8 @@ Public Class FrmStationPlan
     End Sub
 
     Private Sub TvwStationPlan_DragEnter(sender As Object, e As DragEventArgs)
-        e.Effect = DragDropEffects.Move
+        ' Only a dragged tree row can be dropped; files and other data are refused.
+        e.Effect = If(e.Data.GetDataPresent(GetType(TreeNode)), DragDropEffects.Move, DragDropEffects.None)
     End Sub
 
     Private Sub TvwStationPlan_DragDrop(sender As Object, e As DragEventArgs)
@@ -205,7 +209,7 @@ Public Class FrmStationPlan
 
         ' The move runs as a delete followed by an insert at the target's index under the target's
         ' parent, so it leaves two entries in the undo history.
-        DeleteNode(node)
+        If Not DeleteNode(node) Then Exit Sub
         InsertNode(tempRowInfo.ParentNode, rowInfo, tempNode.Index)
 
         node.BackColor = Color.White
@@ -802,7 +806,13 @@ Public Class FrmStationPlan
                 _suppressTreeEvents = True
                 Dim currentRowNode As RowNode = FindRowInfo(node)
                 Dim loadNode As New RowNode
-                loadNode.LoadFormXml(dlg.FileName)
+                Try
+                    loadNode.LoadFormXml(dlg.FileName)
+                Catch ex As Exception
+                    MsgBox(String.Format("加载节点文件发生错误,{0}", ex.Message))
+                    _suppressTreeEvents = False
+                    Exit Sub
+                End Try
                 ' The loaded subtree is placed by the same rules as AddNode, as a child or as the
                 ' next sibling.
                 AddNode(currentRowNode, loadNode)
@@ -826,7 +836,8 @@ Public Class FrmStationPlan
 #Region "编程--撤销-重做"
 
     ''' <summary>
-    ''' Each form has its own command history. Clearing a plan or loading one clears it.
+    ''' Each form has its own command history. Clearing a plan, loading one or changing the
+    ''' station clears it.
     ''' </summary>
     Private Property Manager() As CommandManager = New CommandManager
     Private Sub UndoNode()
