@@ -193,7 +193,44 @@ Public Class StationPlanTests
         imported.LoadFormXml(path)
         Assert.Equal(RowNode.RowTypeEnum.Module, imported.RowType)
         Assert.Equal(powerOn.TreeNode.Text, imported.TreeNode.Text)
+
+        ' A node file that cannot be read is reported through the menu's import, and the tree still answers a selection.
+        IO.File.WriteAllText(path, "<RowNode>")
+        Dim messages As New List(Of String)
+        Dim loaded = Stage(StationPlan.FixedModuleEnum.Main)
+        SelectRow(loaded.RowNodes(1))
+        Using user = AnswerDialogs(path, messages)
+            Click("MsiLoadNodeFile")
+        End Using
+        Assert.StartsWith("加载节点文件发生错误", messages.Single())
+        SelectRow(loaded.RowNodes(0))
+        Assert.Equal("PowerOn", _grid.Cell(2, 2).Text)
     End Sub
+
+    ''' <summary>The user at the modal dialogs, on a timer: a file dialog gets the path and Open, a message box (Mono's own form) OK, its text kept.</summary>
+    Private Shared Function AnswerDialogs(path As String, messages As List(Of String)) As System.Windows.Forms.Timer
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub()
+                For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToArray()
+                    Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                    If text IsNot Nothing Then
+                        messages.Add(CStr(text.GetValue(dialog)))
+                        dialog.DialogResult = DialogResult.OK
+                    Else
+                        Dim all = AllControls(dialog)
+                        all.Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) dialog.PointToClient(c.PointToScreen(Point.Empty)).Y).First().Text = path
+                        all.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                    End If
+                Next
+            End Sub
+        timer.Start()
+        Return timer
+    End Function
+
+    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
 
     <Fact>
     Public Sub StylesAreEditedSavedAndShownInTheTree()
